@@ -1,0 +1,55 @@
+Partial Class Form1Main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Form1MenuFindDontHaveChar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Form1MenuItemHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Form1MenuItemAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItemUpData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItemOutPutTxt As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents Fomr1MenuItemSortElrilia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents JkDataView1 As JkDataView.JkDataView
+    Friend WithEvents ComboBoxLangFilter As System.Windows.Forms.ComboBox
+    Friend WithEvents ListBoxFilter As System.Windows.Forms.ListBox
+    Friend WithEvents TextBoxFilter As System.Windows.Forms.TextBox
+    Friend WithEvents LabelFilter As System.Windows.Forms.Label
+    Friend WithEvents ButtonFilter As System.Windows.Forms.Button
+    Friend WithEvents ButtonUnFilter As System.Windows.Forms.Button
+    Friend WithEvents ButtonFilterSub As System.Windows.Forms.Button
+    Friend WithEvents ToolStripMenuItemLoad As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemAddDate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemTop As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ComboBoxNdxFilter As System.Windows.Forms.ComboBox
+    Friend WithEvents TextBoxSinger1Attr As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxSinger2Attr As System.Windows.Forms.TextBox
+    Friend WithEvents LabelEditSinger2 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxSinger2 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxSinger1PinYin As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxSinger2PinYin As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxSinger2ID As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxSinger1ID As System.Windows.Forms.TextBox
+    Friend WithEvents ButtonRMemory As System.Windows.Forms.Button
+    Friend WithEvents ButtonMemory As System.Windows.Forms.Button
+    Friend WithEvents TextBoxSongNamePinYin As System.Windows.Forms.TextBox
+    Friend WithEvents ToolStripStatusLabelTopIndex As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelTopIndexVal As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel4 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelSelIndex As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelSelIndexVal As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel5 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ComboBoxSinger2Gender As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBoxSinger1Gender As System.Windows.Forms.ComboBox
+    Friend WithEvents CheckBoxSingerSpaceIsAlike As System.Windows.Forms.CheckBox
+    Friend WithEvents ButtonAlikeSongName As System.Windows.Forms.Button
+    Friend WithEvents ButtonSongJoin As System.Windows.Forms.Button
+    Friend WithEvents ComboBoxParty As System.Windows.Forms.ComboBox
+    Friend WithEvents LabelParty As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxGroups As System.Windows.Forms.ComboBox
+    Friend WithEvents LabelGroups As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxPartyFilter As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBoxGroupsFilter As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBoxSinger2Country As System.Windows.Forms.ComboBox
+End Class
