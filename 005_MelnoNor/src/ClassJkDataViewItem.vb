@@ -12,7 +12,7 @@ Public Class ClassJkDataViewItem
     End Sub
 
     '構造の作成
-    Public Sub New(ByRef TmpJkDataView As MelnoNor, ByVal TmpIndex As Integer)
+    Public Sub New(ByRef TmpJkDataView As JkDataView, ByVal TmpIndex As Integer)
         If TmpJkDataView.RowAllCount > 0 Then
             Dim CloneItemsU As Integer = TmpJkDataView.ColumnCount - 1
             ReDim Me.Items(CloneItemsU)

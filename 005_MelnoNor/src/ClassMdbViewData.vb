@@ -83,6 +83,8 @@ Public Class ClassMdbViewData
         CloneData.FindIndex = Me.FindIndex
         CloneData.FindValue = Me.FindValue
         CloneData.FindData = CType(Me.FindData.Clone(), Object())
+        ' The target's cached list items belong to its old rows.
+        CloneData.MakekListViewItems()
         Return CloneData
     End Function
 #End Region
@@ -96,8 +98,8 @@ Public Class ClassMdbViewData
             Me.SortType.Type = NewType
             ' The enum value is passed as a culture identifier, so every TypeEnum value must be a
             ' valid culture ID. Only the two string comparers take the culture.
-            SortReverserIComparer.myComp = System.Globalization.CompareInfo.GetCompareInfo(CInt(SortType.Type))
-            SortIComparer.myComp = System.Globalization.CompareInfo.GetCompareInfo(CInt(SortType.Type))
+            SortReverserIComparer.myComp = ClassSortType.GetCompareInfo(CInt(SortType.Type))
+            SortIComparer.myComp = ClassSortType.GetCompareInfo(CInt(SortType.Type))
         End Set
     End Property
 
@@ -109,8 +111,8 @@ Public Class ClassMdbViewData
             Me.SortType.TypeStr = NewCapt
             ' The comparers are rebuilt from Type, not from the string, so they change only if
             ' setting TypeStr also changes Type.
-            SortReverserIComparer.myComp = System.Globalization.CompareInfo.GetCompareInfo(CInt(SortType.Type))
-            SortIComparer.myComp = System.Globalization.CompareInfo.GetCompareInfo(CInt(SortType.Type))
+            SortReverserIComparer.myComp = ClassSortType.GetCompareInfo(CInt(SortType.Type))
+            SortIComparer.myComp = ClassSortType.GetCompareInfo(CInt(SortType.Type))
         End Set
     End Property
 
@@ -1060,7 +1062,7 @@ GoEndIsFind:
         Dim x As Integer
         Dim i As Integer
         Dim y As Integer = Me.Column.Count - 1
-        If TmpID < Me.SourceItemCount - 1 Then
+        If TmpID > -1 AndAlso TmpID < Me.SourceItemCount Then
             For i = 0 To y
                 Array.Copy(Me.SourceItem(i).Data, TmpID + 1, Me.SourceItem(i).Data, TmpID, Me.SourceItemCount - TmpID - 1)
             Next
@@ -1106,7 +1108,6 @@ GoEndIsFind:
     ''' RemoveAllItem, and a count outside 1 to SourceItemCount does nothing.
     ''' </summary>
     Function RemoveLast(Optional ByVal TmpRemoveCount As Integer = 1) As Integer
-        Dim TmpRet As Integer
         Dim TmpLastIndex As Object = -1
         If TmpRemoveCount > 0 AndAlso TmpRemoveCount <= Me.SourceItemCount Then
             If TmpRemoveCount = Me.SourceItemCount Then
@@ -1146,7 +1147,7 @@ GoEndIsFind:
                 Me.SourceItemCount = SourceLastId
             End If
         End If
-        Return TmpRet
+        Return TmpLastIndex
     End Function
 #End Region
 
@@ -1232,6 +1233,8 @@ GoEndIsFind:
             Me.SourceItem(x).Data = CType(TmpValue.Clone, Object())
         End If
         Me.Column.Add(TmpName, TmpText, -1)
+        ' The cached list items lack the new column.
+        Me.MakekListViewItems()
         Me.SourceItemCount = y
         ' ShowAll also clears the filter and the sort marker.
         Me.ShowAll()
@@ -1274,6 +1277,15 @@ GoEndIsFind:
             Next
             If Me.SourceItemCount < TmpLongestRow + 1 Then
                 Me.SourceItemCount = TmpLongestRow + 1
+            End If
+            ' The cached list items take the column's new texts while they still match the rows;
+            ' otherwise they are built again.
+            If Me.SourceItemListView.Count = Me.SourceItemCount Then
+                For x = 0 To Me.SourceItemCount - 1
+                    Me.SourceItemListView(x).SubItems(TmpColumnIndex).Text = If(IsDBNull(Me.SourceItem(TmpColumnIndex).Data(x)) OrElse IsNothing(Me.SourceItem(TmpColumnIndex).Data(x)), "", Me.SourceItem(TmpColumnIndex).Data(x).ToString)
+                Next
+            Else
+                Me.MakekListViewItems()
             End If
             Me.ShowAll()
         End Set
@@ -1420,12 +1432,12 @@ GoEndIsFind:
                 Dim TmpValueNumberShow As Integer
                 Dim TmpNumber As Double
                 Dim TmpStrValue() As String = New String(NowShowItemMax) {}
-                Dim TmpNofinishvalue As String
+                Dim TmpNofinishvalue As Object
                 Dim TmpSubNumber As Double
                 Dim TmpTmpValue() As String = New String(NowShowItemMax) {}
                 Dim TmpDoubleMax() As Double = New Double(NowShowItemMax) {}
                 Dim TmpDoubleMin() As Double = New Double(NowShowItemMax) {}
-                Dim TmpNowFinishValue As String
+                Dim TmpNowFinishValue As Object
                 Dim TmpNowValue As Object = Nothing
                 Dim TmpSubNowValue As Object = Nothing
                 Dim TmpIsDoubleValue As Boolean = False
@@ -1485,7 +1497,7 @@ GoEndIsFind:
                                     TmpDoubleMin(x) = CDbl(TmpSubNowValue)
                                 End If
                             Else
-                                TmpNowFinishValue = CType(Me.SourceItem(SubSortColumnIndex).Data(TmpValueNumberShow), String)
+                                TmpNowFinishValue = Me.SourceItem(SubSortColumnIndex).Data(TmpValueNumberShow)
                                 If IsDBNull(TmpNowFinishValue) OrElse IsNothing(TmpNowFinishValue) Then
                                     TmpTmpValue(x) = CStr(TmpSubNowValue)
                                 Else
@@ -1497,7 +1509,7 @@ GoEndIsFind:
                 Else
                     For x = 0 To NowShowItemMax
                         TmpValueNumberShow = Me._ShowItemId(x)
-                        TmpNofinishvalue = CType(Me.SourceItem(TmpIndex).Data(TmpValueNumberShow), String)
+                        TmpNofinishvalue = Me.SourceItem(TmpIndex).Data(TmpValueNumberShow)
                         If IsDBNull(TmpNofinishvalue) OrElse IsNothing(TmpNofinishvalue) Then
                             TmpStrValue(x) = CStr(TmpNowValue)
                         Else
@@ -1513,7 +1525,7 @@ GoEndIsFind:
                                     TmpDoubleMin(x) = CDbl(TmpSubNowValue)
                                 End If
                             Else
-                                TmpNowFinishValue = CType(Me.SourceItem(SubSortColumnIndex).Data(TmpValueNumberShow), String)
+                                TmpNowFinishValue = Me.SourceItem(SubSortColumnIndex).Data(TmpValueNumberShow)
                                 If IsDBNull(TmpNowFinishValue) OrElse IsNothing(TmpNowFinishValue) Then
                                     TmpTmpValue(x) = CStr(TmpSubNowValue)
                                 Else
@@ -1919,6 +1931,7 @@ GoEndIsFind:
             Me.SourceItem(x).DataType = System.Type.GetTypeCode(Me.SQLReader.GetFieldType(x))
         Next
         Me.SQLReader.Close()
+        Me.MakekListViewItems()
         Me.SourceItemCount = SqlRowSum
         Me.ShowItemID = TmpShowItem
         Return SqlRowSum

@@ -38,6 +38,18 @@ Public Class ClassSortType
         JP_Stroke = &H411
     End Enum
 
+    ''' <summary>
+    ''' The CompareInfo of a TypeEnum culture. A sort culture the runtime lacks (Mono has no
+    ''' &H30404 or &H20804) falls back to its base language's culture (&H404, &H804).
+    ''' </summary>
+    Public Shared Function GetCompareInfo(ByVal Culture As Integer) As Globalization.CompareInfo
+        Try
+            Return Globalization.CompareInfo.GetCompareInfo(Culture)
+        Catch ex As Globalization.CultureNotFoundException
+            Return Globalization.CompareInfo.GetCompareInfo(Culture And &HFFFF)
+        End Try
+    End Function
+
     '--------[各種順序]-----------------------------------------
     ''' <summary>
     '''【可反轉順序】正向排序
@@ -133,9 +145,9 @@ Public Class ClassSortType
             ' The enum value is passed to GetCompareInfo as a culture identifier, so any new
             ' TypeEnum member must be an identifier that method accepts. All three CompareInfo
             ' fields are refreshed together so the sorts use the same rules.
-            SortIComparer.myComp = Globalization.CompareInfo.GetCompareInfo(_Type)
-            SortReverserIComparer.myComp = Globalization.CompareInfo.GetCompareInfo(_Type)
-            myComp = Globalization.CompareInfo.GetCompareInfo(_Type)
+            SortIComparer.myComp = GetCompareInfo(_Type)
+            SortReverserIComparer.myComp = GetCompareInfo(_Type)
+            myComp = GetCompareInfo(_Type)
         End Set
     End Property
     ''' <summary>
@@ -163,9 +175,9 @@ Public Class ClassSortType
             nIdx = Array.IndexOf(_TypeNames, value.Trim.ToUpper)
             If nIdx >= 0 Then
                 _Type = _TypeValues(nIdx)
-                SortIComparer.myComp = Globalization.CompareInfo.GetCompareInfo(_Type)
-                SortReverserIComparer.myComp = Globalization.CompareInfo.GetCompareInfo(_Type)
-                myComp = Globalization.CompareInfo.GetCompareInfo(_Type)
+                SortIComparer.myComp = GetCompareInfo(_Type)
+                SortReverserIComparer.myComp = GetCompareInfo(_Type)
+                myComp = GetCompareInfo(_Type)
             End If
         End Set
     End Property
@@ -218,7 +230,7 @@ Public Class ClassSortType
     ''' Until Type or TypeStr is assigned, the sorts compare with TW_Phonetic rules, while Type
     ''' reports TW_Stroke.
     ''' </summary>
-    Private myComp As System.Globalization.CompareInfo = System.Globalization.CompareInfo.GetCompareInfo(CInt(TypeEnum.TW_Phonetic))
+    Private myComp As System.Globalization.CompareInfo = GetCompareInfo(CInt(TypeEnum.TW_Phonetic))
     Public SortMode As SortModeEnum = SortModeEnum.Add
     Public Sort2Mode As SortModeEnum = SortModeEnum.Add
     ''' <summary>

@@ -11,7 +11,7 @@ Public Class mySortReverserClass : Implements IComparer
     Sub new()
         ' Same culture identifier as mySortClass, so both directions share Chinese
         ' stroke-order rules and one is the exact reverse of the other.
-        myComp = CompareInfo.GetCompareInfo(&H30404)
+        myComp = ClassSortType.GetCompareInfo(&H30404)
     End Sub
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
@@ -27,7 +27,7 @@ Public Class mySortClass : Implements IComparer
     'Create a new comparer for sorting. Use the expected
     'culture rules.
     Sub new()
-        myComp = CompareInfo.GetCompareInfo(&H30404)
+        myComp = ClassSortType.GetCompareInfo(&H30404)
     End Sub
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare

@@ -1,5 +1,5 @@
 Imports System.Threading
-Public Class MelnoNor
+Public Class JkDataView
 
     ''' <summary>
     ''' When False, ReShowView and the index-based Item setter change data without refreshing the
@@ -16,9 +16,9 @@ Public Class MelnoNor
     ''' Copies the settings, the data and the single selected index into a new control, or into
     ''' TmpOldData when one is given. The selection state of ListView1 is not copied.
     ''' </summary>
-    Public Function Clone(Optional ByRef TmpOldData As MelnoNor = Nothing) As MelnoNor
+    Public Function Clone(Optional ByRef TmpOldData As JkDataView = Nothing) As JkDataView
 
-        Dim NewData As New MelnoNor
+        Dim NewData As New JkDataView
         If Not IsNothing(TmpOldData) Then
             NewData = TmpOldData
         End If
@@ -369,7 +369,7 @@ System.ComponentModel.DefaultValue(1)> _
     Public Sub FilterAll()
 
         SelectIndex = -1 '取消選取
-        ListView1.Items.Clear()
+        ListView1.VirtualListSize = 0 ' A virtual list is emptied by its size; Items.Clear throws on Mono.
         ListView1.Left = 0
         DataItem.Filter()
         ListView1.VirtualListSize = DataItem.ShowItemCount
@@ -378,7 +378,7 @@ System.ComponentModel.DefaultValue(1)> _
 
     Public Sub FilterSub()
 
-        ListView1.Items.Clear()
+        ListView1.VirtualListSize = 0
         ListView1.Left = 0
         SelectIndex = -1 '取消選取
         DataItem.SubFilter()
@@ -485,7 +485,7 @@ System.ComponentModel.DefaultValue(1)> _
         ' Nothing is loaded unless both the table name and the database path are set.
         If DataItem.SetSqlTable.Trim = "" OrElse DataItem.SetSqlSource.Trim = "" Then
         Else
-            ListView1.Items.Clear()
+            ListView1.VirtualListSize = 0
             ' Headers are cleared here and rebuilt by ShowColumns from the loaded column settings.
             ListView1.Columns.Clear()
             DataItem.LoadDatabase(IsOnlyColumnName)
@@ -690,6 +690,9 @@ System.ComponentModel.DefaultValue(1)> _
 
     Public Sub ReShowView(Optional ByVal TmpIsReId As Boolean = False)
 
+        ' Changes that replace whole columns or rows leave the cached items behind; they are
+        ' built again here, before the list is resized.
+        If DataItem.SourceItemListView.Count <> DataItem.SourceItemCount Then DataItem.MakekListViewItems()
         If DataItem.SourceItemListView.Count > 0 Then
             ' Nothing is resized or refreshed while BeginUpdate is True or while there are no
             ' source rows. Ending the batch calls ReShowView again.
@@ -773,7 +776,7 @@ System.ComponentModel.DefaultValue(1)> _
                 ' Values are written by column position, 0 to value.Ubound, into that source row.
                 For I As Integer = 0 To value.Ubound
 
-                    DataItem.SourceItem.Item(I).Data.Item(TmpShowItemID) = value.Items(I)
+                    DataItem.SourceItem(I).Data(TmpShowItemID) = value.Items(I)
                 Next
 
                 ReShowView()
@@ -1033,7 +1036,7 @@ System.ComponentModel.DefaultValue(1)> _
 
                 For I As Integer = 0 To value.Ubound
 
-                    DataItem.SourceItem.Item(I).Data.Item(TmpRow) = value.Items(I)
+                    DataItem.SourceItem(I).Data(TmpRow) = value.Items(I)
                 Next
             End If
         End Set
@@ -1840,9 +1843,9 @@ System.ComponentModel.DefaultValue(1)> _
                     If LineString <> "" Then
                         LineString += "\~@$^*&%#!\"
                     End If
-                    LineString += Me.Item(I, J, True).ToString
+                    LineString += Me.SourceItem(I, J, True).ToString
                 Next
-                TmpString.AppendLine(LineString)
+                TmpString.Append(LineString & vbCrLf)
             Next
 
 
