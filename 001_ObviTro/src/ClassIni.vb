@@ -18,6 +18,7 @@ Public Class ClassIni
                     Try
                         Dim Str As New StreamWriter(value, False, System.Text.Encoding.Unicode)
                         Str.Close()
+                        _IniFile = value
                     Catch ex As Exception
 
                     End Try

@@ -315,6 +315,15 @@ Public Class ClassLanguage
         End Get
     End Property
     ''' <summary>
+    ''' The default lookup, App.Lang("key") or App.Lang("key1", "key2"): the messages as Column joins
+    ''' them.
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal TmpName As String, ByVal ParamArray TmpNameS() As String) As String
+        Get
+            Return Column(New String() {TmpName}.Concat(TmpNameS).ToArray)
+        End Get
+    End Property
+    ''' <summary>
     ''' Returns one entry per input position. Nothing or blank gives "", and an unknown name
     ''' comes back trimmed but in its original case, unlike Column.
     ''' </summary>

@@ -321,9 +321,9 @@ Public Class ClassAssaySongDateBase
                                     DataSingerID2 = -1
                                 End If
                                 If DataSingerID1 > -1 Then
-                                    DataSingerStr = ModuleBase.UdbBase.SingerData.Name.Item(DataSingerID1)
+                                    DataSingerStr = ModuleBase.UdbBase.SingerData.Name(DataSingerID1)
                                     If DataSingerID2 > -1 Then
-                                        DataSingerStr = DataSingerStr & "&" & ModuleBase.UdbBase.SingerData.Name.Item(DataSingerID2)
+                                        DataSingerStr = DataSingerStr & "&" & ModuleBase.UdbBase.SingerData.Name(DataSingerID2)
                                     End If
                                 End If
 

@@ -20,7 +20,7 @@ Public Class ClassElriliaSongTypeItem
     End Function
     Public Sub New()
     End Sub
-    Public Sub New(ByVal TmpTypeID As Integer, ByVal TmpFileExtension As String())
+    Public Sub New(ByVal TmpTypeID As Integer, ByVal ParamArray TmpFileExtension As String())
         '----------
         ID = CByte(TmpTypeID)
         ' The caller's array is kept by reference, so the trim and upper-casing below change the

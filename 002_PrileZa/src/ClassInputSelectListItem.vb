@@ -109,7 +109,7 @@ Public Class ClassInputSelectListItem
     Public Property SortValue() As ClassSortType.TypeEnum
         Set(ByVal TmpValue As ClassSortType.TypeEnum)
             _SortType = TmpValue
-            OtherSort.myComp = CompareInfo.GetCompareInfo(CInt(_SortType))
+            OtherSort.myComp = JkDataView.ClassSortType.GetCompareInfo(CInt(_SortType))
         End Set
         Get
             Return _SortType
@@ -121,7 +121,7 @@ Public Class ClassInputSelectListItem
             Dim TmpIndex As Integer = System.Array.IndexOf(SortTypeNames, TmpValueText.Trim.ToUpper)
             If TmpIndex >= 0 Then
                 _SortType = CType(SortTypeValues(TmpIndex), ClassSortType.TypeEnum)
-                OtherSort.myComp = CompareInfo.GetCompareInfo(CInt(_SortType))
+                OtherSort.myComp = JkDataView.ClassSortType.GetCompareInfo(CInt(_SortType))
             End If
         End Set
         Get

@@ -264,13 +264,13 @@ Public Class ClassLangNdx
     End Function
 
     ''' <summary>
-    ''' TmpGroupIndex is a group id, bounded by Ndx(True). Returns the item's sorted position, or
+    ''' TmpGroupIndex is a group id, bounded by Ndx.GroupCount. Returns the item's sorted position, or
     ''' -1.
     ''' </summary>
     Public Function NdxIndexOf(ByVal TmpGroupIndex As Integer, ByVal TmpStr As String) As Integer
         Dim I As Integer
         NdxIndexOf = -1
-        If TmpGroupIndex > -1 AndAlso TmpGroupIndex < Ndx(True) Then
+        If TmpGroupIndex > -1 AndAlso TmpGroupIndex < Ndx.GroupCount Then
             TmpStr = TmpStr.Trim.ToUpper
             For I = 0 To Ndx.Group(TmpGroupIndex).Count - 1
                 If Ndx.Group(TmpGroupIndex).Item(I).TextUpper = TmpStr Then
@@ -634,9 +634,9 @@ Public Class ClassLangNdx
             Next
 
             SQLStr = "`NdxGroup`,`NdxID`,`NdxText`"
-            ' Every group up to Ndx(True) - 1 is written. NdxGroup is the group id J, not a
+            ' Every group up to Ndx.GroupCount - 1 is written. NdxGroup is the group id J, not a
             ' language id.
-            K = Ndx(True) - 1
+            K = Ndx.GroupCount - 1
             For J = 0 To K
                 For I = 0 To Ndx.Group(J).Count - 1
                     L = I

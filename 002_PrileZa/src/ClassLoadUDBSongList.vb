@@ -342,7 +342,7 @@ Public Class ClassLoadUDBSongList
         TmpIsSinger = False
         Dim SingerList As System.Text.StringBuilder
         SingerList = New System.Text.StringBuilder("")
-        Dim TmpSongFileType As New ClassUdbSongTypeItem
+        Dim TmpSongFileType As New ClassElriliaSongTypeItem
         Dim TmpSingerId As Integer = -1
 
         If SongCounts > 0 Then
@@ -1032,7 +1032,7 @@ Public Class ClassLoadUDBSongList
             objReader.Close()
             Dim SongInfo(1) As String
             Dim TmpNo As Integer = 0
-            Dim TmpSongFileType As New ClassUdbSongTypeItem
+            Dim TmpSongFileType As New ClassElriliaSongTypeItem
             TmpArray = Split(SongListFileOnlyName, vbNewLine, -1, CompareMethod.Binary)
             SongCounts = UBound(TmpArray)
             Dim Cnt As Integer
@@ -1139,7 +1139,7 @@ Public Class ClassLoadUDBSongList
             Dim SongCounts As Integer, Cnt As Integer
             Dim TmpNum As Double
             TmpFileTools.ReadAllText(TmpPath & TmpFileName, TmpString, FileEncoding)
-            Dim UDBSongTypeItem As New ClassUdbSongTypeItem
+            Dim UDBSongTypeItem As New ClassElriliaSongTypeItem
             TmpArray = Split(TmpString, vbNewLine, -1, CompareMethod.Binary)
             SongCounts = UBound(TmpArray)
             Load900SongTxt.ReDimArray(SongCounts, False)
@@ -1248,7 +1248,7 @@ Public Class ClassLoadUDBSongList
             Dim SongNumber As String, SongExt As String
             Dim SongDataArray(0) As String
             Dim CntUdbTest As Integer
-            Dim UdbTypeItem As New ClassUdbSongTypeItem
+            Dim UdbTypeItem As New ClassElriliaSongTypeItem
             SongCount = GetFileName(TmpPath, "*.DAT", SongDataArray, IO.SearchOption.TopDirectoryOnly)
             If SongCount > 0 Then
                 LoadVCDFileList.ReDimArray(SongCount - 1, False)
@@ -1313,12 +1313,12 @@ Public Class ClassLoadUDBSongList
             Dim TmpFileBaseName As String
             Dim TmpSongCdgFile As String
             Dim SongDataCounts As Integer = 0
-            Dim TmpSongFileType As ClassUdbSongTypeItem
+            Dim TmpSongFileType As ClassElriliaSongTypeItem
             Dim TmpFilePathOnly As String
             Dim TmpCheckSongFileType As Boolean
             Dim TmpFilePathClass As New ClassFilePathTools
             TmpCheckSongFileType = True  '是否要檢查Mp3gCdg檔案
-            TmpSongFileType = New ClassUdbSongTypeItem
+            TmpSongFileType = New ClassElriliaSongTypeItem
             Files2ClassSongDataType.ReDimArray(TmpCounts, False)
             For CntUdbTest = 0 To TmpCounts
                 If TmpFilePathName(CntUdbTest) <> "" Then

@@ -81,8 +81,8 @@ Public Class ClassSortType
     Public Property Type() As TypeEnum
         Set(ByVal Value As TypeEnum)
             _Type = Value
-            StrIComparer.myComp = System.Globalization.CompareInfo.GetCompareInfo(_Type)
-            StrReverserIComparer.myComp = System.Globalization.CompareInfo.GetCompareInfo(_Type)
+            StrIComparer.myComp = JkDataView.ClassSortType.GetCompareInfo(_Type)
+            StrReverserIComparer.myComp = JkDataView.ClassSortType.GetCompareInfo(_Type)
         End Set
         Get
             Return _Type
@@ -102,8 +102,8 @@ Public Class ClassSortType
             If ndx >= 0 Then
                 _Type = _TypeValues(ndx)
 
-                StrIComparer.myComp = System.Globalization.CompareInfo.GetCompareInfo(_Type)
-                StrReverserIComparer.myComp = System.Globalization.CompareInfo.GetCompareInfo(_Type)
+                StrIComparer.myComp = JkDataView.ClassSortType.GetCompareInfo(_Type)
+                StrReverserIComparer.myComp = JkDataView.ClassSortType.GetCompareInfo(_Type)
             End If
         End Set
         Get
@@ -135,7 +135,7 @@ End Class
 Public Class ClassMySortReverserStr
     Implements System.Collections.IComparer
 
-    Public myComp As CompareInfo = System.Globalization.CompareInfo.GetCompareInfo(ClassSortType.TypeEnum.TW_Phonetic)
+    Public myComp As CompareInfo = JkDataView.ClassSortType.GetCompareInfo(ClassSortType.TypeEnum.TW_Phonetic)
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
         ' Swapped arguments give descending order under myComp.
@@ -145,7 +145,7 @@ End Class
 Public Class ClassMySortStr
     Implements System.Collections.IComparer
 
-    Public myComp As CompareInfo = System.Globalization.CompareInfo.GetCompareInfo(ClassSortType.TypeEnum.TW_Phonetic)
+    Public myComp As CompareInfo = JkDataView.ClassSortType.GetCompareInfo(ClassSortType.TypeEnum.TW_Phonetic)
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
         Return myComp.Compare(x, y)

@@ -33,7 +33,7 @@ Public Class ClassUdbBase
                                      ".AVI", ".AVX",
                                      ".SVC", ".SVX"} '檔案解壓縮名
 
-    Public SongFileType As New ClassUdbSongFileType '電腦歌的語系種類
+    Public SongFileType As New ClassElriliaSongFileType '電腦歌的語系種類
     Public SongType As New ClassUdbSongType '歌曲種類(點歌機歌曲型態)
     Public GroupsParty As New ClassLangNdx '語系種類
     Public UdbFormat As ClassUdbSongType.UdbFormatType = ClassUdbSongType.UdbFormatType.None '點歌機內碼型態
@@ -339,9 +339,9 @@ Public Class ClassUdbBase
                 SortValues1(i) = TmpJkDataView.DataItem.SourceItem(8).Data(i)
                 SortValues2(i) = TmpJkDataView.DataItem.SourceItem(7).Data(i).ToString.ToUpper
             Next
-            SortType.Sort2Mode = JkDataView.ClassSortType.SortModeEnum.bdsASC
-            SortType.SortMode = JkDataView.ClassSortType.SortModeEnum.bdsASC
-            SortType.Type = JkDataView.ClassSortType.TypeEnum.blsTextNoCase
+            SortType.Sort2Mode = JkDataView.ClassSortType.SortModeEnum.Add
+            SortType.SortMode = JkDataView.ClassSortType.SortModeEnum.Add
+            SortType.Type = JkDataView.ClassSortType.TypeEnum.TW_Stroke
             ' The pinyin column (8) and the uppercased title are given to Sort2 together with the
             ' permutation array, both ascending and case-insensitive.
             SortType.Sort2(SortValues1, SortValues2, SortValues)
@@ -589,9 +589,9 @@ Public Class ClassUdbBase
                 SortValues1(i) = TmpJkDataView.DataItem.SourceItem(8).Data(i)
                 SortValues2(i) = TmpJkDataView.DataItem.SourceItem(7).Data(i).ToString.ToUpper
             Next
-            SortType.Sort2Mode = JkDataView.ClassSortType.SortModeEnum.bdsASC
-            SortType.SortMode = JkDataView.ClassSortType.SortModeEnum.bdsASC
-            SortType.Type = JkDataView.ClassSortType.TypeEnum.blsTextNoCase
+            SortType.Sort2Mode = JkDataView.ClassSortType.SortModeEnum.Add
+            SortType.SortMode = JkDataView.ClassSortType.SortModeEnum.Add
+            SortType.Type = JkDataView.ClassSortType.TypeEnum.TW_Stroke
             SortType.Sort2(SortValues1, SortValues2, SortValues)
         Else
             For i = 0 To j

@@ -314,10 +314,10 @@ Public Class ClassUdbSingerDataType
                 Dim SortName() As String = PinYinTw.Clone
                 Dim SortNameUpper() As String = NameUpper.Clone
 
-                Dim Tmp As New ClassSortType
-                Tmp.Sort2Mode = ClassSortType.SortModeEnum.Order
-                Tmp.SortMode = ClassSortType.SortModeEnum.Order
-                Tmp.Type = ClassSortType.TypeEnum.Text
+                Dim Tmp As New JkDataView.ClassSortType
+                Tmp.Sort2Mode = JkDataView.ClassSortType.SortModeEnum.Add
+                Tmp.SortMode = JkDataView.ClassSortType.SortModeEnum.Add
+                Tmp.Type = JkDataView.ClassSortType.TypeEnum.TW_Stroke
                 Tmp.Sort2(SortName, SortNameUpper, SortID)
             End If
             Dim TmpID As Integer
@@ -450,10 +450,10 @@ Public Class ClassUdbSingerDataType
                 Dim SortName() As String = PinYinTw.Clone
                 Dim SortNameUpper() As String = NameUpper.Clone
 
-                Dim Tmp As New ClassSortType
-                Tmp.Sort2Mode = ClassSortType.SortModeEnum.Order
-                Tmp.SortMode = ClassSortType.SortModeEnum.Order
-                Tmp.Type = ClassSortType.TypeEnum.Text
+                Dim Tmp As New JkDataView.ClassSortType
+                Tmp.Sort2Mode = JkDataView.ClassSortType.SortModeEnum.Add
+                Tmp.SortMode = JkDataView.ClassSortType.SortModeEnum.Add
+                Tmp.Type = JkDataView.ClassSortType.TypeEnum.TW_Stroke
                 Tmp.Sort2(SortName, SortNameUpper, SortID)
             End If
             Dim TmpID As Integer

@@ -23,23 +23,21 @@ Partial Public Class Form1Main
     End Sub
 
     ''' <summary>
-    ''' Other and NotHave add nothing to the title and leave both transform menu items as they were.
-    ''' U4 and U8 disable the transform to their own format and enable the other one.
+    ''' A 4-menu (S0) or 8-menu (S1) library disables the transform to its own format and enables
+    ''' the other one.
     ''' </summary>
     Public Sub SetMeText()
         Dim myNewText As String = ""
         myNewText = ModuleBase.App.Text & " " & ModuleBase.App.Version & "   " & ModuleBase.App.Text2
         Dim myOutText As String = myNewText & "     " & ModuleBase.App.Lang("Song Hard disk Type:")
         Select Case ModuleBase.UdbBase.UdbFormat
-            Case ClassUdbSongType.UdbFormatType.Unknown
+            Case ClassUdbSongType.UdbFormatType.None
                 myOutText &= " " & ModuleBase.App.Lang("Did not select the destination disk, Please select the.")
-            Case ClassUdbSongType.UdbFormatType.Other
-            Case ClassUdbSongType.UdbFormatType.NotHave
-            Case ClassUdbSongType.UdbFormatType.U4
+            Case ClassUdbSongType.UdbFormatType.SongS0, ClassUdbSongType.UdbFormatType.AppendS0
                 myOutText &= " 4 Menu UI"
                 Form1MenuTransform4Menu.Enabled = False
                 Form1MenuTransform8Menu.Enabled = True
-            Case ClassUdbSongType.UdbFormatType.U8
+            Case ClassUdbSongType.UdbFormatType.SongS1, ClassUdbSongType.UdbFormatType.AppEndS1
                 myOutText &= " 8 Menu UI"
                 Form1MenuTransform4Menu.Enabled = True
                 Form1MenuTransform8Menu.Enabled = False

@@ -10,7 +10,6 @@ Partial Class Form1Main
     Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents MenuItemOutPutTxt As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents Fomr1MenuItemSortElrilia As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents JkDataView1 As JkDataView.JkDataView
     Friend WithEvents ComboBoxLangFilter As System.Windows.Forms.ComboBox
     Friend WithEvents ListBoxFilter As System.Windows.Forms.ListBox

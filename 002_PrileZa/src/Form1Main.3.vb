@@ -73,7 +73,7 @@ Partial Public Class Form1Main
                                 ' Exit While runs right after this, so Text2 and EncCode come from
                                 ' the licence file that matched, not from the last file in the
                                 ' list.
-                                ElriliaBase.EncCode = App.License.EncCode
+                                UdbBase.EncCode = App.License.EncCode
                                 Ok = True
                                 Exit While
                             End If
@@ -96,7 +96,7 @@ Partial Public Class Form1Main
                 If Lics.Length = 1 AndAlso App.License.Password = "" Then
                     App.Text2 = App.License.Text
                     SetMeText()
-                    ElriliaBase.EncCode = App.License.EncCode
+                    UdbBase.EncCode = App.License.EncCode
                     Ok = True
                 End If
             End If
@@ -176,8 +176,8 @@ Partial Public Class Form1Main
         '改變所有控件的語言
         App.Lang.ChangeControlLang(Me, ToolTip1)
         App.Lang.ChangeControlLang(JoinSongFm, JoinSongFm.ToolTip1)
-        App.Lang.ChangeControlLang(FmMakeSongDisc, FmMakeSongDisc.ToolTip1)
-        App.Lang.ChangeControlLang(FmSelectHdFormat, FmSelectHdFormat.ToolTip1)
+        App.Lang.ChangeControlLang(BaseVar.FmMakeSongDisc, BaseVar.FmMakeSongDisc.ToolTip1)
+        App.Lang.ChangeControlLang(BaseVar.FmSelectHdFormat, BaseVar.FmSelectHdFormat.ToolTip1)
 
         MyImageFileName = App.AddPath(App.LangPath & "Image")
 
@@ -185,14 +185,14 @@ Partial Public Class Form1Main
         ImageName = MyImageFileName & App.Lang("Menu4Image")
         ' Image.FromFile keeps the image file locked until the image is disposed, and it throws if
         ' the name from the language table points to a missing file.
-        FmSelectHdFormat.PictureBoxMenu4.BackgroundImage = System.Drawing.Image.FromFile(ImageName)
+        BaseVar.FmSelectHdFormat.PictureBoxMenu4.BackgroundImage = System.Drawing.Image.FromFile(ImageName)
         '第八階選單的圖片
         ImageName = MyImageFileName & App.Lang("Menu8Image")
-        FmSelectHdFormat.PictureBoxMenu8.BackgroundImage = System.Drawing.Image.FromFile(ImageName)
+        BaseVar.FmSelectHdFormat.PictureBoxMenu8.BackgroundImage = System.Drawing.Image.FromFile(ImageName)
 
         ' 變更曲種
         Select1 = ComboBoxGender.SelectedIndex
-        ShowList = ElriliaBase.SongType.GetSongKeyNames()
+        ShowList = UdbBase.SongType.GetSongKeyNames()
 
         Index2 = ShowList.Length - 1
         ComboBoxGender.Items.Clear()
@@ -302,7 +302,7 @@ Partial Public Class Form1Main
             AddSongFm.ComboBoxNdxFilter.Items.AddRange(Items1)
         End If
 
-        ElriliaBase.GroupsParty = New ClassLangNdx(App.LangPath & App.Lang("Groups ID FileName"), App.LangPath & App.Lang("Party ID FileName"))
+        UdbBase.GroupsParty = New ClassLangNdx(App.LangPath & App.Lang("Groups ID FileName"), App.LangPath & App.Lang("Party ID FileName"))
 
         Tmp = ComboBoxGroups.SelectedIndex
         Index2 = ComboBoxParty.SelectedIndex
@@ -311,7 +311,7 @@ Partial Public Class Form1Main
         ComboBoxGroupsFilter.Items.Clear()
         AddSongFm.ComboBoxGroupsFilter.Items.Clear()
 
-        Items1 = ElriliaBase.GroupsParty.Lang.GetAllStr()
+        Items1 = UdbBase.GroupsParty.Lang.GetAllStr()
         If Items1.Length > 0 Then
             ComboBoxGroups.Items.AddRange(Items1)
             If Tmp >= -1 Then
@@ -326,26 +326,26 @@ Partial Public Class Form1Main
 
             ComboBoxPartyFilter.Items.Clear()
             AddSongFm.ComboBoxPartyFilter.Items.Clear()
-            Items1 = ElriliaBase.GroupsParty.Ndx.GetAllStr(-1)
+            Items1 = UdbBase.GroupsParty.Ndx.GetAllStr(-1)
             ComboBoxPartyFilter.Items.AddRange(Items1)
             AddSongFm.ComboBoxPartyFilter.Items.AddRange(Items1)
         End If
 
         '變更國家名稱
-        ElriliaBase.SingerData.AttrBase.CountryIdFilePath = App.LangPath & App.Lang("Country FileName")
-        ElriliaBase.SingerData.AttrBase.GenderShowText = App.Lang.ColumnS(ElriliaBase.SingerData.AttrBase.GetGenderTexts())
-        Items1 = App.Lang.ColumnS(ElriliaBase.SingerData.AttrBase.GetCountryTexts())
+        UdbBase.SingerData.AttrBase.CountryIdFilePath = App.LangPath & App.Lang("Country FileName")
+        UdbBase.SingerData.AttrBase.GenderShowText = App.Lang.ColumnS(UdbBase.SingerData.AttrBase.GetGenderTexts())
+        Items1 = App.Lang.ColumnS(UdbBase.SingerData.AttrBase.GetCountryTexts())
         ' The whole singer block is skipped when the country list is empty, and those combos then
         ' keep the texts of the previous language.
         If Items1.Length > 0 Then
             With ComboBoxSinger1Gender
                 Select1 = .SelectedIndex
                 .Items.Clear()
-                .Items.AddRange(ElriliaBase.SingerData.AttrBase.GenderShowText)
+                .Items.AddRange(UdbBase.SingerData.AttrBase.GenderShowText)
                 ' An old selection is kept only if it is still in range for the new list.
                 ' Otherwise the first entry is chosen, which needs GenderShowText to hold at least
                 ' one item.
-                If Select1 > -1 AndAlso Select1 < ElriliaBase.SingerData.AttrBase.GenderCount Then
+                If Select1 > -1 AndAlso Select1 < UdbBase.SingerData.AttrBase.GenderCount Then
                     .SelectedIndex = Select1
                 Else
                     .SelectedIndex = 0
@@ -355,8 +355,8 @@ Partial Public Class Form1Main
             With ComboBoxSinger2Gender
                 Select1 = .SelectedIndex
                 .Items.Clear()
-                .Items.AddRange(ElriliaBase.SingerData.AttrBase.GenderShowText)
-                If Select1 > -1 AndAlso Select1 < ElriliaBase.SingerData.AttrBase.GenderCount Then
+                .Items.AddRange(UdbBase.SingerData.AttrBase.GenderShowText)
+                If Select1 > -1 AndAlso Select1 < UdbBase.SingerData.AttrBase.GenderCount Then
                     .SelectedIndex = Select1
                 Else
                     .SelectedIndex = 0
@@ -367,7 +367,7 @@ Partial Public Class Form1Main
                 Select1 = .SelectedIndex
                 .Items.Clear()
                 .Items.AddRange(Items1)
-                If Select1 > -1 AndAlso Select1 < ElriliaBase.SingerData.AttrBase.CountryCount Then
+                If Select1 > -1 AndAlso Select1 < UdbBase.SingerData.AttrBase.CountryCount Then
                     .SelectedIndex = Select1
                 Else
                     .SelectedIndex = 0
@@ -378,7 +378,7 @@ Partial Public Class Form1Main
                 Select1 = .SelectedIndex
                 .Items.Clear()
                 .Items.AddRange(Items1)
-                If Select1 > -1 AndAlso Select1 < ElriliaBase.SingerData.AttrBase.CountryCount Then
+                If Select1 > -1 AndAlso Select1 < UdbBase.SingerData.AttrBase.CountryCount Then
                     .SelectedIndex = Select1
                 Else
                     .SelectedIndex = 0
@@ -388,8 +388,8 @@ Partial Public Class Form1Main
             With AddSongFm.ComboBoxSinger1Gender
                 Select1 = .SelectedIndex
                 .Items.Clear()
-                .Items.AddRange(ElriliaBase.SingerData.AttrBase.GenderShowText)
-                If Select1 > -1 AndAlso Select1 < ElriliaBase.SingerData.AttrBase.GenderCount Then
+                .Items.AddRange(UdbBase.SingerData.AttrBase.GenderShowText)
+                If Select1 > -1 AndAlso Select1 < UdbBase.SingerData.AttrBase.GenderCount Then
                     .SelectedIndex = Select1
                 Else
                     .SelectedIndex = 0
@@ -399,8 +399,8 @@ Partial Public Class Form1Main
             With AddSongFm.ComboBoxSinger2Gender
                 Select1 = .SelectedIndex
                 .Items.Clear()
-                .Items.AddRange(ElriliaBase.SingerData.AttrBase.GenderShowText)
-                If Select1 > -1 AndAlso Select1 < ElriliaBase.SingerData.AttrBase.GenderCount Then
+                .Items.AddRange(UdbBase.SingerData.AttrBase.GenderShowText)
+                If Select1 > -1 AndAlso Select1 < UdbBase.SingerData.AttrBase.GenderCount Then
                     .SelectedIndex = Select1
                 Else
                     .SelectedIndex = 0
@@ -411,7 +411,7 @@ Partial Public Class Form1Main
                 Select1 = .SelectedIndex
                 .Items.Clear()
                 .Items.AddRange(Items1)
-                If Select1 > -1 AndAlso Select1 < ElriliaBase.SingerData.AttrBase.CountryCount Then
+                If Select1 > -1 AndAlso Select1 < UdbBase.SingerData.AttrBase.CountryCount Then
                     .SelectedIndex = Select1
                 Else
                     .SelectedIndex = 0
@@ -422,7 +422,7 @@ Partial Public Class Form1Main
                 Select1 = .SelectedIndex
                 .Items.Clear()
                 .Items.AddRange(Items1)
-                If Select1 > -1 AndAlso Select1 < ElriliaBase.SingerData.AttrBase.CountryCount Then
+                If Select1 > -1 AndAlso Select1 < UdbBase.SingerData.AttrBase.CountryCount Then
                     .SelectedIndex = Select1
                 Else
                     .SelectedIndex = 0
@@ -708,6 +708,6 @@ Partial Public Class Form1Main
     End Sub
 
     Private Sub Form1ListBoxHd_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Form1ListBoxHd.SelectedIndexChanged
-        LoadElrilia()
+        LoadUdb()
     End Sub
 End Class

@@ -12,7 +12,7 @@ Partial Public Class Form1Main
         Me.Form1MenuTransform8Menu.Enabled = False
         ' The grid is emptied first, so a failed or empty load leaves no rows from the previous
         ' drive.
-        JkDataView1.RemoveAll()
+        JkDataView1.RemoveAllItem()
         If Me.Form1ListBoxHd.SelectedIndex >= 0 AndAlso Me.Form1ListBoxHd.SelectedIndex < App.Drive.DriveCount Then
             ActInfo.Text = App.Lang("SonglistLoading")
             ' Lets the status text repaint before the blocking load starts.
@@ -30,30 +30,30 @@ Partial Public Class Form1Main
                 ' Columns are filled only when songs were read; the counts below then report the
                 ' empty grid.
                 If tmpSongType.SongCount > 0 Then
-                    JkDataView1.ColumnAllItemS(SongColumn.Groups) = tmpSongType.Groups
-                    JkDataView1.ColumnAllItemS(SongColumn.Party) = tmpSongType.Party
-                    JkDataView1.ColumnAllItemS(SongColumn.GroupsStr) = tmpSongType.GroupsStr
-                    JkDataView1.ColumnAllItemS(SongColumn.PartyStr) = tmpSongType.PartyStr
-                    JkDataView1.ColumnAllItemS(SongColumn.RecordVolume) = tmpSongType.RecordVolume
-                    JkDataView1.ColumnAllItemS(SongColumn.SongNewDate) = tmpSongType.SongNewDate
-                    JkDataView1.ColumnAllItemS(SongColumn.SongFavorites) = tmpSongType.SongFavorites
-                    JkDataView1.ColumnAllItemS(SongColumn.SongGender) = tmpSongType.SongGender
-                    JkDataView1.ColumnAllItemS(SongColumn.SongLang) = tmpSongType.SongLang
-                    JkDataView1.ColumnAllItemS(SongColumn.SongLangStr) = tmpSongType.SongLangStr
-                    JkDataView1.ColumnAllItemS(SongColumn.SongNdx) = tmpSongType.SongNdx
-                    JkDataView1.ColumnAllItemS(SongColumn.SongNdxStr) = tmpSongType.SongNdxStr
-                    JkDataView1.ColumnAllItemS(SongColumn.SongNumber) = tmpSongType.SongNumber
-                    JkDataView1.ColumnAllItemS(SongColumn.SongFilePath) = tmpSongType.SongFilePath
-                    JkDataView1.ColumnAllItemS(SongColumn.SongFilePathName) = tmpSongType.SongFilePathName
-                    JkDataView1.ColumnAllItemS(SongColumn.SongSinger) = tmpSongType.SongSinger
-                    JkDataView1.ColumnAllItemS(SongColumn.SongSinger1Index) = tmpSongType.SongSinger1Index
-                    JkDataView1.ColumnAllItemS(SongColumn.SongSinger2Index) = tmpSongType.SongSinger2Index
-                    JkDataView1.ColumnAllItemS(SongColumn.SongName) = tmpSongType.SongName
-                    JkDataView1.ColumnAllItemS(SongColumn.SongNamePH) = tmpSongType.SongNamePH
-                    JkDataView1.ColumnAllItemS(SongColumn.SongFileTypeId) = tmpSongType.SongFileTypeId
-                    JkDataView1.ColumnAllItemS(SongColumn.SongFileTypeIdStr) = tmpSongType.SongFileTypeIdStr
-                    JkDataView1.ColumnAllItemS(SongColumn.SongFileIsHave) = tmpSongType.SongFileIsHave
-                    JkDataView1.ColumnAllItemS(SongColumn.SongProtect) = tmpSongType.SongProtect
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Groups) = tmpSongType.Groups
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Party) = tmpSongType.Party
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.GroupsStr) = tmpSongType.GroupsStr
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.PartyStr) = tmpSongType.PartyStr
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.RecordVolume) = tmpSongType.RecordVolume
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.NewDate) = tmpSongType.SongNewDate
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Favorites) = tmpSongType.SongFavorites
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Gender) = tmpSongType.SongGender
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Lang) = tmpSongType.SongLang
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.LangStr) = tmpSongType.SongLangStr
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Ndx) = tmpSongType.SongNdx
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.NdxStr) = tmpSongType.SongNdxStr
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Number) = tmpSongType.SongNumber
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.DirPath) = tmpSongType.SongFilePath
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FilePath) = tmpSongType.SongFilePathName
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Singer) = tmpSongType.SongSinger
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Singer1Index) = tmpSongType.SongSinger1Index
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Singer2Index) = tmpSongType.SongSinger2Index
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Name) = tmpSongType.SongName
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.PinYin) = tmpSongType.SongNamePH
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FileTypeId) = tmpSongType.SongFileTypeId
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FileTypeIdStr) = tmpSongType.SongFileTypeIdStr
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FileHave) = tmpSongType.SongFileIsHave
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Protect) = tmpSongType.SongProtect
                 End If
             End If
             Form1SongCountValue.Text = JkDataView1.RowAllCount
@@ -109,15 +109,15 @@ Partial Public Class Form1Main
             Dim TmpPartyIndex As Int32
             Dim TmpNdxIndex As Int32
             Dim TmpSingerIndex As Int32
-            Dim TmpFileTypeData As ClassUdbSongTypeItem
+            Dim TmpFileTypeData As ClassElriliaSongTypeItem
 
             TmpValueStr = ""
             TmpPath = ""
             ' This first read holds the song file type id, not a group id; the variable is reused
             ' for the group id further down.
-            TmpGroupsID = JkDataView1.Item(TmpIndex, SongColumn.SongFileTypeId, True, Nothing)
-            ToolStripStatusLabelFilePath.Text = JkDataView1.Item(TmpIndex, SongColumn.SongFilePath, False, Nothing)
-            TextBoxNumber.Text = JkDataView1.Item(TmpIndex, SongColumn.SongNumber, False, Nothing)
+            TmpGroupsID = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.FileTypeId, True, Nothing)
+            ToolStripStatusLabelFilePath.Text = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.DirPath, False, Nothing)
+            TextBoxNumber.Text = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Number, False, Nothing)
             TmpFilePathTools = New ClassFilePathTools
             TmpFile = ""
             UdbBase.SongFileType.TypeIdToClassType(TmpGroupsID, True)
@@ -160,50 +160,50 @@ Partial Public Class Form1Main
             Else
                 PanelShowMediaPlay.Enabled = False
             End If
-            TmpValueStr = JkDataView1.Item(TmpIndex, SongColumn.SongGender, False, Nothing)
+            TmpValueStr = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing)
             ' A blank or non-numeric gender value falls back to the first entry.
             If TmpValueStr <> "" AndAlso IsNumeric(TmpValueStr) Then
                 ComboBoxGender.SelectedIndex = Convert.ToInt16(TmpValueStr)
             Else
                 ComboBoxGender.SelectedIndex = 0
             End If
-            TmpNdxType = JkDataView1.Item(TmpIndex, SongColumn.SongLang, False, Nothing)
+            TmpNdxType = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing)
             TmpNdxIndex = LangNdx.AllDataLangId2Index(TmpNdxType)
             ComboBoxLang.SelectedIndex = TmpNdxIndex
             ' Called directly because setting SelectedIndex to its current value raises no
             ' SelectedIndexChanged, and the index list must match this song's language before its
             ' index is selected.
             ChangeLangToNdx()
-            TmpFileTypeId = JkDataView1.Item(TmpIndex, SongColumn.SongNdx, False, Nothing)
+            TmpFileTypeId = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing)
             TmpSingerIndex = LangNdx.AllDataNdxId2Index(TmpNdxType, TmpFileTypeId)
             ' An index id not found for this language leaves the cleared list with nothing
             ' selected instead of throwing.
             If TmpSingerIndex > -1 AndAlso TmpSingerIndex < ComboBoxNdx.Items.Count Then
                 ComboBoxNdx.SelectedIndex = TmpSingerIndex
             End If
-            TmpGroupsID = JkDataView1.Item(TmpIndex, SongColumn.Groups, False, Nothing)
+            TmpGroupsID = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Groups, False, Nothing)
             TmpGroupsIndex = UdbBase.GroupsParty.AllDataLangId2Index(TmpGroupsID)
             ComboBoxGroups.SelectedIndex = TmpGroupsIndex
             ' Same reason as ChangeLangToNdx above: the party list must belong to this song's
             ' group before a party is picked.
             ChangeGroupsToParty()
-            TmpPartyID = JkDataView1.Item(TmpIndex, SongColumn.Party, False, Nothing)
+            TmpPartyID = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Party, False, Nothing)
             TmpPartyIndex = UdbBase.GroupsParty.AllDataNdxId2Index(TmpGroupsID, TmpPartyID)
             If TmpPartyIndex > -1 AndAlso TmpPartyIndex < ComboBoxParty.Items.Count Then
                 ComboBoxParty.SelectedIndex = TmpPartyIndex
             End If
-            TextBoxSongName.Text = JkDataView1.Item(TmpIndex, SongColumn.SongName, False, Nothing)
-            TextBoxSongNamePinYin.Text = JkDataView1.Item(TmpIndex, SongColumn.SongNamePH, False, Nothing)
+            TextBoxSongName.Text = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Name, False, Nothing)
+            TextBoxSongNamePinYin.Text = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.PinYin, False, Nothing)
             ' Any non-blank value, after trimming, counts as set; only an empty value leaves the
             ' box unchecked.
-            TmpValueStr = JkDataView1.Item(TmpIndex, SongColumn.SongFavorites, True, "")
+            TmpValueStr = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Favorites, True, "")
             TmpValueStr = TmpValueStr.Trim
             If TmpValueStr <> "" Then
                 CheckBoxFavorites.CheckState = CheckState.Checked
             Else
                 CheckBoxFavorites.CheckState = CheckState.Unchecked
             End If
-            TmpValueStr = JkDataView1.Item(TmpIndex, SongColumn.SongProtect, True, "")
+            TmpValueStr = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Protect, True, "")
             TmpValueStr = TmpValueStr.Trim
             If TmpValueStr <> "" Then
                 CheckBoxProtect.CheckState = CheckState.Checked
@@ -212,7 +212,7 @@ Partial Public Class Form1Main
             End If
             ' A missing singer index reads as -1, which means no singer and clears all singer
             ' fields.
-            TmpSingerIndex = JkDataView1.Item(TmpIndex, SongColumn.SongSinger1Index, True, -1)
+            TmpSingerIndex = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Singer1Index, True, -1)
             If TmpSingerIndex >= 0 Then
                 TextBoxSinger1.Text = UdbBase.SingerData.Name(TmpSingerIndex)
                 TextBoxSinger1Attr.Text = UdbBase.SingerData.Attr(TmpSingerIndex).AttrValue
@@ -228,7 +228,7 @@ Partial Public Class Form1Main
                 ComboBoxSinger1Gender.SelectedIndex = -1
                 ComboBoxSinger1Country.SelectedIndex = -1
             End If
-            TmpSingerIndex = JkDataView1.Item(TmpIndex, SongColumn.SongSinger2Index, True, -1)
+            TmpSingerIndex = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Singer2Index, True, -1)
             If TmpSingerIndex >= 0 Then
                 TextBoxSinger2.Text = UdbBase.SingerData.Name(TmpSingerIndex)
                 TextBoxSinger2Attr.Text = UdbBase.SingerData.Attr(TmpSingerIndex).AttrValue
@@ -349,8 +349,8 @@ Partial Public Class Form1Main
         ChangeIndex = ComboBoxLang.SelectedIndex
         If ChangeIndex > -1 AndAlso ChangeIndex < LangNdx.Lang.Count Then
             TmpIndex = LangNdx.Lang.Item(ChangeIndex).GroupId
-            ' A group id outside the range bounded by Ndx(True) leaves the list empty.
-            If TmpIndex > -1 AndAlso TmpIndex < LangNdx.Ndx(True) Then
+            ' A group id outside the range bounded by Ndx.GroupCount leaves the list empty.
+            If TmpIndex > -1 AndAlso TmpIndex < LangNdx.Ndx.GroupCount Then
                 ComboBoxNdx.Items.AddRange(LangNdx.Ndx.GetAllStr(TmpIndex))
             End If
         End If
@@ -370,7 +370,7 @@ Partial Public Class Form1Main
         ChangeIndex = ComboBoxGroups.SelectedIndex
         If ChangeIndex > -1 AndAlso ChangeIndex < UdbBase.GroupsParty.Lang.Count Then
             TmpIndex = UdbBase.GroupsParty.Lang.Item(ChangeIndex).GroupId
-            If TmpIndex > -1 AndAlso TmpIndex < UdbBase.GroupsParty.Ndx(True) Then
+            If TmpIndex > -1 AndAlso TmpIndex < UdbBase.GroupsParty.Ndx.GroupCount Then
                 ComboBoxParty.Items.AddRange(UdbBase.GroupsParty.Ndx.GetAllStr(TmpIndex))
             End If
         End If
@@ -400,13 +400,13 @@ Partial Public Class Form1Main
             TmpNdxType = FilterIndexs(TmpIndex)
 
             Select Case TmpNdxType
-                Case SongColumn.GroupsStr
+                Case ClassColumnIndex.ColumnIndexType.GroupsStr
                     Dim OldData As String
                     Dim ChangeStr() As String
                     Dim StrIndex As Int32
                     Dim TmpStrLen As Int32
                     ComboBoxGroupsFilter.Items.Clear()
-                    Dim tmpObject() As Object = JkDataView1.ColumnAllItemS(SongColumn.GroupsStr)
+                    Dim tmpObject() As Object = JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.GroupsStr)
                     ' Sorting puts equal names next to each other so one pass can drop repeats,
                     ' e.g. {"B","","A","B"} sorts to {"","A","B","B"} and yields {"A","B"}.
                     Array.Sort(tmpObject)
@@ -431,13 +431,13 @@ Partial Public Class Form1Main
                     End If
                     ComBoBoxFilterDisable()
                     ComboBoxGroupsFilter.Visible = True
-                Case SongColumn.PartyStr
+                Case ClassColumnIndex.ColumnIndexType.PartyStr
                     Dim OldData As String
                     Dim ChangeStr() As String
                     Dim StrIndex As Int32
                     Dim TmpStrLen As Int32
                     ComboBoxPartyFilter.Items.Clear()
-                    Dim tmpObject() As Object = JkDataView1.ColumnAllItemS(SongColumn.PartyStr)
+                    Dim tmpObject() As Object = JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.PartyStr)
                     Array.Sort(tmpObject)
                     TmpStrLen = tmpObject.Length - 1
                     OldData = ""
@@ -456,13 +456,13 @@ Partial Public Class Form1Main
                     End If
                     ComBoBoxFilterDisable()
                     ComboBoxPartyFilter.Visible = True
-                Case SongColumn.SongLangStr
+                Case ClassColumnIndex.ColumnIndexType.LangStr
                     Dim OldData As String
                     Dim ChangeStr() As String
                     Dim StrIndex As Int32
                     Dim TmpStrLen As Int32
                     ComboBoxLangFilter.Items.Clear()
-                    Dim tmpObject() As Object = JkDataView1.ColumnAllItemS(SongColumn.SongLangStr)
+                    Dim tmpObject() As Object = JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.LangStr)
                     Array.Sort(tmpObject)
                     TmpStrLen = tmpObject.Length - 1
                     OldData = ""
@@ -481,13 +481,13 @@ Partial Public Class Form1Main
                     End If
                     ComBoBoxFilterDisable()
                     ComboBoxLangFilter.Visible = True
-                Case SongColumn.SongNdxStr
+                Case ClassColumnIndex.ColumnIndexType.NdxStr
                     Dim OldData As String
                     Dim ChangeStr() As String
                     Dim StrIndex As Int32
                     Dim TmpStrLen As Int32
                     ComboBoxNdxFilter.Items.Clear()
-                    Dim tmpObject() As Object = JkDataView1.ColumnAllItemS(SongColumn.SongNdxStr)
+                    Dim tmpObject() As Object = JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.NdxStr)
                     Array.Sort(tmpObject)
                     TmpStrLen = tmpObject.Length - 1
                     OldData = ""

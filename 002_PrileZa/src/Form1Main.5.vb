@@ -238,12 +238,12 @@ JumpOut:
             ' mode. The group's category is written only when it is also chosen.
             TmpGroupsNdx = ComboBoxGroups.SelectedIndex
             If TmpGroupsNdx > -1 Then
-                TmpGroupsId = ElriliaBase.GroupsParty.Lang.Item(TmpGroupsNdx).Id
-                TmpGroups = ElriliaBase.GroupsParty.Lang.Item(TmpGroupsNdx).GroupId
+                TmpGroupsId = UdbBase.GroupsParty.Lang.Item(TmpGroupsNdx).Id
+                TmpGroups = UdbBase.GroupsParty.Lang.Item(TmpGroupsNdx).GroupId
                 ' TmpPartyNdx is reused here for the group's entry index.
                 TmpPartyNdx = ComboBoxParty.SelectedIndex
-                If TmpPartyNdx > -1 AndAlso TmpPartyNdx < ElriliaBase.GroupsParty.Ndx.Group(TmpGroups).Count Then
-                    TmpGroupsPartyId = ElriliaBase.GroupsParty.Ndx.Group(TmpGroups).Item(TmpPartyNdx).Id
+                If TmpPartyNdx > -1 AndAlso TmpPartyNdx < UdbBase.GroupsParty.Ndx.Group(TmpGroups).Count Then
+                    TmpGroupsPartyId = UdbBase.GroupsParty.Ndx.Group(TmpGroups).Item(TmpPartyNdx).Id
                 Else
                     TmpGroupsPartyId = -1
                 End If
@@ -278,31 +278,31 @@ JumpOut:
                     ' Auto refresh is off while the cells are written, and then the row is redrawn
                     ' once.
                     JkDataView1.IsAutoReShowItem = False
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Number, False, Nothing) = TmpNumber
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Gender, False, Nothing) = TmpGenderNdx
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.SongName, False, Nothing) = TmpSongName
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.SongNamePinYin, False, Nothing) = TmpSongNamePinYin
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Lang, False, Nothing) = TmpLangId
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.LangStr, False, Nothing) = LangNdx.AllDataLangId2Str(TmpLangId)
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Party, False, Nothing) = TmpPartyId
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.PartyStr, False, Nothing) = LangNdx.AllDataNdxId2Str(TmpLangId, TmpPartyId)
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Number, False, Nothing) = TmpNumber
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing) = TmpGenderNdx
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Name, False, Nothing) = TmpSongName
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.PinYin, False, Nothing) = TmpSongNamePinYin
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = TmpLangId
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = LangNdx.AllDataLangId2Str(TmpLangId)
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing) = TmpPartyId
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.NdxStr, False, Nothing) = LangNdx.AllDataNdxId2Str(TmpLangId, TmpPartyId)
                     If TmpGroupsId > -1 Then
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Groups, False, Nothing) = TmpGroupsId
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.GroupsStr, False, Nothing) = ElriliaBase.GroupsParty.AllDataLangId2Str(TmpGroupsId)
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Groups, False, Nothing) = TmpGroupsId
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.GroupsStr, False, Nothing) = UdbBase.GroupsParty.AllDataLangId2Str(TmpGroupsId)
                         If TmpGroupsPartyId > -1 Then
-                            JkDataView1.Item(TmpSelIndex, ColumnAllIndex.GroupsNdx, False, Nothing) = TmpGroupsPartyId
-                            JkDataView1.Item(TmpSelIndex, ColumnAllIndex.GroupsNdxStr, False, Nothing) = ElriliaBase.GroupsParty.AllDataNdxId2Str(TmpGroupsId, TmpGroupsPartyId)
+                            JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Party, False, Nothing) = TmpGroupsPartyId
+                            JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.PartyStr, False, Nothing) = UdbBase.GroupsParty.AllDataNdxId2Str(TmpGroupsId, TmpGroupsPartyId)
                         End If
                     End If
                     If IsSetFav Then
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Favorites, False, Nothing) = TmpFav
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Favorites, False, Nothing) = TmpFav
                     End If
 
                     If IsSetProtect Then
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Protect, False, Nothing) = TmpProtect
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Protect, False, Nothing) = TmpProtect
                     End If
-                    Dim TmpSinger1Id As Integer = JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer1Id, False, Nothing)
-                    Dim TmpSinger2Id As Integer = JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer2Id, False, Nothing)
+                    Dim TmpSinger1Id As Integer = JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing)
+                    Dim TmpSinger2Id As Integer = JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing)
 
                     TextBoxSinger1PinYin.Text = TextBoxSinger1PinYin.Text.Trim
                     TextBoxSinger2PinYin.Text = TextBoxSinger2PinYin.Text.Trim
@@ -327,7 +327,7 @@ JumpOut:
                         ' With no id, the singer is looked up or added by name. A result of -1
                         ' leaves that slot empty, and only an id of 0 or more is added to the
                         ' input list.
-                        TmpSingerId1 = ElriliaBase.SingerData.CheckAndAddSinger(TextBoxSinger1.Text, BaseVar.PinyinIsCn, TextBoxSinger1PinYin.Text, Convert.ToUInt16(TextBoxSinger1Attr.Text), 0, 0)
+                        TmpSingerId1 = UdbBase.SingerData.CheckAndAddSinger(TextBoxSinger1.Text, BaseVar.PinyinIsCn, TextBoxSinger1PinYin.Text, Convert.ToUInt16(TextBoxSinger1Attr.Text), 0, 0)
                         If TmpSingerId1 > -1 Then
                             InputSelectList.Items.Add(TextBoxSinger1.Text.Trim, "", TmpSingerId1, "", True)
                         End If
@@ -335,18 +335,18 @@ JumpOut:
                         TmpSingerId1 = Convert.ToInt32(TextBoxSinger1ID.Text)
                         ' For an existing id, the pinyin and attribute are written to the singer
                         ' record by id, not to this song.
-                        ElriliaBase.SingerData.PinYinTw(TmpSingerId1) = TextBoxSinger1PinYin.Text.Trim
-                        ElriliaBase.SingerData.Attr(TmpSingerId1).AttrValue = Convert.ToUInt16(TextBoxSinger1Attr.Text)
+                        UdbBase.SingerData.PinYinTw(TmpSingerId1) = TextBoxSinger1PinYin.Text.Trim
+                        UdbBase.SingerData.Attr(TmpSingerId1).AttrValue = Convert.ToUInt16(TextBoxSinger1Attr.Text)
                     End If
                     If TextBoxSinger2ID.Text = "" Then
-                        TmpSingerId2 = ElriliaBase.SingerData.CheckAndAddSinger(TextBoxSinger2.Text, BaseVar.PinyinIsCn, TextBoxSinger2PinYin.Text, Convert.ToUInt16(TextBoxSinger2Attr.Text), 0, 0)
+                        TmpSingerId2 = UdbBase.SingerData.CheckAndAddSinger(TextBoxSinger2.Text, BaseVar.PinyinIsCn, TextBoxSinger2PinYin.Text, Convert.ToUInt16(TextBoxSinger2Attr.Text), 0, 0)
                         If TmpSingerId2 > -1 Then
                             InputSelectList.Add(TextBoxSinger2.Text.Trim, "", TmpSingerId2, "", True)
                         End If
                     Else
                         TmpSingerId2 = Convert.ToInt32(TextBoxSinger2ID.Text)
-                        ElriliaBase.SingerData.PinYinTw(TmpSingerId2) = TextBoxSinger2PinYin.Text.Trim
-                        ElriliaBase.SingerData.Attr(TmpSingerId2).AttrValue = Convert.ToUInt16(TextBoxSinger2Attr.Text)
+                        UdbBase.SingerData.PinYinTw(TmpSingerId2) = TextBoxSinger2PinYin.Text.Trim
+                        UdbBase.SingerData.Attr(TmpSingerId2).AttrValue = Convert.ToUInt16(TextBoxSinger2Attr.Text)
                     End If
                     ' If only the second singer resolves, it moves to the first slot, so slot 1 is
                     ' never -1 while slot 2 is set. Example: ids -1 and 7 become 7 and -1.
@@ -358,24 +358,24 @@ JumpOut:
                     ' The singer text column is rebuilt only when an id changed. Names are joined
                     ' with "&", as in "A&B", and no first singer gives an empty string.
                     If TmpSingerId1 <> TmpSinger1Id Then
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer1Id, False, Nothing) = TmpSingerId1
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing) = TmpSingerId1
 
                         IsChangeSinger = True
                     End If
                     If TmpSingerId2 <> TmpSinger2Id Then
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer2Id, False, Nothing) = TmpSingerId2
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing) = TmpSingerId2
                         IsChangeSinger = True
                     End If
                     If IsChangeSinger Then
                         If TmpSingerId1 > -1 Then
-                            TmpNewSingerName = ElriliaBase.SingerData.Name(TmpSingerId1)
+                            TmpNewSingerName = UdbBase.SingerData.Name(TmpSingerId1)
                             If TmpSingerId2 > -1 Then
-                                TmpNewSingerName = TmpNewSingerName & "&" & ElriliaBase.SingerData.Name(TmpSingerId2)
+                                TmpNewSingerName = TmpNewSingerName & "&" & UdbBase.SingerData.Name(TmpSingerId2)
                             End If
                         Else
                             TmpNewSingerName = ""
                         End If
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer, False, Nothing) = TmpNewSingerName
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer, False, Nothing) = TmpNewSingerName
                     End If
                     JkDataView1.IsAutoReShowItem = True
                     JkDataView1.ReShowItem(TmpSelIndex)
@@ -462,20 +462,20 @@ JumpOut:
                     TmpSingerId2u = -1
                 Else
                     If TmpSingerId1 < 0 Then
-                        TmpSingerId1u = ElriliaBase.SingerData.CheckAndAddSinger(TmpSingerName1, BaseVar.PinyinIsCn, TmpSingerPinYin1, CUShort(TmpAttr1), 0, 0)
+                        TmpSingerId1u = UdbBase.SingerData.CheckAndAddSinger(TmpSingerName1, BaseVar.PinyinIsCn, TmpSingerPinYin1, CUShort(TmpAttr1), 0, 0)
                         If TmpSingerId1u >= 0 Then InputSelectList.Items.Add(TmpSingerName1.Trim, "", TmpSingerId1u, "", True)
                     Else
                         TmpSingerId1u = TmpSingerId1
-                        ElriliaBase.SingerData.PinYinTw(TmpSingerId1u) = TmpSingerPinYin1
-                        ElriliaBase.SingerData.Attr(TmpSingerId1u).AttrValue = CUShort(TmpAttr1)
+                        UdbBase.SingerData.PinYinTw(TmpSingerId1u) = TmpSingerPinYin1
+                        UdbBase.SingerData.Attr(TmpSingerId1u).AttrValue = CUShort(TmpAttr1)
                     End If
                     If TmpSingerId2 < 0 Then
-                        TmpSingerId2u = ElriliaBase.SingerData.CheckAndAddSinger(TmpSingerName2, BaseVar.PinyinIsCn, TmpSingerPinYin2, CUShort(TmpAttr2), 0, 0)
+                        TmpSingerId2u = UdbBase.SingerData.CheckAndAddSinger(TmpSingerName2, BaseVar.PinyinIsCn, TmpSingerPinYin2, CUShort(TmpAttr2), 0, 0)
                         If TmpSingerId2u >= 0 Then InputSelectList.Items.Add(TmpSingerName2.Trim, "", TmpSingerId2u, "", True)
                     Else
                         TmpSingerId2u = TmpSingerId2
-                        ElriliaBase.SingerData.PinYinTw(TmpSingerId2) = TmpSingerPinYin2
-                        ElriliaBase.SingerData.Attr(TmpSingerId2).AttrValue = CUShort(TmpAttr2)
+                        UdbBase.SingerData.PinYinTw(TmpSingerId2) = TmpSingerPinYin2
+                        UdbBase.SingerData.Attr(TmpSingerId2).AttrValue = CUShort(TmpAttr2)
                     End If
                     ' If only the second singer resolves, it moves to the first slot, so slot 1 is
                     ' never -1 while slot 2 is set. Example: ids -1 and 7 become 7 and -1.
@@ -507,12 +507,12 @@ JumpOut:
                     End If
                     TmpReMessage = ""
                     TmpSelIndex = JkDataView1.SelectIndices(TmpIndex)
-                    TmpType = JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Number, False, Nothing)
-                    TmpOGender = JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Gender, False, Nothing)
-                    TmpOLang = JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Lang, False, Nothing)
-                    TmpONdx = JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Party, False, Nothing)
-                    TmpSinger1Id = JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer1Id, False, Nothing)
-                    TmpSinger2Id = JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer2Id, False, Nothing)
+                    TmpType = JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Number, False, Nothing)
+                    TmpOGender = JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing)
+                    TmpOLang = JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing)
+                    TmpONdx = JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing)
+                    TmpSinger1Id = JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing)
+                    TmpSinger2Id = JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing)
 
                     ' Each following selected song gets the number that MyStr.AddNumeric returns
                     ' from the previous one, in SelectIndices order. The counter moves on even
@@ -529,11 +529,11 @@ JumpOut:
                         ' file, and the reason goes into its Mark column. Only the duplicate test
                         ' runs in batch mode; CheckChange's empty, length and numeric rules are
                         ' not applied here.
-                        TmpOldtIndex = Array.IndexOf(JkDataView1.ColumnAllItemS(ColumnAllIndex.Number), TmpNewType)
+                        TmpOldtIndex = Array.IndexOf(JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Number), TmpNewType)
                         If TmpOldtIndex <> -1 Then
                             TmpReMessage &= App.Lang.Item("InputNumberIsHave") & ","
                         Else
-                            JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Number, False, Nothing) = TmpNewType '显示
+                            JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Number, False, Nothing) = TmpNewType '显示
                             ChangeFile(TmpSelIndex, TmpType, TmpNewType)
                         End If
                     End If
@@ -544,7 +544,7 @@ JumpOut:
                     Else
                         TmpGender = TmpOGender
                     End If
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Gender, False, Nothing) = TmpGender
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing) = TmpGender
                     If TmpLangId > -1 Then
                         If TmpLangId > -1 Then
                             TmpLang = TmpLangId
@@ -561,52 +561,52 @@ JumpOut:
                                 End If
                             End If
                         End If
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Lang, False, Nothing) = TmpLang
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Party, False, Nothing) = TmpNdx
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.LangStr, False, Nothing) = LangNdx.AllDataLangId2Str(TmpLang)
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.PartyStr, False, Nothing) = LangNdx.AllDataNdxId2Str(TmpLang, TmpNdx)
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = TmpLang
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing) = TmpNdx
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = LangNdx.AllDataLangId2Str(TmpLang)
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.NdxStr, False, Nothing) = LangNdx.AllDataNdxId2Str(TmpLang, TmpNdx)
                     End If
                     If TmpGroupsId > -1 Then
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Groups, False, Nothing) = TmpGroupsId
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.GroupsStr, False, Nothing) = ElriliaBase.GroupsParty.AllDataLangId2Str(TmpGroupsId)
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Groups, False, Nothing) = TmpGroupsId
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.GroupsStr, False, Nothing) = UdbBase.GroupsParty.AllDataLangId2Str(TmpGroupsId)
                         If TmpGroupsPartyId > -1 Then
-                            JkDataView1.Item(TmpSelIndex, ColumnAllIndex.GroupsNdx, False, Nothing) = TmpGroupsPartyId
-                            JkDataView1.Item(TmpSelIndex, ColumnAllIndex.GroupsNdxStr, False, Nothing) = ElriliaBase.GroupsParty.AllDataNdxId2Str(TmpGroupsId, TmpGroupsPartyId)
+                            JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Party, False, Nothing) = TmpGroupsPartyId
+                            JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.PartyStr, False, Nothing) = UdbBase.GroupsParty.AllDataNdxId2Str(TmpGroupsId, TmpGroupsPartyId)
                         End If
                     End If
 
                     If IsSetFav Then
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Favorites, False, Nothing) = TmpFav
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Favorites, False, Nothing) = TmpFav
                     End If
                     If IsSetProtect Then
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Protect, False, Nothing) = TmpProtect
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Protect, False, Nothing) = TmpProtect
                     End If
 
                     ' Singer ids and the joined name are written to every selected song, replacing
                     ' the old pair.
                     If IsLookInSinger Then
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer1Id, False, Nothing) = TmpSingerId1u
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer2Id, False, Nothing) = TmpSingerId2u
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing) = TmpSingerId1u
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing) = TmpSingerId2u
                         If TmpSingerId1u > -1 Then
-                            TmpNewSingerName = ElriliaBase.SingerData.Name(TmpSingerId1u)
+                            TmpNewSingerName = UdbBase.SingerData.Name(TmpSingerId1u)
                             If TmpSingerId2u > -1 Then
-                                TmpNewSingerName = TmpNewSingerName & "&" & ElriliaBase.SingerData.Name(TmpSingerId2u)
+                                TmpNewSingerName = TmpNewSingerName & "&" & UdbBase.SingerData.Name(TmpSingerId2u)
                             End If
                         Else
                             TmpNewSingerName = ""
                         End If
-                        JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Singer, False, Nothing) = TmpNewSingerName
+                        JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Singer, False, Nothing) = TmpNewSingerName
                     End If
                     ' This is written for every selected song, so an empty string clears a mark
                     ' left by an earlier batch.
-                    JkDataView1.Item(TmpSelIndex, ColumnAllIndex.Mark, False, Nothing) = TmpReMessage
+                    JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Note, False, Nothing) = TmpReMessage
                 Next
                 JkDataView1.IsAutoReShowItem = True
                 JkDataView1.ReShowView(False) '刷新所有显示的数据
             End If
             ActInfo.Text = ""
             ' Saving runs on both paths, even when the single-song check rejected the edit.
-            SaveElrilia(ClassElriliaBase.EnumOutPutSortType.None)
+            SaveUdb(ClassUdbBase.EnumOutPutSortType.None)
         Else
             MessageBox.Show(App.Lang.Item("NoSelectSingerType"), App.Lang.Item("error"), MessageBoxButtons.OK)
         End If
@@ -625,7 +625,7 @@ JumpOut:
         ' line ending in vbCrLf.
         Dim TmpMsg As String = ""
         Dim TmpOldtIndex As Integer = 0
-        Dim TmpOType As String = JkDataView1.Item(TmpIndex, ColumnAllIndex.Number, False, Nothing)
+        Dim TmpOType As String = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Number, False, Nothing)
         '对于所有的歌曲，不允许更改后的序号为空；长度不得超过六个字符；数字序号应为整数。
         If TmpChangeNumber = "" Then
             TmpMsg &= App.Lang.Item("NoInputNumber") & vbCrLf
@@ -636,7 +636,7 @@ JumpOut:
         ' The duplicate test runs only when the number changed, so the song's own number is not
         ' counted.
         If TmpOType <> TmpChangeNumber Then
-            TmpOldtIndex = Array.IndexOf(JkDataView1.ColumnAllItemS(ColumnAllIndex.Number), TmpChangeNumber)
+            TmpOldtIndex = Array.IndexOf(JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Number), TmpChangeNumber)
 
             If TmpOldtIndex <> -1 Then
                 TmpMsg &= App.Lang.Item("InputNumberIsHave") & vbCrLf
@@ -646,8 +646,8 @@ JumpOut:
         If TmpChangeSongName = "" Then
             TmpMsg &= App.Lang.Item("NoInputSongName") & vbCrLf
         End If
-        ' The name length is limited by ElriliaBase.SongNameMaxLen.
-        If TmpChangeSongName.Length > ElriliaBase.SongNameMaxLen Then
+        ' The name length is limited by UdbBase.SongNameMaxLen.
+        If TmpChangeSongName.Length > UdbBase.SongNameMaxLen Then
             TmpMsg &= App.Lang.Item("ChengeFileNameTooLength") & vbCrLf
         End If
         Return TmpMsg

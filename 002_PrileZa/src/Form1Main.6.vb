@@ -261,7 +261,7 @@ Partial Public Class Form1Main
             Dim TmpLangSort As Integer
             Dim TmpPinYin As String
 
-            tmpString = App.Lang.SayWord("Converges... Please later...")
+            tmpString = App.Lang("Converges... Please later...")
 
             Dim ClassPinYin1 As ClassPinYin
             ClassPinYin1 = New ClassPinYin
@@ -344,17 +344,17 @@ Partial Public Class Form1Main
                     ' Tw fields take the same value from column 8.
                     Select Case TmpLangSort
                         Case 5
-                            ClassPrintMdbColumnValue1.Pinyin = ClassPinYin1.GetPinyin("")
+                            ClassPrintMdbColumnValue1.Pinyin = ClassPinYin1.GetPinyinFull("")
                             ClassPrintMdbColumnValue1.PinyinQuick = ClassPinYin1.GetPinyinQuick("")
                             ClassPrintMdbColumnValue1.PinyinTw = ClassPinYin1.GetPinyinJpFull("")
                             ClassPrintMdbColumnValue1.PinyinTwQuick = ClassPinYin1.GetPinyinJpQuick("")
                         Case 6
-                            ClassPrintMdbColumnValue1.Pinyin = ClassPinYin1.GetPinyin("")
+                            ClassPrintMdbColumnValue1.Pinyin = ClassPinYin1.GetPinyinFull("")
                             ClassPrintMdbColumnValue1.PinyinQuick = ClassPinYin1.GetPinyinQuick("")
                             ClassPrintMdbColumnValue1.PinyinTw = ""
                             ClassPrintMdbColumnValue1.PinyinTwQuick = ""
                         Case Else
-                            ClassPrintMdbColumnValue1.Pinyin = ClassPinYin1.GetPinyin("")
+                            ClassPrintMdbColumnValue1.Pinyin = ClassPinYin1.GetPinyinFull("")
                             ClassPrintMdbColumnValue1.PinyinQuick = ClassPinYin1.GetPinyinQuick("")
                             ClassPrintMdbColumnValue1.PinyinTw = JkDataView1.SourceItem(SourceIndex, 8, True, "")
                             ClassPrintMdbColumnValue1.PinyinTwQuick = JkDataView1.SourceItem(SourceIndex, 8, True, "")
@@ -416,7 +416,7 @@ Partial Public Class Form1Main
 
                     End If
 
-                    MyCommand.CommandText = BaseVar.GetPrintSqlInserStr(ClassPrintMdbColumnValue1)
+                    MyCommand.CommandText = BaseVar.GetPrintSqlInserStr(ClassPrintMdbColumnValue1, MyCommand)
 
                     MyReader = MyCommand.ExecuteReader(CommandBehavior.Default)
                     MyReader.Close()
@@ -461,7 +461,7 @@ Partial Public Class Form1Main
             End Try
 
 
-            ActInfo.Text = App.Lang.SayWord("The output completes")
+            ActInfo.Text = App.Lang("The output completes")
 
         End If
 
@@ -540,7 +540,7 @@ Partial Public Class Form1Main
                 SelectRowsCount = SelectRowsCount - 1
                 Dim SourceIndex As Integer
 
-                ActInfo.Text = App.Lang.SayWord("acting")
+                ActInfo.Text = App.Lang("acting")
 
                 Me.ProgressBarAct.Minimum = 0
                 Me.ProgressBarAct.Value = 0
@@ -604,8 +604,8 @@ Partial Public Class Form1Main
                 TxtDocument.Write(TmpText.ToString)
                 TxtDocument.Close()
 
-                MessageBox.Show(Me.MenuItemOutPutTxt.Text & " " & App.Lang.SayWord("ActOk") & vbCrLf & TmpFullFileName, _
-                                App.Lang.SayWord("ActOk"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(Me.MenuItemOutPutTxt.Text & " " & App.Lang("ActOk") & vbCrLf & TmpFullFileName, _
+                                App.Lang("ActOk"), MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             End If
 
@@ -616,14 +616,6 @@ Partial Public Class Form1Main
     '=============================================
     '表單內部用標記
 
-#Region "Form1MenuFindNext 处理的方式"
-
-    Private Enum FindModeType
-        FindText = 1
-        FindDontHaveChar = 2
-    End Enum
-
-#End Region
 
     Private Sub Form1MenuFindText_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Form1MenuFindText.Click
 
@@ -633,7 +625,7 @@ Partial Public Class Form1Main
             tmpStr = ""
 
 
-            tmpStr = InputBox(App.Lang.SayWord("InputStrings"), _
+            tmpStr = InputBox(App.Lang("InputStrings"), _
                               Me.Form1MenuFind.Text, FindStr)
 
             ' An empty entry, which is also what Cancel returns, leaves the previous search text
@@ -731,7 +723,7 @@ Partial Public Class Form1Main
             If tmpStr <> "" Then
 
                 tmpFindInfo = tmpFindInfo & _
-                              App.Lang.SayWord("SongName") & _
+                              App.Lang("SongName") & _
                               ": " & _
                               tmpStr & _
                               "，"
@@ -745,7 +737,7 @@ Partial Public Class Form1Main
             If tmpStr <> "" Then
 
                 tmpFindInfo = tmpFindInfo & _
-                              App.Lang.SayWord("Singer") & _
+                              App.Lang("Singer") & _
                               ": " & _
                               tmpStr & _
                               "，"
@@ -761,7 +753,7 @@ Partial Public Class Form1Main
                 JkDataView1.TopIndex = SourceIndex
 
                 ' The song number is read here by column name, while FindTextNext reads column 1.
-                Me.ActInfo.Text() = String.Format(App.Lang.SayWord("FindTextHave"), JkDataView1.Item(SourceIndex, "SongNumber"), tmpFindInfo)
+                Me.ActInfo.Text() = String.Format(App.Lang("FindTextHave"), JkDataView1.Item(SourceIndex, "SongNumber"), tmpFindInfo)
 
                 Exit For
 
@@ -774,9 +766,9 @@ Partial Public Class Form1Main
         ' the plain not-found message.
         If (tmpFindInfo = "") Then
             If (FindIndex = -1) Then
-                MessageBox.Show(App.Lang.SayWord("FindDontHave"), App.Lang.SayWord("FindEnd"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(App.Lang("FindDontHave"), App.Lang("FindEnd"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
-                If MessageBox.Show(App.Lang.SayWord("FindDontHave") & App.Lang.SayWord("FindIsBegin"), App.Lang.SayWord("FindEnd"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                If MessageBox.Show(App.Lang("FindDontHave") & App.Lang("FindIsBegin"), App.Lang("FindEnd"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     FindIndex = -1
                     FindDontHaveCharNext()
                 End If
@@ -813,12 +805,12 @@ Partial Public Class Form1Main
             ' IndexOf(String) matches case-sensitively using the current culture.
             If tmpSongName.IndexOf(FindStr) >= 0 Then
                 tmpFindInfo = tmpFindInfo & _
-                              App.Lang.SayWord("SongName") & "，"
+                              App.Lang("SongName") & "，"
             End If
 
             If tmpSinger.IndexOf(FindStr) >= 0 Then
                 tmpFindInfo = tmpFindInfo & _
-                              App.Lang.SayWord("Singer") & "，"
+                              App.Lang("Singer") & "，"
             End If
 
             If tmpFindInfo <> "" Then
@@ -832,7 +824,7 @@ Partial Public Class Form1Main
                 tmpSongNumber = JkDataView1.Item(SourceIndex, 1)
 
 
-                Me.ActInfo.Text() = String.Format(App.Lang.SayWord("FindTextHave"), tmpSongNumber, tmpFindInfo)
+                Me.ActInfo.Text() = String.Format(App.Lang("FindTextHave"), tmpSongNumber, tmpFindInfo)
 
                 Exit For
 
@@ -842,9 +834,9 @@ Partial Public Class Form1Main
 
         If (tmpFindInfo = "") Then
             If (FindIndex = -1) Then
-                MessageBox.Show(App.Lang.SayWord("FindDontHave"), App.Lang.SayWord("FindEnd"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(App.Lang("FindDontHave"), App.Lang("FindEnd"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
-                If MessageBox.Show(App.Lang.SayWord("FindDontHave") & App.Lang.SayWord("FindIsBegin"), App.Lang.SayWord("FindEnd"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                If MessageBox.Show(App.Lang("FindDontHave") & App.Lang("FindIsBegin"), App.Lang("FindEnd"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     FindIndex = -1
                     FindTextNext()
                 End If
@@ -871,9 +863,9 @@ Partial Public Class Form1Main
         Else
             Dim Resulti As DialogResult
 
-            Resulti = MessageBox.Show(App.Lang.SayWord("DontHaveExecFile") & vbCrLf & _
+            Resulti = MessageBox.Show(App.Lang("DontHaveExecFile") & vbCrLf & _
                                       App.Path & UpDateExe, _
-                                      App.Lang.SayWord("DontRunUpdate"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                      App.Lang("DontRunUpdate"), MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End If
 
@@ -887,6 +879,23 @@ Partial Public Class Form1Main
 
         RunAutoUpDate()
 
+    End Sub
+
+    ''' <summary>
+    ''' update3.upd (UpUpDate) in the program folder names the newest version as "Version = ...".
+    ''' When that is not the running App.Version, the user is asked with HaveUpDateStr and, on Yes,
+    ''' the updater runs as from the Update menu. A missing file or the running version does
+    ''' nothing.
+    ''' </summary>
+    Private Sub RunAutoUpDate()
+        If System.IO.File.Exists(App.Path & UpUpDate) Then
+            Dim TmpUpDate As New ClassIni(App.Path & UpUpDate)
+            If TmpUpDate("Version") <> "" AndAlso TmpUpDate("Version") <> App.Version Then
+                If MessageBox.Show(HaveUpDateStr, App.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                    MenuItemUpData_Click(Nothing, Nothing)
+                End If
+            End If
+        End If
     End Sub
 
 #End Region

@@ -47,7 +47,7 @@ Partial Class Form1Main
         Me.Form1LabelEditNumber = New System.Windows.Forms.Label()
         Me.Form1LabelEditLang = New System.Windows.Forms.Label()
         Me.Form1LabelEditSongName = New System.Windows.Forms.Label()
-        Me.ButtonSortElrilia = New System.Windows.Forms.Button()
+        Me.ButtonSortUdb = New System.Windows.Forms.Button()
         Me.Splitter1 = New System.Windows.Forms.Splitter()
         Me.Panel3 = New System.Windows.Forms.Panel()
         Me.PanelSongMode = New System.Windows.Forms.Panel()
@@ -87,7 +87,7 @@ Partial Class Form1Main
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
         Me.Form1ToolStripMenuItemScanFile = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
-        Me.Fomr1MenuItemSortElrilia = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Fomr1MenuItemSortUdb = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuItemPrintSongPaper = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItemPrintSongPaperLang = New System.Windows.Forms.ToolStripMenuItem()
@@ -213,7 +213,7 @@ Partial Class Form1Main
         Me.Form1PanelEdit.Controls.Add(Me.Form1LabelEditNumber)
         Me.Form1PanelEdit.Controls.Add(Me.Form1LabelEditLang)
         Me.Form1PanelEdit.Controls.Add(Me.Form1LabelEditSongName)
-        Me.Form1PanelEdit.Controls.Add(Me.ButtonSortElrilia)
+        Me.Form1PanelEdit.Controls.Add(Me.ButtonSortUdb)
         Me.Form1PanelEdit.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Form1PanelEdit.Location = New System.Drawing.Point(0, 0)
         Me.Form1PanelEdit.Name = "Form1PanelEdit"
@@ -541,15 +541,15 @@ Partial Class Form1Main
         Me.Form1LabelEditSongName.TabIndex = 6
         Me.Form1LabelEditSongName.Text = "歌　　名："
         '
-        'ButtonSortElrilia
+        'ButtonSortUdb
         '
-        Me.ButtonSortElrilia.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ButtonSortElrilia.Location = New System.Drawing.Point(542, 151)
-        Me.ButtonSortElrilia.Name = "ButtonSortElrilia"
-        Me.ButtonSortElrilia.Size = New System.Drawing.Size(92, 25)
-        Me.ButtonSortElrilia.TabIndex = 48
-        Me.ButtonSortElrilia.Text = "排序"
-        Me.ButtonSortElrilia.UseVisualStyleBackColor = True
+        Me.ButtonSortUdb.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ButtonSortUdb.Location = New System.Drawing.Point(542, 151)
+        Me.ButtonSortUdb.Name = "ButtonSortUdb"
+        Me.ButtonSortUdb.Size = New System.Drawing.Size(92, 25)
+        Me.ButtonSortUdb.TabIndex = 48
+        Me.ButtonSortUdb.Text = "排序"
+        Me.ButtonSortUdb.UseVisualStyleBackColor = True
         '
         'Splitter1
         '
@@ -822,7 +822,7 @@ Partial Class Form1Main
         '
         'Form1MenuItemFunction
         '
-        Me.Form1MenuItemFunction.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Form1ToolStripMenuItemAddSong, Me.ToolStripMenuItemMakeAppendData, Me.ToolStripSeparator2, Me.Form1ToolStripMenuItemScanFile, Me.ToolStripSeparator1, Me.Fomr1MenuItemSortElrilia, Me.ToolStripSeparator3, Me.MenuItemPrintSongPaper})
+        Me.Form1MenuItemFunction.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Form1ToolStripMenuItemAddSong, Me.ToolStripMenuItemMakeAppendData, Me.ToolStripSeparator2, Me.Form1ToolStripMenuItemScanFile, Me.ToolStripSeparator1, Me.Fomr1MenuItemSortUdb, Me.ToolStripSeparator3, Me.MenuItemPrintSongPaper})
         Me.Form1MenuItemFunction.Name = "Form1MenuItemFunction"
         Me.Form1MenuItemFunction.Size = New System.Drawing.Size(41, 20)
         Me.Form1MenuItemFunction.Text = "功能"
@@ -856,11 +856,11 @@ Partial Class Form1Main
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
         Me.ToolStripSeparator1.Size = New System.Drawing.Size(149, 6)
         '
-        'Fomr1MenuItemSortElrilia
+        'Fomr1MenuItemSortUdb
         '
-        Me.Fomr1MenuItemSortElrilia.Name = "Fomr1MenuItemSortElrilia"
-        Me.Fomr1MenuItemSortElrilia.Size = New System.Drawing.Size(152, 22)
-        Me.Fomr1MenuItemSortElrilia.Text = "排序資"
+        Me.Fomr1MenuItemSortUdb.Name = "Fomr1MenuItemSortUdb"
+        Me.Fomr1MenuItemSortUdb.Size = New System.Drawing.Size(152, 22)
+        Me.Fomr1MenuItemSortUdb.Text = "排序資"
         '
         'ToolStripSeparator3
         '
@@ -1325,7 +1325,7 @@ Partial Class Form1Main
         ClassMdbViewData1.SetSqlTable = ""
         ClassMdbViewData1.ShowItemCount = 0
         ClassMdbViewData1.SortStr = "TW_STROKE"
-        ClassMdbViewData1.SortValue = JkDataView.ClassSortType.TypeEnum.ColStringIntPinYinAsc
+        ClassMdbViewData1.SortValue = JkDataView.ClassSortType.TypeEnum.TW_Stroke
         ClassMdbViewData1.SourceItemCount = 0
         Me.JkDataView1.DataItem = ClassMdbViewData1
         Me.JkDataView1.FilterColumnIndex = -1
@@ -1333,7 +1333,6 @@ Partial Class Form1Main
         Me.JkDataView1.IsClickColumnSort = True
         Me.JkDataView1.Location = New System.Drawing.Point(104, 24)
         Me.JkDataView1.Name = "JkDataView1"
-        Me.JkDataView1.PageItemCount = -1
         Me.JkDataView1.SelectIndex = -1
         Me.JkDataView1.SetSqlCmdText = ""
         Me.JkDataView1.SetSqlColumn = "*"
@@ -1344,7 +1343,7 @@ Partial Class Form1Main
         Me.JkDataView1.SetToolTipColumnIndex = -1
         Me.JkDataView1.Size = New System.Drawing.Size(328, 96)
         Me.JkDataView1.SortStr = "TW_STROKE"
-        Me.JkDataView1.SortValue = JkDataView.ClassSortType.TypeEnum.ColStringIntPinYinAsc
+        Me.JkDataView1.SortValue = JkDataView.ClassSortType.TypeEnum.TW_Stroke
         Me.JkDataView1.SubFilterColumnIndex = -1
         Me.JkDataView1.SubFilterStr = ""
         Me.JkDataView1.TabIndex = 0

@@ -53,14 +53,14 @@ Partial Public Class Form3AddSong
         Dim NewGroupNdxText As String = ComboBoxGroups.Text
         ChangeGroupsToParty()
         If NewGroupNdxIndex > -1 Then
-            Dim NewGroupNdxId As Integer = GroupsParty.Lang(NewGroupNdxIndex).Id
+            Dim NewGroupNdxId As Integer = UdbBase.GroupsParty.Lang.Item(NewGroupNdxIndex).Id
             Dim SelectCount As Integer = JkDataView1.SelectedCount - 1
             If SelectCount >= 0 AndAlso InputChange Then
                 Dim ItemId As Integer = -1
                 For i As Integer = 0 To SelectCount
                     ItemId = JkDataView1.IndexToSourceItemId(JkDataView1.SelectIndices(i))
                     JkDataView1.SourceItem(ItemId, 14, False, Nothing) = NewGroupNdxId
-                    JkDataView1.SourceItem(ItemId, 15, False, Nothing) = GroupsParty.AllDataLangId2Str(NewGroupNdxId)
+                    JkDataView1.SourceItem(ItemId, 15, False, Nothing) = UdbBase.GroupsParty.AllDataLangId2Str(NewGroupNdxId)
                 Next
                 ' Redraws once after all rows are updated, not once per row.
                 JkDataView1.ReShowView(False)
@@ -72,11 +72,11 @@ Partial Public Class Form3AddSong
         Dim NewPartyNdxIndex As Integer = ComboBoxParty.SelectedIndex
         Dim NewGroupNdxIndex As Integer = ComboBoxGroups.SelectedIndex
         If NewPartyNdxIndex > -1 AndAlso NewGroupNdxIndex > -1 Then
-            Dim NewGroupNdxId As Integer = GroupsParty.Lang(NewGroupNdxIndex).Id
-            Dim NewGroupNdxNdxId As Integer = GroupsParty.Lang(NewGroupNdxIndex).GroupId
+            Dim NewGroupNdxId As Integer = UdbBase.GroupsParty.Lang.Item(NewGroupNdxIndex).Id
+            Dim NewGroupNdxNdxId As Integer = UdbBase.GroupsParty.Lang.Item(NewGroupNdxIndex).GroupId
             Dim NewPartyNdxId As Integer = 0
             ' A party index outside the group's list leaves the party id at 0.
-            If NewPartyNdxIndex < GroupsParty.Ndx.Group(NewGroupNdxNdxId).Count Then
+            If NewPartyNdxIndex < UdbBase.GroupsParty.Ndx.Group(NewGroupNdxNdxId).Count Then
                 NewPartyNdxId = LangNdx.Ndx.Group(NewGroupNdxNdxId).Item(NewPartyNdxIndex).Id
             End If
             Dim SelectCount As Integer = JkDataView1.SelectedCount - 1
@@ -88,8 +88,8 @@ Partial Public Class Form3AddSong
                     ' (16, 17), so the four stay consistent.
                     JkDataView1.SourceItem(ItemId, 14, False, Nothing) = NewGroupNdxId
                     JkDataView1.SourceItem(ItemId, 16, False, Nothing) = NewPartyNdxId
-                    JkDataView1.SourceItem(ItemId, 15, False, Nothing) = GroupsParty.AllDataLangId2Str(NewGroupNdxId)
-                    JkDataView1.SourceItem(ItemId, 17, False, Nothing) = GroupsParty.AllDataNdxId2Str(NewGroupNdxId, NewPartyNdxId)
+                    JkDataView1.SourceItem(ItemId, 15, False, Nothing) = UdbBase.GroupsParty.AllDataLangId2Str(NewGroupNdxId)
+                    JkDataView1.SourceItem(ItemId, 17, False, Nothing) = UdbBase.GroupsParty.AllDataNdxId2Str(NewGroupNdxId, NewPartyNdxId)
                 Next
                 JkDataView1.ReShowView(False)
             End If
@@ -137,7 +137,7 @@ Partial Public Class Form3AddSong
         Dim NewGenderNdxIndex As Integer = ComboBoxGender.SelectedIndex
         If NewGenderNdxIndex > -1 Then
             ' Column 2 stores the gender byte as its decimal string.
-            Dim NewGenderNdxId As Byte = SongType.SongKeyIndexToByte(NewGenderNdxIndex)
+            Dim NewGenderNdxId As Byte = UdbBase.SongType.SongKeyIndexToByte(NewGenderNdxIndex)
             Dim NewGenderNdxById As String = NewGenderNdxId.ToString
             Dim SelectedCount As Integer = JkDataView1.SelectedCount - 1
             If SelectedCount >= 0 AndAlso InputChange Then
@@ -375,7 +375,7 @@ Partial Public Class Form3AddSong
     ''' "c" as the index within that language's group. Entries with fewer than three segments are
     ''' skipped.
     ''' </summary>
-    Private Sub ButtonPathIsLangNdx_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonPathIsLangNdx.Click
+    Private Sub ButtonPathIsLangNdx_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonPathIsLangWord.Click
         FormEnabled = False
         InputChange = False
         Try
@@ -406,10 +406,10 @@ Partial Public Class Form3AddSong
                         ' Columns 5 and 6 are set only when the language matched, and the index is
                         ' searched only inside the matched language's group.
                         If TmpLangNdx > -1 Then
-                            TmpLangId = LangNdx.Lang(TmpLangNdx).Id
+                            TmpLangId = LangNdx.Lang.Item(TmpLangNdx).Id
                             JkDataView1.SourceItem(SelectItemId, 3, False, Nothing) = TmpLangId
-                            JkDataView1.SourceItem(SelectItemId, 4, False, Nothing) = LangNdx.Lang(TmpLangNdx).Text
-                            GroupId = LangNdx.Lang(TmpLangNdx).GroupId
+                            JkDataView1.SourceItem(SelectItemId, 4, False, Nothing) = LangNdx.Lang.Item(TmpLangNdx).Text
+                            GroupId = LangNdx.Lang.Item(TmpLangNdx).GroupId
                             TmpNdxNdx = LangNdx.NdxIndexOf(GroupId, Ndx)
                             If TmpNdxNdx > -1 Then
                                 TmpNdxId = LangNdx.Ndx.Group(GroupId).Item(TmpNdxNdx).Id
@@ -445,7 +445,7 @@ Partial Public Class Form3AddSong
     End Sub
     ''' <summary>
     ''' Runs only while IsEditTextBox is True, so the text set by ChangeSingerControl does not loop
-    ''' back into this lookup. A known singer name fills every singer 1 field from SingerData. An
+    ''' back into this lookup. A known singer name fills every singer 1 field from UdbBase.SingerData. An
     ''' unknown name resets the fields and filters the shared list.
     ''' </summary>
     Private Sub TextBoxSinger1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxSinger1.TextChanged
@@ -453,7 +453,7 @@ Partial Public Class Form3AddSong
             Dim tmptext As TextBox = TextBoxSinger1
             Dim tmp As String = tmptext.Text.Trim
             If tmp <> "" Then
-                Dim TmpId As Integer = SingerData.IndexOf(tmp)
+                Dim TmpId As Integer = UdbBase.SingerData.IndexOf(tmp)
                 If TmpId > -1 Then
                     ChangeSingerControl(TmpId, True)
                 Else
@@ -497,7 +497,7 @@ Partial Public Class Form3AddSong
             Dim tmptext As TextBox = TextBoxSinger2
             Dim tmp As String = tmptext.Text.Trim
             If tmp <> "" Then
-                Dim TmpId As Integer = SingerData.IndexOf(tmp)
+                Dim TmpId As Integer = UdbBase.SingerData.IndexOf(tmp)
                 If TmpId > -1 Then
                     ChangeSingerControl(TmpId, False)
                 Else
@@ -538,28 +538,28 @@ Partial Public Class Form3AddSong
         End If
     End Sub
     ''' <summary>
-    ''' Ids outside 0 to SingerData.Count - 1 are ignored. IsEditTextBox is False while filling, so
+    ''' Ids outside 0 to UdbBase.SingerData.Count - 1 are ignored. IsEditTextBox is False while filling, so
     ''' setting the name does not re-run the TextChanged lookup. It also stops the combo changes
     ''' from replacing the stored AttrValue with a recomputed one.
     ''' </summary>
     Private Sub ChangeSingerControl(ByVal TmpId As Integer, ByVal TmpIsSinger1 As Boolean)
-        If TmpId > -1 AndAlso TmpId < SingerData.Count Then
+        If TmpId > -1 AndAlso TmpId < UdbBase.SingerData.Count Then
             IsEditTextBox = False
             If TmpIsSinger1 Then
-                TextBoxSinger1.Text = SingerData.Name(TmpId)
-                TextBoxSinger1Attr.Text = SingerData.Attr(TmpId).AttrValue
+                TextBoxSinger1.Text = UdbBase.SingerData.Name(TmpId)
+                TextBoxSinger1Attr.Text = UdbBase.SingerData.Attr(TmpId).AttrValue
                 ' The singer pinyin always comes from PinYinTw, whatever BaseVar.PinyinIsCn says.
-                TextBoxSinger1PinYin.Text = SingerData.PinYinTw(TmpId)
+                TextBoxSinger1PinYin.Text = UdbBase.SingerData.PinYinTw(TmpId)
                 TextBoxSinger1ID.Text = TmpId
-                ComboBoxSinger1Gender.SelectedIndex = SingerData.AttrBase.GetGenderIndex(SingerData.Attr(TmpId).AttrValue)
-                ComboBoxSinger1Country.SelectedIndex = SingerData.AttrBase.GetCountryIndex(SingerData.Attr(TmpId).AttrValue)
+                ComboBoxSinger1Gender.SelectedIndex = UdbBase.SingerData.AttrBase.GetGenderIndex(UdbBase.SingerData.Attr(TmpId).AttrValue)
+                ComboBoxSinger1Country.SelectedIndex = UdbBase.SingerData.AttrBase.GetCountryIndex(UdbBase.SingerData.Attr(TmpId).AttrValue)
             Else
-                TextBoxSinger2.Text = SingerData.Name(TmpId)
-                TextBoxSinger2Attr.Text = SingerData.Attr(TmpId).AttrValue
-                TextBoxSinger2PinYin.Text = SingerData.PinYinTw(TmpId)
+                TextBoxSinger2.Text = UdbBase.SingerData.Name(TmpId)
+                TextBoxSinger2Attr.Text = UdbBase.SingerData.Attr(TmpId).AttrValue
+                TextBoxSinger2PinYin.Text = UdbBase.SingerData.PinYinTw(TmpId)
                 TextBoxSinger2ID.Text = TmpId
-                ComboBoxSinger2Gender.SelectedIndex = SingerData.AttrBase.GetGenderIndex(SingerData.Attr(TmpId).AttrValue)
-                ComboBoxSinger2Country.SelectedIndex = SingerData.AttrBase.GetCountryIndex(SingerData.Attr(TmpId).AttrValue)
+                ComboBoxSinger2Gender.SelectedIndex = UdbBase.SingerData.AttrBase.GetGenderIndex(UdbBase.SingerData.Attr(TmpId).AttrValue)
+                ComboBoxSinger2Country.SelectedIndex = UdbBase.SingerData.AttrBase.GetCountryIndex(UdbBase.SingerData.Attr(TmpId).AttrValue)
             End If
             IsEditTextBox = True
         End If
@@ -591,9 +591,9 @@ Partial Public Class Form3AddSong
             Dim j As ComboBox = ComboBoxSinger1Country
             Dim GenderIndex As Integer = h.SelectedIndex
             Dim CountryIndex As Integer = j.SelectedIndex
-            Dim GenderID As Integer = SingerData.AttrBase.GetGenderID(GenderIndex)
-            Dim CountryID As UInt16 = SingerData.AttrBase.GetCountryID(CountryIndex)
-            Dim AttrValue As Integer = SingerData.AttrBase.GetAttrValue(GenderID, CountryID)
+            Dim GenderID As Integer = UdbBase.SingerData.AttrBase.GetGenderID(GenderIndex)
+            Dim CountryID As UInt16 = UdbBase.SingerData.AttrBase.GetCountryID(CountryIndex)
+            Dim AttrValue As Integer = UdbBase.SingerData.AttrBase.GetAttrValue(GenderID, CountryID)
             TextBoxSinger1Attr.Text = AttrValue
         End If
     End Sub
@@ -603,9 +603,9 @@ Partial Public Class Form3AddSong
             Dim j As ComboBox = ComboBoxSinger2Country
             Dim GenderIndex As Integer = h.SelectedIndex
             Dim CountryIndex As Integer = j.SelectedIndex
-            Dim GenderID As Integer = SingerData.AttrBase.GetGenderID(GenderIndex)
-            Dim CountryID As UInt16 = SingerData.AttrBase.GetCountryID(CountryIndex)
-            Dim AttrValue As Integer = SingerData.AttrBase.GetAttrValue(GenderID, CountryID)
+            Dim GenderID As Integer = UdbBase.SingerData.AttrBase.GetGenderID(GenderIndex)
+            Dim CountryID As UInt16 = UdbBase.SingerData.AttrBase.GetCountryID(CountryIndex)
+            Dim AttrValue As Integer = UdbBase.SingerData.AttrBase.GetAttrValue(GenderID, CountryID)
             TextBoxSinger2Attr.Text = AttrValue
         End If
     End Sub

@@ -210,7 +210,7 @@ Partial Public Class Form3AddSong
         Dim HadIndex As Integer
         Dim OldTypeID As Integer
 
-        Dim utt As ClassUdbSongFileType
+        Dim utt As ClassElriliaSongFileType
         Dim NowTypeID As Integer
 
         Dim tFileNameString As String = ""
@@ -302,9 +302,9 @@ Partial Public Class Form3AddSong
                 NowTypeID = JkDataView1.Item(TmpIndex, 12, False, Nothing)
                 OldTypeID = CInt(Form1Main.JkDataView1.SourceItem(HadIndex, 12, False, Nothing))
 
-                ' Both type IDs go into one ClassUdbSongFileType; a MaximumCount above 1 is
+                ' Both type IDs go into one ClassElriliaSongFileType; a MaximumCount above 1 is
                 ' taken as the new and old song sharing a file type.
-                utt = New ClassUdbSongFileType
+                utt = New ClassElriliaSongFileType
                 utt.TypeIdToClassType(NowTypeID, True)
 
                 utt.TypeIdToClassType(OldTypeID, True)

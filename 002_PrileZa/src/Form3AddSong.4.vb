@@ -97,7 +97,7 @@ Partial Public Class Form3AddSong
             End If
 
             str2 = My.Forms.Form1Main.SelectHD
-            Dim newClassUdbSongFileType As New ClassUdbSongFileType
+            Dim newClassUdbSongFileType As New ClassElriliaSongFileType
             Dim is_have_add As Boolean = False
             Dim MsgStr As New Text.StringBuilder
             Dim TmpJp As String = ""
@@ -549,6 +549,109 @@ Partial Public Class Form3AddSong
         File.Delete(TmpCDGFile)
 
         Return Result
+    End Function
+
+    ''' <summary>
+    ''' Converts a VCD .DAT into an MPEG at TmpDistance, encoded when TmpIsEnc. Returns Dat2Mpeg's end
+    ''' code, 0 on success.
+    ''' </summary>
+    Private Function RunGetMpeg(ByVal TmpSource As String, ByVal TmpDistance As String, ByVal TmpErrStr As String, ByVal TmpIsEnc As Boolean) As Integer
+        Dim TmpDat2Mpeg As New Dat2Mpeg(TmpSource, TmpDistance, True)
+        TmpDat2Mpeg.IsEnc = TmpIsEnc
+        TmpDat2Mpeg.EncCode = ModuleBase.UdbBase.EncCode
+        TmpDat2Mpeg.GetMpeg()
+        Return TmpDat2Mpeg.EndCode
+    End Function
+
+    ''' <summary>
+    ''' Turns a CD+G .BIN into an MP3G at TmpDistance: the audio to MP3 (ClassAudio2MP3), the subcode to
+    ''' a CDG, and both into one file (ClassEvmetorMp3GBase), encoded when TmpIsEnc. Returns 0 on
+    ''' success, -1 when a step leaves no output.
+    ''' </summary>
+    Private Function RunBin2MP3G(ByVal TmpSource As String, ByVal TmpDistance As String, ByVal TmpIsEnc As Boolean) As Integer
+        Dim Result As Integer = 0
+        Dim TmpWorkPath As String = ModuleBase.App.AddPath(My.Computer.FileSystem.SpecialDirectories.Temp)
+        Dim TmpWaveFile As String = TmpWorkPath & "Bin2MP3G.wav"
+        Dim TmpCDGFile As String = TmpWorkPath & "Bin2MP3G.cdg"
+        Dim TmpMp3File As String = TmpWorkPath & "Bin2MP3G.mp3"
+        Dim TmpMp3GFile As String = If(TmpIsEnc, TmpWorkPath & "Bin2MP3G.mp3g", TmpDistance)
+        Dim cdgtool As New ClassCdgBase
+        cdgtool.Bin2WaveCdgFileAddWaveTitle(TmpSource, TmpWaveFile, TmpCDGFile, True)
+        If File.Exists(TmpWaveFile) Then
+            File.WriteAllBytes(TmpCDGFile, cdgtool.DiscCdg2FileCdg(File.ReadAllBytes(TmpCDGFile)))
+            Dim TmpAudio As New ClassAudio2MP3
+            TmpAudio.ToMp3(TmpWaveFile, TmpMp3File)
+            Dim TmpMp3G As New ClassEvmetorMp3GBase
+            TmpMp3G.Mp3Cdg2EvmetorMp3GFile(TmpMp3GFile, TmpMp3File, TmpCDGFile)
+        End If
+        If Not File.Exists(TmpMp3GFile) Then
+            Result = -1
+        ElseIf TmpIsEnc Then
+            Result = RunGetEnc(TmpMp3GFile, TmpDistance, 0)
+            File.Delete(TmpMp3GFile)
+        End If
+        For Each TmpFile As String In New String() {TmpWaveFile, TmpCDGFile, TmpMp3File}
+            If File.Exists(TmpFile) Then File.Delete(TmpFile)
+        Next
+        Return Result
+    End Function
+
+    ''' <summary>
+    ''' Adds an MP3 at TmpDistance, encoded when TmpIsEnc. With IsMP3G checked, an MP3 that has a .CDG of
+    ''' the same name beside it goes in as one MP3G file. Returns 0 on success.
+    ''' </summary>
+    Private Function RunAddMp3File(ByVal TmpSource As String, ByVal TmpDistance As String, ByVal TmpIsEnc As Boolean) As Integer
+        Dim Result As Integer = 0
+        Dim TmpFileData() As String = SplitFileName(TmpSource)
+        Dim TmpCdgFile As String = TmpFileData(0) & TmpFileData(1) & ".CDG"
+        Dim TmpMp3File As String = TmpSource
+        If CheckBoxIsMP3G.Checked AndAlso File.Exists(TmpCdgFile) Then
+            TmpMp3File = ModuleBase.App.AddPath(My.Computer.FileSystem.SpecialDirectories.Temp) & "AddMp3File.mp3g"
+            Dim TmpMp3G As New ClassEvmetorMp3GBase
+            TmpMp3G.Mp3Cdg2EvmetorMp3GFile(TmpMp3File, TmpSource, TmpCdgFile)
+        End If
+        If TmpIsEnc Then
+            Result = RunGetEnc(TmpMp3File, TmpDistance, 0)
+        Else
+            Try
+                File.Copy(TmpMp3File, TmpDistance, True)
+                File.SetAttributes(TmpDistance, FileAttributes.Normal)
+            Catch ex As Exception
+                Result = -1
+            End Try
+        End If
+        If TmpMp3File <> TmpSource AndAlso File.Exists(TmpMp3File) Then File.Delete(TmpMp3File)
+        Return Result
+    End Function
+
+    ''' <summary>
+    ''' Encodes a plain file into TmpDistance with TmpCode (0: the library's UdbBase.EncCode). Returns 0 on
+    ''' success, -1 when the file can't be read or written.
+    ''' </summary>
+    Private Function RunGetEnc(ByVal TmpSource As String, ByVal TmpDistance As String, ByVal TmpCode As Integer) As Integer
+        Return RunChangeEnc(TmpSource, 0, TmpDistance, TmpCode)
+    End Function
+
+    ''' <summary>
+    ''' Decodes a file encoded with TmpOldCode (0: a plain file) and encodes it into TmpDistance with
+    ''' TmpNewCode (0: the library's UdbBase.EncCode). Returns 0 on success, -1 on a file error.
+    ''' </summary>
+    Private Function RunChangeEnc(ByVal TmpSource As String, ByVal TmpOldCode As Integer, ByVal TmpDistance As String, ByVal TmpNewCode As Integer) As Integer
+        Try
+            Dim TmpEnc As New ClassEvmeTorEnc
+            TmpEnc.Sou = File.ReadAllBytes(TmpSource)
+            If TmpOldCode <> 0 Then
+                TmpEnc.Code = TmpOldCode
+                TmpEnc.Run()
+                TmpEnc.Sou = TmpEnc.Dst
+            End If
+            TmpEnc.Code = If(TmpNewCode = 0, ModuleBase.UdbBase.EncCode, TmpNewCode)
+            TmpEnc.Run()
+            File.WriteAllBytes(TmpDistance, TmpEnc.Dst)
+        Catch ex As Exception
+            Return -1
+        End Try
+        Return 0
     End Function
 
 End Class

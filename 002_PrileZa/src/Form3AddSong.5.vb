@@ -64,9 +64,9 @@ Partial Public Class Form3AddSong
                 ' 100 and 200. DoEvents keeps the window painting in between.
                 If (Idx - IdxTmp) > 99 Then IdxTmp = Idx : ProgressBarAct.Value = IdxTmp : ActInfo.Text = "0 / " & (IdxTmp + 1) : Application.DoEvents()
                 ColName = "" '變數先 不要NOTHING
-                ' Idx is a position in the view, while selection reads and writes go through the
-                ' source item id.
-                Idx1 = JkDataView1.IndexToSourceItemId(Idx) : m0 = JkDataView1.DataItem.SourceSelected(Idx1)
+                ' Idx is a position in the view, where the selection is read; the data goes
+                ' through the source item id.
+                Idx1 = JkDataView1.IndexToSourceItemId(Idx) : m0 = JkDataView1.ListView1.SelectedIndices.Contains(Idx)
                 If m0 Then
                     Row = JkDataView1.SourceItem(Idx1, 1) : Row = Trim(Row)
                     If Row <> "" Then

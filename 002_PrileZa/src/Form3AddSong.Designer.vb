@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Form3AddSong
     Inherits System.Windows.Forms.Form
 
@@ -1264,7 +1265,6 @@ Partial Class Form3AddSong
         Me.JkDataView1.IsClickColumnSort = True
         Me.JkDataView1.Location = New System.Drawing.Point(123, 37)
         Me.JkDataView1.Name = "JkDataView1"
-        Me.JkDataView1.PageItemCount = -1
         Me.JkDataView1.SelectIndex = -1
         Me.JkDataView1.SetSqlCmdText = ""
         Me.JkDataView1.SetSqlColumn = "*"
@@ -1330,4 +1330,90 @@ Partial Class Form3AddSong
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents PanelSearch As System.Windows.Forms.Panel
+    Friend WithEvents MenuItemOutPutTxt As System.Windows.Forms.Button
+    Friend WithEvents ComboBoxPartyFilter As System.Windows.Forms.ComboBox
+    Friend WithEvents ButtonCheckFilterHaveSong As System.Windows.Forms.Button
+    Friend WithEvents ComboBoxGroupsFilter As System.Windows.Forms.ComboBox
+    Friend WithEvents CheckBoxSingerSpaceIsAlike As System.Windows.Forms.CheckBox
+    Friend WithEvents ButtonSongJoinAll As System.Windows.Forms.Button
+    Friend WithEvents ButtonAlikeSongName As System.Windows.Forms.Button
+    Friend WithEvents ComboBoxNdxFilter As System.Windows.Forms.ComboBox
+    Friend WithEvents ButtonXorSel As System.Windows.Forms.Button
+    Friend WithEvents ButtonUnSel As System.Windows.Forms.Button
+    Friend WithEvents ButtonSelAll As System.Windows.Forms.Button
+    Friend WithEvents ButtonFilterSub As System.Windows.Forms.Button
+    Friend WithEvents ButtonUnFilter As System.Windows.Forms.Button
+    Friend WithEvents ButtonFilter As System.Windows.Forms.Button
+    Friend WithEvents LabelFilter As System.Windows.Forms.Label
+    Friend WithEvents TextBoxFilter As System.Windows.Forms.TextBox
+    Friend WithEvents ListBoxFilter As System.Windows.Forms.ListBox
+    Friend WithEvents ComboBoxLangFilter As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPageSource As System.Windows.Forms.TabPage
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents CheckBoxIsMP3G As System.Windows.Forms.CheckBox
+    Friend WithEvents LabelSplitStr As System.Windows.Forms.Label
+    Friend WithEvents LabelColumn4 As System.Windows.Forms.Label
+    Friend WithEvents LabelColumn3 As System.Windows.Forms.Label
+    Friend WithEvents LabelColumn2 As System.Windows.Forms.Label
+    Friend WithEvents LabelColumn1 As System.Windows.Forms.Label
+    Friend WithEvents ButtonAssay As System.Windows.Forms.Button
+    Friend WithEvents CheckBoxIoSearchOption As System.Windows.Forms.CheckBox
+    Friend WithEvents ButtonPathIsLangWord As System.Windows.Forms.Button
+    Friend WithEvents ButtonFileNameIsSongName As System.Windows.Forms.Button
+    Friend WithEvents ButtonFileNameIsNumber As System.Windows.Forms.Button
+    Friend WithEvents LabelSourceAddress As System.Windows.Forms.Label
+    Friend WithEvents LabelSourceType As System.Windows.Forms.Label
+    Friend WithEvents ButtonBrowse As System.Windows.Forms.Button
+    Friend WithEvents TextBoxSource As System.Windows.Forms.TextBox
+    Friend WithEvents TabPageSongEnc As System.Windows.Forms.TabPage
+    Friend WithEvents CheckBoxUseRam As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPageOptionOutput As System.Windows.Forms.TabPage
+    Friend WithEvents ButtonCheckEdit As System.Windows.Forms.Button
+    Friend WithEvents ButtonRunAddSong As System.Windows.Forms.Button
+    Friend WithEvents PanelEdit As System.Windows.Forms.Panel
+    Friend WithEvents LabelEditSingerWarning As System.Windows.Forms.Label
+    Friend WithEvents LabelParty As System.Windows.Forms.Label
+    Friend WithEvents LabelGroups As System.Windows.Forms.Label
+    Friend WithEvents ButtonSingerChange As System.Windows.Forms.Button
+    Friend WithEvents Form1ButtonDelete As System.Windows.Forms.Button
+    Friend WithEvents ButtonSongJoin As System.Windows.Forms.Button
+    Friend WithEvents LabelEditSinger2 As System.Windows.Forms.Label
+    Friend WithEvents LabelEditSinger1 As System.Windows.Forms.Label
+    Friend WithEvents ButtonAutoNumber As System.Windows.Forms.Button
+    Friend WithEvents LabelSongNameLength As System.Windows.Forms.Label
+    Friend WithEvents Form1LabelEditGender As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxNdx As System.Windows.Forms.ComboBox
+    Friend WithEvents Form1LabelEditNumber As System.Windows.Forms.Label
+    Friend WithEvents Form1LabelEditNdx As System.Windows.Forms.Label
+    Friend WithEvents Form1LabelEditLang As System.Windows.Forms.Label
+    Friend WithEvents ComboBoxLang As System.Windows.Forms.ComboBox
+    Friend WithEvents Form1LabelEditSongName As System.Windows.Forms.Label
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel5 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelProgress As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents StatusStrip2 As System.Windows.Forms.StatusStrip
+    Friend WithEvents Form1SongCount As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Form1SongCountValue As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel2 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Form1SongShowCount As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Form1SongShowCountValue As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel4 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelTopIndex As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelTopIndexVal As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel3 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Form1SelectSongCount As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Form1SelectSongCountValue As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelFilePath As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents PanelShowMedia As System.Windows.Forms.Panel
+    Friend WithEvents AxWindowsMediaPlayer1 As AxWMPLib.AxWindowsMediaPlayer
+    Friend WithEvents Splitter2 As System.Windows.Forms.Splitter
+    Friend WithEvents Splitter3 As System.Windows.Forms.Splitter
+    Friend WithEvents PanelShowList As System.Windows.Forms.Panel
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
 End Class

@@ -27,7 +27,7 @@ Partial Public Class Form3AddSong
         My.Application.DoEvents()
 
         TextBoxSource.Text = ModuleBase.App.AddPath(FolderBrowserDialog1.SelectedPath)
-        JkDataView1.RemoveAll()
+        JkDataView1.RemoveAllItem()
         ' Set back to True once loading finishes below.
         MeEnabled = False
 
@@ -153,6 +153,34 @@ Partial Public Class Form3AddSong
         MeEnabled = True
 
     End Sub
+
+    ''' <summary>
+    ''' False disables the panels and the tabs while a batch job works on the list; the window
+    ''' itself stays enabled.
+    ''' </summary>
+    Private Property FormEnabled() As Boolean
+        Get
+            Return PanelShowList.Enabled
+        End Get
+        Set(ByVal value As Boolean)
+            PanelSearch.Enabled = value
+            PanelEdit.Enabled = value
+            TabControl1.Enabled = value
+            PanelShowList.Enabled = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' False disables the whole window while a list loads.
+    ''' </summary>
+    Public Property MeEnabled() As Boolean
+        Get
+            Return Me.Enabled
+        End Get
+        Set(ByVal value As Boolean)
+            Me.Enabled = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Replaces whole grid columns with the loaded data. TmpDataAddToJkView and ShowSelSongData
@@ -601,7 +629,7 @@ Partial Public Class Form3AddSong
         ' in the same order.
         If LangId > -1 AndAlso LangId < ModuleBase.LangNdx.Lang.Count Then
             GroupId = ModuleBase.LangNdx.Lang.Item(LangId).GroupId
-            If GroupId > -1 AndAlso GroupId < ModuleBase.LangNdx.Ndx(True) Then
+            If GroupId > -1 AndAlso GroupId < ModuleBase.LangNdx.Ndx.GroupCount Then
                 ComboBoxNdx.Items.AddRange(ModuleBase.LangNdx.Ndx.GetAllStr(GroupId))
             End If
         End If
@@ -619,7 +647,7 @@ Partial Public Class Form3AddSong
         Groups = ComboBoxGroups.SelectedIndex
         If Groups > -1 AndAlso Groups < ModuleBase.UdbBase.GroupsParty.Lang.Count Then
             PartyId = ModuleBase.UdbBase.GroupsParty.Lang.Item(Groups).GroupId
-            If PartyId > -1 AndAlso PartyId < ModuleBase.UdbBase.GroupsParty.Ndx(True) Then
+            If PartyId > -1 AndAlso PartyId < ModuleBase.UdbBase.GroupsParty.Ndx.GroupCount Then
                 ComboBoxParty.Items.AddRange(ModuleBase.UdbBase.GroupsParty.Ndx.GetAllStr(PartyId))
             End If
         End If

@@ -3,6 +3,38 @@
 ''' routines match on these exact upper-case strings.
 ''' </summary>
 Module Module1
+    ''' <summary>
+    ''' Reads update3.upd beside this program (Path= the folder of the new version, Run= the program
+    ''' to start again), copies every file of that folder into this one, listing each with its size,
+    ''' and starts Run. The updater's own file is not copied over itself while it runs.
+    ''' </summary>
+    Sub Main()
+        Dim TmpPath As String = My.Application.Info.DirectoryPath
+        Dim TmpIni(,) As String = Nothing
+        Dim TmpFiles() As String = Nothing
+        Dim TmpNewPath As String = ""
+        Dim TmpRun As String = ""
+        Dim i As Integer
+
+        For i = 0 To SplitIniStr(LoadTextFile(TmpPath, "update3.upd"), "=", TmpIni)
+            Select Case TmpIni(i, 0).Trim.ToUpper
+                Case "PATH"
+                    TmpNewPath = TmpIni(i, 1).Trim
+                Case "RUN"
+                    TmpRun = TmpIni(i, 1).Trim
+            End Select
+        Next
+
+        For i = 0 To GetFileName(TmpNewPath, "*", TmpFiles) - 1
+            If UCase(TmpFiles(i)) <> "UPDATE3.EXE" Then
+                System.IO.File.Copy(System.IO.Path.Combine(TmpNewPath, TmpFiles(i)), System.IO.Path.Combine(TmpPath, TmpFiles(i)), True)
+                Console.WriteLine(TmpFiles(i) & "  " & BytesToStr(FileLen(System.IO.Path.Combine(TmpPath, TmpFiles(i)))))
+            End If
+        Next
+
+        If TmpRun <> "" Then System.Diagnostics.Process.Start(System.IO.Path.Combine(TmpPath, TmpRun))
+    End Sub
+
     '读取文本内容
     Public Function LoadTextFile(ByVal FilePath As String, ByVal FileName As String) As String
         Dim FilePathName, LoadStr As String

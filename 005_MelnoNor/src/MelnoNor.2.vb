@@ -1667,6 +1667,13 @@ System.ComponentModel.DefaultValue(1)> _
 
     Private IsChangeWidth As Boolean = True
 
+    ''' <summary>
+    ''' The headers take the stored column widths again, e.g. after the list's panel was resized.
+    ''' </summary>
+    Public Sub ReCheckColumnWidth(ByVal TmpSender As Object)
+        ShowColumns()
+    End Sub
+
     Private Sub ShowColumns()
 
         ' While IsChangeWidth is False, width changes caused by rebuilding the headers are not
