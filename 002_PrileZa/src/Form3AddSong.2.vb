@@ -15,7 +15,7 @@ Partial Public Class Form3AddSong
     ''' attr handlers skip their work.
     ''' </summary>
     Private IsEditTextBox As Boolean
-    Public AssayId As List(Of Integer)
+    Public AssayId As New List(Of Integer)
 
     Friend WithEvents ComboBoxGender As System.Windows.Forms.ComboBox
     Friend WithEvents TextBoxNumber As System.Windows.Forms.TextBox
@@ -42,7 +42,7 @@ Partial Public Class Form3AddSong
     Friend WithEvents ComboBoxGroups As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBoxSinger2Country As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBoxSinger1Country As System.Windows.Forms.ComboBox
-    Public WithEvents InputSelectList As ClassInputSelectList
+    Public WithEvents InputSelectList As New ClassInputSelectList
 
     ''' <summary>
     ''' The group index is read before ChangeGroupsToParty runs, so the loop uses the selection as
