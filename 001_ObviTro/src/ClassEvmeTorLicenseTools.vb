@@ -412,11 +412,11 @@ Public Class ClassEvmeTorLicenseTools
         If Password <> "" OrElse TmpFileList.Length > 1 Then
             Dim TmpPass As String
             Dim TmpBox As New ClassInputBox
-            TmpBox.Text_Title = App.Lang.GetLang("Please input the password?")
-            TmpBox.Text_Prompt = App.Lang.GetLang("Please input the password?")
+            TmpBox.Text_Title = App.Lang("Please input the password?")
+            TmpBox.Text_Prompt = App.Lang("Please input the password?")
             TmpBox.Text_InputInfo = ""
-            TmpBox.Text_ButtonOk = App.Lang.GetLang("Confirm")
-            TmpBox.Text_ButtonCancle = App.Lang.GetLang("End")
+            TmpBox.Text_ButtonOk = App.Lang("Confirm")
+            TmpBox.Text_ButtonCancle = App.Lang("End")
             Dim IsOk As Boolean = False
             While IsOk = False
                 If TmpBox.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -429,8 +429,8 @@ Public Class ClassEvmeTorLicenseTools
                         End If
                     Next
                     ClearLicense()
-                    TmpBox.Text_Title = App.Lang.GetLang("Input error, please input again!")
-                    TmpBox.Text_Prompt = App.Lang.GetLang("Input error, please input again!")
+                    TmpBox.Text_Title = App.Lang("Input error, please input again!")
+                    TmpBox.Text_Prompt = App.Lang("Input error, please input again!")
                     TmpErrNum += 1
 
                     If TmpErrNum > 2 Then

@@ -26,7 +26,15 @@ Public Class ClassMouse
         ReSizeLowerRight
         ReSizeUpperLeft
         ReSizeLowerLeft
-
+        ''' <summary>
+        ''' The editor's names for the handles IsReSize returns; each equals the value above it names.
+        ''' </summary>
+        ReSizeTopLeft = ReSizeUpperLeft
+        ReSizeTopCenter = ReSizeTop
+        ReSizeTopRight = ReSizeUpperRight
+        ReSizeBottomLeft = ReSizeLowerLeft
+        ReSizeBottomCenter = ReSizeBottom
+        ReSizeBottomRight = ReSizeLowerRight
 
     End Enum
 

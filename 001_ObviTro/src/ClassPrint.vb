@@ -258,7 +258,8 @@ Public Class ClassPrint
         Dim LocCount As Integer = System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count
         If LocCount > 0 Then
             ReDim _AllPrintName(LocCount - 1)
-            System.Drawing.Printing.PrinterSettings.InstalledPrinters.CopyTo(_AllPrintName, 0)
+            ' Through ICollection: Mono's StringCollection.CopyTo(String(), Integer) throws NotImplementedException.
+            CType(System.Drawing.Printing.PrinterSettings.InstalledPrinters, ICollection).CopyTo(_AllPrintName, 0)
         Else
             _AllPrintName = {}
         End If
@@ -762,6 +763,10 @@ Public Class ClassPrint
     End Sub
 #End Region
 #Region "檔案存取"
+    ''' <summary>
+    ''' The style file being edited: Open and Save As set it, Save writes to it.
+    ''' </summary>
+    Public Property FilePath As String = ""
 
 #Region "存入XML格式檔案"
     Public Sub SaveXml(ByVal PathFileName As String)

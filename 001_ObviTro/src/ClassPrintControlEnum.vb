@@ -170,6 +170,26 @@ Public Class ClassPrintControlEnum
         ''' </summary>
         ''' <remarks></remarks>
         Right = 4
+        ''' <summary>
+        ''' The song table draws a category heading centred in its band.
+        ''' </summary>
+        CenterNone = 5
+        ''' <summary>
+        ''' Drawn centred, like CenterNone.
+        ''' </summary>
+        CenterVertical = 6
+        ''' <summary>
+        ''' Drawn at the left of the band.
+        ''' </summary>
+        LeftNone = 7
+        ''' <summary>
+        ''' Drawn at the right of the band.
+        ''' </summary>
+        RightNone = 8
+        ''' <summary>
+        ''' The characters are spread evenly across the band.
+        ''' </summary>
+        Vertical = 9
     End Enum
     ''' <summary>
     ''' 調整物件大小方式

@@ -77,9 +77,10 @@ Partial Public Class ClassPrintImage
             _ImagePath = value
             If IO.File.Exists(_ImagePath) = True Then
                 _Image = New Bitmap(_ImagePath)
+            ElseIf _ImagePath = "" Then
+                ' An empty or Nothing path means no picture.
+                _Image = Nothing
             Else
-                ' FileInfo throws on an empty or Nothing path. In that case ChangeAutoSize and
-                ' OnChangeValue do not run, and ChangeAttrib reports the error.
                 With New IO.FileInfo(_ImagePath)
                     ' For example, a missing "C:\old\logo.png" is next tried as logo.png in the
                     ' image folder.

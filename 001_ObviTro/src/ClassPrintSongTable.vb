@@ -1801,7 +1801,7 @@ Public Class ClassPrintSongTable
                     If Not TmpValue = "" Then BackColor.RGBHex = TmpValue
                 Case "IsShowBackColor".ToUpper
                     IsShowBackColor = Convert.ToBoolean(TmpValue)
-                Case "BackgroundImagePath".ToUpper
+                Case "BackgroundImageFilePath".ToUpper
                     BackgroundImagePath = TmpValue
                 Case "Location".ToUpper
                     Dim TmpArray() As Integer
@@ -1967,7 +1967,7 @@ Public Class ClassPrintSongTable
                 ResultVal = BackColor.Color
             Case "IsShowBackColor".ToUpper
                 ResultVal = _IsShowBackColor
-            Case "BackgroundImagePath".ToUpper
+            Case "BackgroundImageFilePath".ToUpper
                 ResultVal = BackgroundImagePath
             Case "Location".ToUpper
                 ResultVal = _Location

@@ -5,4 +5,8 @@ Public Enum ClassPrintSongTableDataEnum
     None
     Classify
     Data
+    ''' <summary>
+    ''' The song table draws song rows under this name; it is the same value as Data.
+    ''' </summary>
+    Number = Data
 End Enum

@@ -36,12 +36,12 @@ Partial Public Class FormStyleEdit
     ''' </summary>
     Public Property FilePath(Optional ByVal IsOpenFile As Boolean = False) As String
         Get
-            Return _FilePath
+            Return ViewPrint.FilePath
         End Get
         Set(value As String)
-            _FilePath = value
-            Me.Text = App.Text & " " & App.Version & "   " & _FilePath
-            If IsOpenFile Then LoadFile(_FilePath)
+            ViewPrint.FilePath = value
+            Me.Text = App.Text & " " & App.Version & "   " & ViewPrint.FilePath
+            If IsOpenFile Then LoadFile(ViewPrint.FilePath)
         End Set
     End Property
 
@@ -57,8 +57,8 @@ Partial Public Class FormStyleEdit
 
         FilePath = Me.FilePath()
         CheckHaveSave = False
-        File = New FileInfo(FilePath)
         If FilePath <> "" Then
+            File = New FileInfo(FilePath)
             If File.Exists Then
                 ' Both sides are read as Unicode and trimmed, so that whitespace at the ends alone
                 ' does not count as a change.
@@ -100,11 +100,10 @@ Partial Public Class FormStyleEdit
             ' Yes saves first, No closes without saving, and Cancel keeps the form open.
             iResult = MessageBox.Show(App.Lang("The design after the editor has not been stored yet, store first, leave?"), App.Lang("The design after the editor has not been stored yet, store first, leave?"), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
             If iResult = DialogResult.Yes Then
-                Dim TmpStr As FileInfo = New FileInfo(FilePath())
                 ' With no path, or a directory that is gone, this falls back to Save As.
-                If FilePath() = "" OrElse TmpStr.Directory.Exists = False Then
+                If FilePath() = "" OrElse New FileInfo(FilePath()).Directory.Exists = False Then
                     SaveAs()
-                    If TmpStr.Exists = False Then e.Cancel = True
+                    If System.IO.File.Exists(FilePath()) = False Then e.Cancel = True
                 Else
                     SaveToolStripMenuItem.PerformClick()
                 End If

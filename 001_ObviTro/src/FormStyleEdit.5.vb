@@ -4,7 +4,6 @@ Partial Public Class FormStyleEdit
     ' 選擇資料
     ' 滑鼠
     ' 列印類別
-    Private Property ViewPrint As ClassPrint
 
     ''' <summary>
     ''' IsAttribChange works as a guard: each handler clears it while it writes, and the handlers
@@ -233,7 +232,7 @@ Partial Public Class FormStyleEdit
             OpenFileDialog1.FileName = ""
         End If
         OpenFileDialog1.Multiselect = False
-        OpenFileDialog1.Title = App.Lang.Tran("Open style")
+        OpenFileDialog1.Title = App.Lang("Open style")
         If (OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
             Me.ViewPrint.FilePath = OpenFileDialog1.FileName
             ' Open records the chosen file as FilePath, so a later Save writes back to it.
@@ -274,7 +273,7 @@ Partial Public Class FormStyleEdit
         SaveFileDialog1.FilterIndex = 1
         SaveFileDialog1.OverwritePrompt = True
         SaveFileDialog1.InitialDirectory = BaseVar.PaperStyleDir
-        SaveFileDialog1.Title = App.Lang.Tran("saves new style")
+        SaveFileDialog1.Title = App.Lang("saves new style")
         If (SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
             Me.ViewPrint.FilePath = SaveFileDialog1.FileName
             ViewPrint.SaveXml(Me.ViewPrint.FilePath)
@@ -292,7 +291,7 @@ Partial Public Class FormStyleEdit
             OpenFileDialog1.FileName = ""
         End If
         OpenFileDialog1.Multiselect = False
-        OpenFileDialog1.Title = App.Lang.Tran("Converges style")
+        OpenFileDialog1.Title = App.Lang("Converges style")
         If (OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
             ' Unlike Open, this loads the file without changing FilePath. Save still targets the
             ' previously opened or saved file.

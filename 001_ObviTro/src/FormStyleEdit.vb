@@ -56,7 +56,6 @@ Partial Public Class FormStyleEdit
 
     Dim ControlCopyBuffer As Object = Nothing
 
-    Dim _FilePath As String = ""
     Dim IsAttribChange As Boolean = True
     Dim IsAttribEdit As Boolean = False
 
