@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Column names for the song table, in enum order, so each name's array position equals its enum
-''' value, from Note = 0 to Protect = 24. Reordering or inserting members moves every later index.
+''' value, from Note = 0 to Hot = 25. Reordering or inserting members moves every later index.
 ''' </summary>
 Public Class ClassColumnIndex
     Public Index As ColumnIndexType = ColumnIndexType.Note
@@ -30,6 +30,7 @@ Public Class ClassColumnIndex
         FilePath
         NewDate
         Protect
+        Hot
     End Enum
 
     Private _Count As Integer = 0

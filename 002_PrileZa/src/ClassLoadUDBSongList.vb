@@ -898,7 +898,7 @@ Public Class ClassLoadUDBSongList
     ''' date "0000", and an empty date also becomes "0000". A line starting with "=" is ignored.
     ''' Only the first song with that number gets the date.
     ''' </summary>
-    Private Sub LoadNewSong(ByRef TmpData As ClassSongDataType)
+    Public Sub LoadNewSong(ByRef TmpData As ClassSongDataType)
         Dim TmpFile As String = Drive & "NEWSONGS.TXT"
         Dim TmpStr As String
         If File.Exists(TmpFile) Then
@@ -948,7 +948,7 @@ Public Class ClassLoadUDBSongList
     ''' rank 0. A missing ")" is accepted when the rest is numeric, so "12345(7" gives 7. A
     ''' non-numeric rank stores 0, and a line starting with "(" is ignored.
     ''' </summary>
-    Private Sub LoadHitSong(ByRef TmpData As ClassSongDataType)
+    Public Sub LoadHitSong(ByRef TmpData As ClassSongDataType)
         Dim TmpFile As String = Drive & "HITSONGS.TXT"
         If File.Exists(TmpFile) Then
             Dim TmpStr As String

@@ -306,9 +306,9 @@ Public Class ClassSingerTypeText
 
 		For I = 0 To Max
 			If SingerName(I).Trim <> "" Then
-				TmpText.AppendLine(SingerName(I).Trim)
-				TmpText2.AppendLine(SingerGender(I).Trim)
-				TmpText3.AppendLine(SingerName(I).Trim + " = " + SingerGender(I).Trim)
+				TmpText.Append(SingerName(I).Trim & vbCrLf)
+				TmpText2.Append(SingerGender(I).Trim & vbCrLf)
+				TmpText3.Append(SingerName(I).Trim + " = " + SingerGender(I).Trim & vbCrLf)
 			End If
 		Next
 

@@ -436,6 +436,8 @@ Public Class ClassUdbBase
             Array.Copy(HeadTempResult, 0, Result, StartLen, j1)
             StartLen = StartLen + (SongNamePinyinMaxLen * 2)
             '場次,語系
+            ' The two bytes before them hold the song's hot count (column Hot).
+            Array.Copy(BitConverter.GetBytes(CShort(Val(TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Hot, True, 0)))), 0, Result, StartLen, BytesLen)
             StartLen = StartLen + BytesLen
             ' Assigning these values to a Byte throws if a column holds a value outside 0 to 255.
             Result(StartLen) = TmpJkDataView.SourceItem(i1, 3, True, 0)
@@ -682,6 +684,8 @@ Public Class ClassUdbBase
             StartLen = StartLen + (SongNamePinyinMaxLen * 2)
 
             '場次,語系
+            ' The two bytes before them hold the song's hot count (column Hot).
+            Array.Copy(BitConverter.GetBytes(CShort(Val(TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Hot, True, 0)))), 0, Result, StartLen, BytesLen)
             StartLen = StartLen + BytesLen
             Result(StartLen) = TmpJkDataView.SourceItem(i1, 3, True, 0)
             StartLen = StartLen + 1

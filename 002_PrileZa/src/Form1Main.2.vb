@@ -116,8 +116,10 @@ Partial Public Class Form1Main
         Dim MyStr As String = ModuleBase.App.Ini("IsHdHaveNetwork")
         If MyStr <> "" Then
             ' An empty value keeps the drive's current setting. CBool throws on text that is not a
-            ' boolean.
-            ModuleBase.App.Drive.IsHaveNetWork = CBool(MyStr)
+            ' boolean. The check box carries the setting, so SaveIni writes it back; the drives
+            ' were listed before it was known.
+            CheckBoxIsHdHaveNetwork.Checked = CBool(MyStr)
+            ModuleBase.App.Drive.GetDrives()
         End If
         MyStr = ModuleBase.App.Ini("Form1ViewSearch")
         If MyStr <> "" Then
@@ -192,7 +194,7 @@ Partial Public Class Form1Main
             InputSelectList.Items.SortValue = ModuleBase.BaseVar.BaseSort.Type
         End If
 
-        MyStr = ModuleBase.App.Ini("Language").Trim().ToUpper()
+        MyStr = ModuleBase.App.Ini("Language").Trim()
         If MyStr = "" Then
             ' The language is chosen from the OS UI culture. LCIDs 1028, 3076 and 5124 (Taiwan,
             ' Hong Kong, Macau) map to Traditional Chinese, 4100 and 2052 (Singapore, PRC) map to

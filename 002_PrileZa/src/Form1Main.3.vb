@@ -689,7 +689,7 @@ Partial Public Class Form1Main
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub Form1ButtonHdReNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form1ButtonHdReNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Form1ButtonHdReNew.Click
         ' The form is disabled during the drive scan so the user cannot act on the old drive list
         ' while it is being rebuilt.
         Me.Enabled = False
@@ -698,7 +698,7 @@ Partial Public Class Form1Main
         Me.Enabled = True
     End Sub
 
-    Private Sub Form1CheckBoxIsHdHaveNetwork_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form1CheckBoxIsHdHaveNetwork_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxIsHdHaveNetwork.CheckedChanged
         ' The setting is stored as the text "True" or "False".
         App.Ini("IsHdHaveNetwork") = CType(sender, CheckBox).Checked.ToString
         App.Drive.IsHaveNetWork = CType(sender, CheckBox).Checked

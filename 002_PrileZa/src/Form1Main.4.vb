@@ -54,6 +54,7 @@ Partial Public Class Form1Main
                     JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FileTypeIdStr) = tmpSongType.SongFileTypeIdStr
                     JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FileHave) = tmpSongType.SongFileIsHave
                     JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Protect) = tmpSongType.SongProtect
+                    JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Hot) = tmpSongType.SongHot
                 End If
             End If
             Form1SongCountValue.Text = JkDataView1.RowAllCount
@@ -526,5 +527,66 @@ Partial Public Class Form1Main
     End Sub
     Private Sub ComboBoxLangFilter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxLangFilter.SelectedIndexChanged
 
+    End Sub
+
+    ''' <summary>
+    ''' Shows only the songs alike in name: the same song name and the same singer. With
+    ''' CheckBoxSingerSpaceIsAlike the singers are compared without their spaces.
+    ''' </summary>
+    Private Sub ButtonAlikeSongName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAlikeSongName.Click
+        Dim TmpGroups As New Dictionary(Of String, List(Of Integer))
+        Dim TmpKey As String
+        For TmpIndex As Integer = 0 To JkDataView1.RowCount - 1
+            TmpKey = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Singer, True, "").ToString.Trim.ToUpper
+            If CheckBoxSingerSpaceIsAlike.Checked Then TmpKey = TmpKey.Replace(" ", "")
+            TmpKey = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Name, True, "").ToString.Trim.ToUpper & vbTab & TmpKey
+            If Not TmpGroups.ContainsKey(TmpKey) Then TmpGroups.Add(TmpKey, New List(Of Integer))
+            TmpGroups(TmpKey).Add(JkDataView1.IndexToSourceItemId(TmpIndex))
+        Next
+        JkDataView1.SelectedClear()
+        JkDataView1.DataItem.ShowItemID = TmpGroups.Values.Where(Function(TmpIds) TmpIds.Count > 1).SelectMany(Function(TmpIds) TmpIds).ToArray
+        JkDataView1.ReShowView()
+    End Sub
+
+    ''' <summary>
+    ''' The status bar shows the chosen song's folder; a click copies it for pasting elsewhere.
+    ''' </summary>
+    Private Sub ToolStripStatusLabelFilePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabelFilePath.Click
+        If ToolStripStatusLabelFilePath.Text <> "" Then Clipboard.SetText(ToolStripStatusLabelFilePath.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Loads the new-song dates (NEWSONGS.TXT, "number=date") or the ranking (HITSONGS.TXT,
+    ''' "number(rank)") from the library's UDB folder into the NewDate or Hot column of the songs
+    ''' they name; the next save writes them into the library.
+    ''' </summary>
+    Private Sub ToolStripMenuItemLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemAddDate.Click, ToolStripMenuItemTop.Click
+        If SelectHD = "" OrElse JkDataView1.RowAllCount = 0 Then Exit Sub
+        Dim TmpLoadData As New ClassLoadUDBSongList
+        Dim TmpSongData As New ClassSongDataType
+        TmpLoadData.Drive = App.AddPath(App.AddPath(SelectHD) & UdbBase.UdbFilePath)
+        TmpSongData.ReDimArray(JkDataView1.RowAllCount - 1, False)
+        For TmpIndex As Integer = 0 To JkDataView1.RowAllCount - 1
+            TmpSongData.SongNumber(TmpIndex) = JkDataView1.SourceItem(TmpIndex, ClassColumnIndex.ColumnIndexType.Number, True, "").ToString
+            TmpSongData.SongNewDate(TmpIndex) = JkDataView1.SourceItem(TmpIndex, ClassColumnIndex.ColumnIndexType.NewDate, True, "").ToString
+            TmpSongData.SongHot(TmpIndex) = CInt(Val(JkDataView1.SourceItem(TmpIndex, ClassColumnIndex.ColumnIndexType.Hot, True, 0)))
+        Next
+        If sender Is ToolStripMenuItemAddDate Then
+            TmpLoadData.LoadNewSong(TmpSongData)
+            JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.NewDate) = TmpSongData.SongNewDate
+        Else
+            TmpLoadData.LoadHitSong(TmpSongData)
+            JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Hot) = TmpSongData.SongHot
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The pinyin new songs and singers get: TW or CN, kept in the ini as DefaultPinyin.
+    ''' </summary>
+    Private Sub ToolStripMenuItemDefPinyin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDefPinyinTw.Click, ToolStripMenuItemDefPinyinCn.Click
+        BaseVar.PinyinIsCn = (sender Is ToolStripMenuItemDefPinyinCn)
+        ToolStripMenuItemDefPinyinCn.Checked = BaseVar.PinyinIsCn
+        ToolStripMenuItemDefPinyinTw.Checked = Not BaseVar.PinyinIsCn
+        App.Ini("DefaultPinyin") = If(BaseVar.PinyinIsCn, "CN", "TW")
     End Sub
 End Class

@@ -33,7 +33,7 @@ Partial Public Class Form1Main
                         t = TextBoxFilter.Text
                         If t <> "" Then
                             Select Case FilterIndex
-                                Case 9, 13 '按歌名及歌手过滤时，可由逗号隔开
+                                Case 9, 7 '按歌名及歌手过滤时，可由逗号隔开
                                     ' Terms are trimmed and empty ones dropped. A term with no '*'
                                     ' at either end is wrapped in '*'; one with a '*' at either
                                     ' end is kept as typed. A lone "*" replaces the whole filter
@@ -106,7 +106,7 @@ JumpOut:
                     t = TextBoxFilter.Text
                     If t <> "" Then
                         Select Case FilterIndex
-                            Case 9, 13 '按歌名及歌手过滤时，可由逗号隔开
+                            Case 9, 7 '按歌名及歌手过滤时，可由逗号隔开
                                 ' Same term rules as the main filter: trim, drop empties, wrap in
                                 ' '*' unless an end already has one, and a lone "*" wins.
                                 Dim TmpStrSplit As String() = t.Split(","c)

@@ -752,8 +752,7 @@ Partial Public Class Form1Main
 
                 JkDataView1.TopIndex = SourceIndex
 
-                ' The song number is read here by column name, while FindTextNext reads column 1.
-                Me.ActInfo.Text() = String.Format(App.Lang("FindTextHave"), JkDataView1.Item(SourceIndex, "SongNumber"), tmpFindInfo)
+                Me.ActInfo.Text() = String.Format(App.Lang("FindTextHave"), tmpSongNumber, tmpFindInfo)
 
                 Exit For
 

@@ -7,7 +7,7 @@ Public Class StartTest
     Public Sub StartLoadsLanguageListsAndColumns()
         Dim TmpMain As Form1Main = Program.Main
         Assert.Equal("EN-English", App.Lang.SetLang)
-        Assert.Equal(25, TmpMain.JkDataView1.ColumnCount)
+        Assert.Equal(26, TmpMain.JkDataView1.ColumnCount)
         Assert.True(LangNdx.Lang.Count > 0)
         Assert.True(LangNdx.Ndx.GroupCount > 0)
         Assert.True(TmpMain.ComboBoxLang.Items.Count > 0)
