@@ -900,4 +900,37 @@ Partial Public Class Form1Main
 
 #End Region
 
+#Region "ToolStripMenuItemMakeAppendData 製作灌歌資料"
+
+    ''' <summary>
+    ''' Opens the make-song-data window with every file of the selected songs (column 22 holds each
+    ''' song's files, one full path a line), the song count, the file count and their total size.
+    ''' With no file among the selected songs the window is not opened.
+    ''' </summary>
+    Private Sub ToolStripMenuItemMakeAppendData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemMakeAppendData.Click
+        Dim SelectIndex As Integer
+        Dim TmpFiles As New List(Of String)
+        Dim TmpTotalSize As Long = 0
+
+        For SelectIndex = 0 To JkDataView1.SelectedCount - 1
+            For Each TmpFile As String In Split(CStr(JkDataView1.Item(JkDataView1.SelectIndices(SelectIndex), ClassColumnIndex.ColumnIndexType.FilePath, True, "")), vbCrLf)
+                TmpFile = TmpFile.Trim
+                If TmpFile <> "" Then
+                    TmpFiles.Add(TmpFile)
+                    TmpTotalSize += New IO.FileInfo(TmpFile).Length
+                End If
+            Next
+        Next
+
+        If TmpFiles.Count > 0 Then
+            BaseVar.FmMakeSongDisc.SrcSongPath = TmpFiles.ToArray
+            BaseVar.FmMakeSongDisc.TextBoxSongCount.Text = JkDataView1.SelectedCount.ToString
+            BaseVar.FmMakeSongDisc.TextBoxFileCount.Text = TmpFiles.Count.ToString
+            BaseVar.FmMakeSongDisc.TextBoxTotalSize.Text = MyStr.SizeToStr(TmpTotalSize)
+            BaseVar.FmMakeSongDisc.ShowDialog()
+        End If
+    End Sub
+
+#End Region
+
 End Class

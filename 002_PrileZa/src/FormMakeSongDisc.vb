@@ -10,6 +10,7 @@ Public Class FormMakeSongDisc
 
     Private Sub FormMakeSongDisc_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ToolStripStatusLabelActInfo.Text = ""
+        TextBoxMakeSongDiscPath.Text = BaseVar.FmMakeSongDiscDataPath
     End Sub
 
     Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
@@ -104,11 +105,13 @@ Public Class FormMakeSongDisc
                 ButtonStop.Enabled = False
 
                 ' After a stop the dialog stays open with the flag cleared; OK is returned only
-                ' when every file was copied.
+                ' when every file was copied, and then "Browse Dir" hands the folder to the
+                ' desktop's opener (xdg-open).
                 If IsStop Then
                     IsStop = False
                 Else
                     Me.DialogResult = Windows.Forms.DialogResult.OK
+                    If CheckBoxMakeOkBrowse.Checked Then Process.Start("xdg-open", """" & BaseVar.FmMakeSongDiscDataPath & """")
                 End If
 
             End If
