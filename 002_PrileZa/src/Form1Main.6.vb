@@ -547,7 +547,7 @@ Partial Public Class Form1Main
                 Me.ProgressBarAct.Maximum = SelectRowsCount
                 Me.ProgressBarAct.Visible = True
 
-                TmpText.AppendLine("""編號"",""歌名"",""語別"",""字部"",""調別"",""歌手"",""排行"",""新增日期"",""檔案類型"",""檔案路徑""")
+                TmpText.Append("""編號"",""歌名"",""語別"",""字部"",""調別"",""歌手"",""排行"",""新增日期"",""檔案類型"",""檔案路徑""" & vbCrLf)
 
 
                 For SelectIndex = 0 To SelectRowsCount
@@ -571,17 +571,15 @@ Partial Public Class Form1Main
 
                     TmpPinYin = TmpJkDataView.Item(SourceIndex, 9)
 
-                    ' The date field is always written empty.
-                    TmpDateTime = ""
+                    TmpDateTime = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Hot, True, 0)
 
                     TmpFileType = TmpJkDataView.Item(SourceIndex, 23)
 
-                    'リズムID
-                    TmpRhythm = TmpJkDataView.Item(SourceIndex, 12)
+                    TmpRhythm = TmpJkDataView.Item(SourceIndex, 13)
 
                     TmpSongFileChangPath = TmpJkDataView.Item(SourceIndex, 21)
 
-                    TmpText.AppendLine("""" & _
+                    TmpText.Append("""" & _
                                         TmpChinese & """,""" & _
                                         TmpArtist & """,""" & _
                                         TmpLangSort & """,""" & _
@@ -591,7 +589,7 @@ Partial Public Class Form1Main
                                         TmpDateTime & """,""" & _
                                         TmpFileType & """,""" & _
                                         TmpRhythm & """,""" & _
-                                        TmpSongFileChangPath & """")
+                                        TmpSongFileChangPath & """" & vbCrLf)
 
                 Next
 

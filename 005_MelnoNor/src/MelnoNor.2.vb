@@ -1942,10 +1942,10 @@ System.ComponentModel.DefaultValue(1)> _
 
     ''' <summary>
     ''' The list asks for a new range of rows when it scrolls, so this event is used to report the
-    ''' new top row.
+    ''' new top row. Mono asks before it has laid out a top row, so there may be none yet.
     ''' </summary>
     Private Sub ClassMelnoNor_CacheVirtualItems(ByVal sender As Object, ByVal e As System.Windows.Forms.CacheVirtualItemsEventArgs) Handles ListView1.CacheVirtualItems
-        If ListView1.Items.Count > 0 Then
+        If ListView1.Items.Count > 0 AndAlso ListView1.TopItem IsNot Nothing Then
             RaiseEvent OnTopIndexChange(Me, ListView1.TopItem.Index)
         End If
     End Sub

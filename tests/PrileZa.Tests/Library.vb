@@ -27,7 +27,7 @@ Public Module Library
         Dim TmpDrive As String = Path.Combine(Path.GetTempPath, "drive" & Guid.NewGuid.ToString("N")) & "/"
         Directory.CreateDirectory(TmpDrive)
         GetType(ClassDriveData).GetField("_Name", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(App.Drive.Data(0), TmpDrive)
-        Program.Main.Form1ListBoxHd.Items(0) = TmpDrive
+        Program.Run(Program.Main, "ChangeHdListLang")
         Return TmpDrive
     End Function
 

@@ -41,4 +41,29 @@ Public Module Program
             Throw ex.InnerException
         End Try
     End Function
+
+    ''' <summary>
+    ''' Runs a job that opens modal windows and answers each as its user would, with its accept
+    ''' button or else OK (a file dialog keeps the file name set beforehand). Returns the captions
+    ''' of the message boxes.
+    ''' </summary>
+    Public Function Answering(ByVal TmpJob As Action) As List(Of String)
+        Dim TmpSaid As New List(Of String)
+        Dim TmpTimer As New Timer With {.Interval = 100}
+        AddHandler TmpTimer.Tick, Sub()
+                                      For Each TmpForm As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                          If TmpForm.Modal AndAlso TmpForm.Visible Then
+                                              If TmpForm.GetType.Name = "MessageBoxForm" Then TmpSaid.Add(TmpForm.Text)
+                                              If TmpForm.AcceptButton IsNot Nothing Then TmpForm.AcceptButton.PerformClick() Else TmpForm.DialogResult = DialogResult.OK
+                                          End If
+                                      Next
+                                  End Sub
+        TmpTimer.Start()
+        Try
+            TmpJob()
+        Finally
+            TmpTimer.Dispose()
+        End Try
+        Return TmpSaid
+    End Function
 End Module
