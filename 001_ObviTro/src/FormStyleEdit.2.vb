@@ -352,6 +352,12 @@ Partial Public Class FormStyleEdit
             ViewPrint.SongData.Column(ViewPrint.SongData.ColumnIndex.TwPinyinColumnIndex).Item(Ndx) = "ㄅㄆㄇㄈㄉㄊㄋㄌㄍㄎㄏㄐㄑㄒㄓㄔㄕㄖㄗㄘㄙ一ㄨㄩ"
             ViewPrint.SongData.Column(ViewPrint.SongData.ColumnIndex.DataTypeColumnIndex).Item(Ndx) = ClassPrintSongTableDataEnum.Data
         Next
+        ' The songs PrileZa's print job wrote to Print.mdb take the place of the sample rows; an
+        ' empty table keeps the samples.
+        Dim TmpSampleData As ClassSongData = ViewPrint.SongData
+        ViewPrint.SongData = New ClassSongData With {.SetSqlSource = BaseVar.MdbPath, .SetSqlTable = BaseVar.SongTableName, .SetSqlSort = BaseVar.Sortstr}
+        ViewPrint.LoadSongData()
+        If ViewPrint.SongData.Count <= 0 Then ViewPrint.SongData = TmpSampleData
         ViewPrint.SetPagingAttrib(False, 0, 1, True)
     End Sub
 

@@ -5,9 +5,9 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Brings PrileZa to where its start leaves it once the licence check has passed. Form1_Load ends
-''' the process at the check (no licence file is made), so its steps before the check are taken
-''' here on the program's own main form: the grid columns, the sort and the language
-''' (ChangeLang), then ActOk as after a passed check.
+''' the process at the check (no licence file is made), so it is taken off the program's own main
+''' form and its steps before the check are taken here: the grid columns, the sort and the
+''' language (ChangeLang), then ActOk as after a passed check, and the window is shown.
 ''' </summary>
 Public Module Program
     Private IsStarted As Boolean = False
@@ -17,12 +17,15 @@ Public Module Program
             Dim TmpMain As Form1Main = PrileZa.My.MyProject.Forms.Form1Main
             If Not IsStarted Then
                 IsStarted = True
+                GetType(Form).GetEvent("Load").RemoveEventHandler(TmpMain, [Delegate].CreateDelegate(GetType(EventHandler), TmpMain, "Form1_Load"))
                 For Each TmpName As String In ColumnData.GetColumnNames()
                     TmpMain.JkDataView1.ColumnAdd(TmpName, TypeCode.String, "", Nothing)
                 Next
                 BaseVar.BaseSort.Type = TmpMain.JkDataView1.SortValue
                 Run(TmpMain, "ChangeLang", "EN-English")
                 TmpMain.ActOk = True
+                TmpMain.Show()
+                Application.DoEvents()
             End If
             Return TmpMain
         End Get
