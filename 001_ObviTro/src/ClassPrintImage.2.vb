@@ -30,12 +30,15 @@ Partial Public Class ClassPrintImage
     ''' None keeps Location.
     ''' </summary>
     Protected Sub ChangeAlign(ByVal TmpArea As ClassPrintAreaInfo)
+        ' A printer that reports no printable area (Mono's) aligns against the whole page.
+        Dim TmpWidth As Single = If(TmpArea.Width > 0, TmpArea.Width, TmpArea.PageWidth)
+        Dim TmpHeight As Single = If(TmpArea.Height > 0, TmpArea.Height, TmpArea.PageHeight)
         Dim TmpLeft As Single = TmpArea.Left
-        Dim TmpCenter As Single = TmpArea.Left + (TmpArea.Width - _Size.Width) / 2
-        Dim TmpRight As Single = TmpArea.Left + TmpArea.Width - _Size.Width
+        Dim TmpCenter As Single = TmpArea.Left + (TmpWidth - _Size.Width) / 2
+        Dim TmpRight As Single = TmpArea.Left + TmpWidth - _Size.Width
         Dim TmpTop As Single = TmpArea.Top
-        Dim TmpMiddle As Single = TmpArea.Top + (TmpArea.Height - _Size.Height) / 2
-        Dim TmpBottom As Single = TmpArea.Top + TmpArea.Height - _Size.Height
+        Dim TmpMiddle As Single = TmpArea.Top + (TmpHeight - _Size.Height) / 2
+        Dim TmpBottom As Single = TmpArea.Top + TmpHeight - _Size.Height
         Select Case _Align
             Case ClassPrintControlEnum.ControlAlignType.TopLeft
                 _Location = New Point(CInt(TmpLeft), CInt(TmpTop))

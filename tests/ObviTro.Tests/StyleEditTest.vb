@@ -272,6 +272,8 @@ Public Class StyleEditTest
     Public Sub AlignPlacesTheElementInThePrintableArea()
         Dim Print As New ClassPrint
         Dim Area As RectangleF = Print.PrintDocument1.DefaultPageSettings.PrintableArea
+        ' A printer that reports no printable area (Mono's PDF printer) gives the whole page.
+        If Area.Width = 0 Then Area.Size = Print.PrintDocument1.DefaultPageSettings.Bounds.Size
         Dim Label As New ClassPrintLabel
         Label.Name = "Page Label"
         Label.Text = "1 / 1"

@@ -74,12 +74,19 @@ Public Class LibraryTest
         SingerType.LoadSingerTable(App.Relation & "SingerTable.txt")
         TmpMain.ToolStripMenuItemDefPinyinCn.PerformClick()
         TmpMain.CheckBoxIsHdHaveNetwork.Checked = True
+        ' The Setup menu's sort and language items, as the start builds them.
+        Dim TmpSortName As String = TmpMain.JkDataView1.GetSortNames(2)
+        Program.Run(TmpMain, "Form1MenuSetupSortMode_Click", New ToolStripMenuItem(TmpSortName) With {.Name = TmpSortName}, EventArgs.Empty)
+        Program.Run(TmpMain, "Form1MenuSetupLang_Click", New ToolStripMenuItem("EN-English"), EventArgs.Empty)
+        Assert.Equal(TmpMain.JkDataView1.GetSortValues(2), CInt(TmpMain.JkDataView1.SortValue))
         Program.Run(TmpMain, "Form1Main_FormClosing", TmpMain, New FormClosingEventArgs(CloseReason.UserClosing, False))
         TmpMain.ToolStripMenuItemDefPinyinTw.PerformClick()
         TmpMain.CheckBoxIsHdHaveNetwork.Checked = False
         Dim TmpIni As New ClassIni(App.Ini.IniFile)
         Assert.Equal("CN", TmpIni("DefaultPinyin"))
         Assert.Equal("True", TmpIni("IsHdHaveNetwork"))
+        Assert.Equal(TmpSortName, TmpIni("SortTypeStr"))
+        Assert.Equal("EN-English", TmpIni("Language"))
         Dim TmpSingers As New ClassSingerTypeText
         Assert.Equal("F", TmpSingers.GetSingerGender("a"))
         Assert.Equal("M", TmpSingers.GetSingerGender("b"))
