@@ -13,12 +13,6 @@ Public Class BrowseTest
         Return TmpDrive
     End Function
 
-    Private Shared Sub Click(ByVal TmpIndex As Integer)
-        Program.Main.JkDataView1.SelectedClear()
-        Program.Main.JkDataView1.Selected(TmpIndex)
-        Program.Main.JkDataView1.SelectIndex = TmpIndex
-    End Sub
-
     <Fact>
     Public Sub FilterSubFilterAndShowAll()
         OpenLibrary()
@@ -98,7 +92,7 @@ Public Class BrowseTest
         Dim TmpFile As String = TmpDrive & "Songs/FF/10/FF1002.MPG"
         Directory.CreateDirectory(Path.GetDirectoryName(TmpFile))
         File.WriteAllBytes(TmpFile, New Byte() {0, 0, 1, &HBA})
-        Click(1)
+        SelectRows(1)
         Assert.Equal("甜蜜蜜", TmpMain.TextBoxSongName.Text)
         Assert.Equal("鄧麗君", TmpMain.TextBoxSinger1.Text)
         Assert.Equal(Path.GetFullPath(TmpFile), Path.GetFullPath(TmpMain.AxWindowsMediaPlayer1.URL.Replace("\", "/")))

@@ -20,14 +20,6 @@ Public Class EditTest
         Return TmpFile
     End Function
 
-    Private Shared Sub SelectRows(ByVal ParamArray TmpIndexes() As Integer)
-        Program.Main.JkDataView1.SelectedClear()
-        For Each TmpIndex As Integer In TmpIndexes
-            Program.Main.JkDataView1.Selected(TmpIndex)
-        Next
-        Program.Main.JkDataView1.SelectIndex = TmpIndexes(0)
-    End Sub
-
     <Fact>
     Public Sub AnAppendLibraryKeepsItsSongsAndSingers()
         Dim TmpDrive As String = MakeDrive()

@@ -90,4 +90,15 @@ Public Module Library
         Next
         Return String.Join(",", TmpTexts)
     End Function
+
+    ''' <summary>
+    ''' Selects rows of the main list as clicks do; the first is the row clicked last.
+    ''' </summary>
+    Public Sub SelectRows(ByVal ParamArray TmpIndexes() As Integer)
+        Program.Main.JkDataView1.SelectedClear()
+        For Each TmpIndex As Integer In TmpIndexes
+            Program.Main.JkDataView1.Selected(TmpIndex)
+        Next
+        Program.Main.JkDataView1.SelectIndex = TmpIndexes(0)
+    End Sub
 End Module
