@@ -44,7 +44,8 @@ Public Class ClassAviTools
         Else
             If IsShowProgressForm Then ShowProgressForm()
             Try
-                Dim TmpInfo As New ProcessStartInfo(ConvertExe, "-y -loglevel error -i """ & PathFullAvi & """ -map 0:v:0 -map 0:a? -c:v libx264 -c:a aac -f mp4 """ & PathFullMP4 & """")
+                ' The program's backslash paths reach ffmpeg in the system's own form.
+                Dim TmpInfo As New ProcessStartInfo(ConvertExe, "-y -loglevel error -i """ & PathFullAvi.Replace("\"c, Path.DirectorySeparatorChar) & """ -map 0:v:0 -map 0:a? -c:v libx264 -c:a aac -f mp4 """ & PathFullMP4.Replace("\"c, Path.DirectorySeparatorChar) & """")
                 TmpInfo.UseShellExecute = False
                 TmpInfo.CreateNoWindow = True
                 TmpInfo.RedirectStandardError = True

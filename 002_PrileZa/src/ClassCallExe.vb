@@ -30,7 +30,8 @@ Public Class ClassCallExe
         ' A program named without its folder ("lame.exe") is found on the PATH by its plain name.
         Dim TmpExe As String = ExeFullPath
         If Not File.Exists(TmpExe) AndAlso Path.GetDirectoryName(TmpExe) = "" Then TmpExe = Path.GetFileNameWithoutExtension(TmpExe)
-        Dim TmpInfo As New ProcessStartInfo(TmpExe, Options & " """ & InFile & """ """ & OutFile & """")
+        ' The program's backslash paths reach the outside program in the system's own form.
+        Dim TmpInfo As New ProcessStartInfo(TmpExe, Options & " """ & InFile.Replace("\"c, Path.DirectorySeparatorChar) & """ """ & OutFile.Replace("\"c, Path.DirectorySeparatorChar) & """")
         TmpInfo.UseShellExecute = False
         TmpInfo.CreateNoWindow = True
         TmpInfo.RedirectStandardOutput = Not IsOutputInError

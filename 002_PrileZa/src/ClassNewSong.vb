@@ -31,9 +31,9 @@ Public Class ClassNewSong
     End Sub
     Public Sub Add(ByVal TmpNumber As String, ByVal TmpDate As String)
         TmpNumber = TmpNumber.Trim : TmpDate = TmpDate.Trim
-        ' Dates must pass IsDate. A number already in the list has its date replaced rather than
-        ' being added twice.
-        If TmpNumber <> "" AndAlso TmpDate <> "" AndAlso IsDate(TmpDate) Then
+        ' Dates are numeric yyMM stamps, as the library's date column holds them. A number already in
+        ' the list has its date replaced rather than being added twice.
+        If TmpNumber <> "" AndAlso TmpDate <> "" AndAlso IsNumeric(TmpDate) Then
             Dim TmpIndex As Integer = -1
             If Count > 0 Then TmpIndex = Array.IndexOf(Number, TmpNumber)
             If TmpIndex > -1 Then
@@ -107,7 +107,7 @@ Public Class ClassNewSong
                 ' well as in the file.
                 Array.Sort(AddDate, Number, New ClassMySortReverserStr)
                 For I = 0 To TmpMaxIndex
-                    TmpBuilder.AppendLine(Number(I) & "=" & AddDate(I))
+                    TmpBuilder.Append(Number(I) & "=" & AddDate(I) & vbCrLf)
                 Next
                 Dim TmpFile As New StreamWriter(TmpPath, False, Encoding.Default)
                 TmpFile.Write(TmpBuilder.ToString)

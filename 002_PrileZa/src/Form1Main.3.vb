@@ -600,6 +600,10 @@ Partial Public Class Form1Main
         AboutFm.ShowDialog()
     End Sub
 
+    Private Sub Form1ToolStripMenuItemAddSong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Form1ToolStripMenuItemAddSong.Click
+        AddSongFm.ShowDialog(Me)
+    End Sub
+
     Private Sub CheckKey(Optional ByVal TmpReInput As Boolean = False)
         ' 取回安全碼
         Dim SnString As String = ""

@@ -77,7 +77,7 @@ Partial Public Class Form3AddSong
             Dim NewPartyNdxId As Integer = 0
             ' A party index outside the group's list leaves the party id at 0.
             If NewPartyNdxIndex < UdbBase.GroupsParty.Ndx.Group(NewGroupNdxNdxId).Count Then
-                NewPartyNdxId = LangNdx.Ndx.Group(NewGroupNdxNdxId).Item(NewPartyNdxIndex).Id
+                NewPartyNdxId = UdbBase.GroupsParty.Ndx.Group(NewGroupNdxNdxId).Item(NewPartyNdxIndex).Id
             End If
             Dim SelectCount As Integer = JkDataView1.SelectedCount - 1
             If SelectCount >= 0 AndAlso InputChange Then
@@ -112,7 +112,7 @@ Partial Public Class Form3AddSong
     ''' selection order. Results are zero-padded to the typed length. "007" over three rows gives
     ''' 007, 008, 009. A number longer than the typed width is kept whole.
     ''' </summary>
-    Private Sub ButtonAutoNumber_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonAutoNumber_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAutoNumber.Click
         If JkDataView1.SelectedCount > 1 AndAlso InputChange Then
             Dim SelectedCount As Integer = JkDataView1.SelectedCount - 1
             Dim NumLen As Integer = TextBoxNumber.Text.Trim.Length

@@ -10,7 +10,7 @@ Partial Public Class Form3AddSong
     ''' Writes one singer pair to every selected row; the form stays disabled meanwhile because
     ''' DoEvents lets other UI events run.
     ''' </summary>
-    Private Sub ButtonSingerChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonSingerChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSingerChange.Click
         Dim SelectedCount As Integer = JkDataView1.SelectedCount
         If SelectedCount > 0 Then
             Me.MeEnabled = False
@@ -187,7 +187,7 @@ Partial Public Class Form3AddSong
         End If
     End Sub
 
-    Private Sub PanelShowList_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PanelShowList_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelShowList.Resize
         JkDataView1.ReCheckColumnWidth(Nothing)
     End Sub
 

@@ -24,7 +24,7 @@ Partial Public Class Form3AddSong
     ''' Imports every selected row: checks it, converts or copies its files into the song folder,
     ''' then adds or updates the catalogue entry. The library is saved once at the end.
     ''' </summary>
-    Private Sub ButtonRunAddSong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonRunAddSong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonRunAddSong.Click
         InputChange = False
 
         Dim IsChangeEnc As Boolean
@@ -97,6 +97,8 @@ Partial Public Class Form3AddSong
             End If
 
             str2 = My.Forms.Form1Main.SelectHD
+            NewSongData = New ClassNewSong(str2)
+            NewSongData.LoadNewSongData()
             Dim newClassUdbSongFileType As New ClassElriliaSongFileType
             Dim is_have_add As Boolean = False
             Dim MsgStr As New Text.StringBuilder
@@ -244,6 +246,7 @@ Partial Public Class Form3AddSong
 
                                     Select Case TmpFileType
                                         Case ".DAT"
+                                            TmpAddString = TmpSongPath & TmpIdStr & "." & newClassUdbSongFileType.MPG.FileExtension(If(TmpIsEncExtStr, 1, 0))
                                             TmpLogic = RunGetMpeg(TmpSplitStr(l), TmpAddString, "", TmpIsEncExtStr)
                                             If TmpLogic <> 0 Then
                                                 TmpMsgStr = TmpMsgStr & ModuleBase.App.Lang("DatToMpgErrorNum") & TmpLogic.ToString & ","
@@ -252,9 +255,12 @@ Partial Public Class Form3AddSong
                                                 ' processes the song's remaining files, and files
                                                 ' already written stay in the song folder.
                                                 TmpFoundFlag = 99999
+                                            Else
+                                                newClassUdbSongFileType.TypeIdToClassType(newClassUdbSongFileType.MPG.ID, False)
                                             End If
                                         Case ".BIN"
                                             If ModuleBase.App.License.IsSupperMp3G Then
+                                                TmpAddString = TmpSongPath & TmpIdStr & "." & newClassUdbSongFileType.MP3.FileExtension(If(TmpIsEncExtStr, 1, 0))
                                                 TmpLogic = RunBin2MP3G(TmpSplitStr(l), TmpAddString, TmpIsEncExtStr)
                                                 If TmpLogic <> 0 Then
                                                     TmpMsgStr = TmpMsgStr & ModuleBase.App.Lang("BinToMp3gErrorNum") & TmpLogic.ToString & ","
@@ -266,6 +272,7 @@ Partial Public Class Form3AddSong
                                                     newClassUdbSongFileType.TypeIdToClassType(newClassUdbSongFileType.MP3.ID, False)
                                                 End If
                                             Else
+                                                TmpAddString = TmpSongPath & TmpIdStr & "." & newClassUdbSongFileType.CDG.FileExtension(If(TmpIsEncExtStr, 1, 0))
                                                 TmpLogic = RunBin2DiscCDG(TmpSplitStr(l), TmpAddString, TmpIsEncExtStr)
                                                 If TmpLogic <> 0 Then
                                                     TmpMsgStr = TmpMsgStr & ModuleBase.App.Lang("BinToCdgErrorNum") & TmpLogic.ToString & ","
@@ -288,7 +295,7 @@ Partial Public Class Form3AddSong
                                                 TmpMsgStr = TmpMsgStr & ModuleBase.App.Lang(TmpAviMsg) & TmpLogic.ToString & ","
                                                 TmpFoundFlag = 99999
                                             End If
-                                        Case ".MPG", ".MPEG", ".DVD", ".VCD", ".CDG", ".MP4", ".MIDI", "UBT"
+                                        Case ".MPG", ".MPEG", ".DVD", ".VCD", ".CDG", ".MP4", ".MIDI", ".UBT"
                                             '----------TmpIsEncExtStr = True，加密--------------------
                                             '-----------TmpIsEncExtStr = False，未加密，變更編碼
                                             If TmpIsEncExtStr Then

@@ -6,13 +6,25 @@ Partial Public Class Form3AddSong
     Friend WithEvents GroupBoxSelectSrcEnc As System.Windows.Forms.GroupBox
     Friend WithEvents CheckBoxAutoAssayFileName As System.Windows.Forms.CheckBox
 
-    Private Sub Form1ButtonDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' Shows the saved split string and "Auto Analysis" choice and offers the licence's old code as
+    ''' the source code of re-encoding; from then on the choices are saved.
+    ''' </summary>
+    Private Sub Form3AddSong_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        TextBoxSplitStr.Text = My.Settings.AddSongSplitStr
+        If App.Ini("Auto Analysis") <> "" Then CheckBoxAutoAssayFileName.Checked = CBool(App.Ini("Auto Analysis"))
+        OldCodeValue = New Integer() {App.License.OldEncCode}
+        ComboBoxOldCodeName.Items.Add(App.License.Text)
+        ActOk = True
+    End Sub
+
+    Private Sub Form1ButtonDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Form1ButtonDelete.Click
         Dim count As Integer = JkDataView1.SelectedCount
         If count > 0 Then
             Call JkDataView1.RemoveSelect()
         End If
     End Sub
-    Private Sub CheckBoxChangeEnc_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxChangeEnc_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxChangeEnc.CheckedChanged
         If CheckBoxChangeEnc.Checked = True Then
             GroupBoxSelectSrcEnc.Enabled = True
         Else
@@ -20,27 +32,27 @@ Partial Public Class Form3AddSong
         End If
     End Sub
 
-    Private Sub TextBoxSplitStr_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBoxSplitStr_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxSplitStr.TextChanged
         ' Saved trimmed on every keystroke.
         My.Settings.AddSongSplitStr = TextBoxSplitStr.Text.Trim
         Call My.Settings.Save()
     End Sub
 
-    Private Sub CheckBoxAutoAssayFileName_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ' Until ActOk is true only the in-memory flag changes and the ini file is left alone.
+    Private Sub CheckBoxAutoAssayFileName_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxAutoAssayFileName.CheckedChanged
+        ' Until the window has loaded the saved choice, only the in-memory flag changes.
         If ActOk = True Then
             Call App.Ini.setKey("Auto Analysis", CheckBoxAutoAssayFileName.Checked)
         End If
         BaseVar.Assay.IsAutoAssay = CheckBoxAutoAssayFileName.Checked
     End Sub
 
-    Private Sub CheckBoxIsMP3G_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxIsMP3G_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxIsMP3G.CheckedChanged
     End Sub
 
-    Private Sub CheckBoxIoSearchOption_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxIoSearchOption_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxIoSearchOption.CheckedChanged
     End Sub
 
-    Private Sub CheckBoxIsDelOldSong_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxIsDelOldSong_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxIsDelOldSong.CheckedChanged
     End Sub
 
     ''' <summary>
@@ -48,7 +60,7 @@ Partial Public Class Form3AddSong
     ''' column 1, and with "X" when it is not. Nothing runs unless the main list has rows and
     ''' something is selected here.
     ''' </summary>
-    Private Sub ButtonCheckFilterHaveSong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonCheckFilterHaveSong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCheckFilterHaveSong.Click
         Dim IDandName: Dim SelctID() As Integer
         IDandName = Form1Main.JkDataView1.ColumnAllItemS(1) : SelctID = JkDataView1.SelectIndices
         Dim m0 As Boolean '結果
@@ -86,7 +98,7 @@ Partial Public Class Form3AddSong
         End If
     End Sub
 
-    Private Sub MenuItemOutPutTxt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItemOutPutTxt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemOutPutTxt.Click
         FormEnabled = False
         Form1Main.OutPutTxtFile(JkDataView1)
         FormEnabled = True

@@ -5,7 +5,7 @@ Imports PrileZa.ModuleFile
 Partial Public Class Form3AddSong
     Inherits System.Windows.Forms.Form
 
-    Private Sub ButtonBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonBrowse.Click
         '载入曲库搜索模式	
         ComboboxAssayColumn2ClassAssay()
 
@@ -222,33 +222,37 @@ Partial Public Class Form3AddSong
     End Sub
 
     '======================================================
-    Private Sub ButtonSelAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonSelAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSelAll.Click
         Me.JkDataView1.SelectedAll()
     End Sub
 
     '======================================================
-    Private Sub ButtonXorSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonXorSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonXorSel.Click
         Me.JkDataView1.SelectedReverse(True)
     End Sub
 
     '======================================================
-    Private Sub ButtonUnSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonUnSel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUnSel.Click
         Me.JkDataView1.SelectedClear()
     End Sub
 
     '======================================================
-    Private Sub JkDataView1_Load(ByVal sender As Object, ByVal e As System.EventArgs)
-
+    Private Sub JkDataView1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles JkDataView1.Load
+        ' The list takes the main list's columns: the loaders, the edits and the import address them
+        ' by the same indices.
+        For Each TmpName As String In ModuleBase.ColumnData.GetColumnNames()
+            JkDataView1.ColumnAdd(TmpName, TypeCode.String, "", Nothing)
+        Next
     End Sub
 
     '======================================================
-    Private Sub JkDataView1_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub JkDataView1_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles JkDataView1.DragEnter
         '这应该是允许将文件拖放到控件上 
         e.Effect = DragDropEffects.All
     End Sub
 
     '======================================================
-    Private Sub JkDataView1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub JkDataView1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles JkDataView1.DragDrop
         '这里就是拖放后的处理了。你可以验证拖放的文件是否符合要求
         '并显示结果
         Dim aFiles As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
@@ -379,23 +383,23 @@ Partial Public Class Form3AddSong
 
     End Sub
 
-    Private Sub JkDataView1_OnRowAllCountChange(ByVal Sender As Object, ByVal NewAllCount As Integer)
+    Private Sub JkDataView1_OnRowAllCountChange(ByVal Sender As Object, ByVal NewAllCount As Integer) Handles JkDataView1.OnRowAllCountChange
         Form1SongCountValue.Text = JkDataView1.RowAllCount
         Form1SongShowCountValue.Text = JkDataView1.RowCount
         Form1SelectSongCountValue.Text = CStr(0)
     End Sub
 
-    Private Sub JkDataView1_OnRowCountChange(ByVal Sender As Object, ByVal NewCount As Integer)
+    Private Sub JkDataView1_OnRowCountChange(ByVal Sender As Object, ByVal NewCount As Integer) Handles JkDataView1.OnRowCountChange
         Form1SongCountValue.Text = JkDataView1.RowAllCount
         Form1SongShowCountValue.Text = JkDataView1.RowCount
         Form1SelectSongCountValue.Text = CStr(0)
     End Sub
 
-    Private Sub JkDataView1_OnTopIndexChange(ByVal sender As Object, ByVal TmpTopIndex As Integer)
+    Private Sub JkDataView1_OnTopIndexChange(ByVal sender As Object, ByVal TmpTopIndex As Integer) Handles JkDataView1.OnTopIndexChange
         ToolStripStatusLabelTopIndexVal.Text = JkDataView1.TopIndex
     End Sub
 
-    Private Sub JkDataView1_OnSelectChange(ByVal Sender As Object, ByVal SelectIndex As Integer)
+    Private Sub JkDataView1_OnSelectChange(ByVal Sender As Object, ByVal SelectIndex As Integer) Handles JkDataView1.OnSelectChange
         '///其它说明 : Jkdataview1选择后的操作.
 
         Jkdataview1_Select_Click()
@@ -653,7 +657,7 @@ Partial Public Class Form3AddSong
         End If
 
     End Sub
-    Private Sub ComboBoxLang_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboBoxLang_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxLang.SelectedIndexChanged
 
         Dim TmpListIndex As Integer = ComboBoxLang.SelectedIndex
         Dim TmpLangIndex As Integer
@@ -692,7 +696,7 @@ Partial Public Class Form3AddSong
 
     End Sub
 
-    Private Sub ComboBoxNdx_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboBoxNdx_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxNdx.SelectedIndexChanged
 
         Dim TmpListIndex, TmpLangIndex As Integer
         Dim LastIndex As Integer
