@@ -84,7 +84,7 @@ Partial Public Class Form3AddSong
                     If Row <> "" Then
                         ' Exact, case-sensitive match against the main list values, which are not
                         ' trimmed.
-                        If Array.IndexOf(Of String)(IDandName, Row) > -1 Then
+                        If Array.IndexOf(IDandName, Row) > -1 Then
                             ColName = "O"
                         Else : ColName = "X"
                         End If

@@ -1,0 +1,241 @@
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+
+''' <summary>
+''' The add-songs window: its sources, the file-name parsing, the conversions and the import into a
+''' library.
+''' </summary>
+Public Class AddSongTest
+
+    Private Shared Function AddSongFm() As Form3AddSong
+        Return CType(GetType(Form1Main).GetField("AddSongFm", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Program.Main), Form3AddSong)
+    End Function
+
+    ''' <summary>
+    ''' Opens the add-songs window from the main window's menu and runs TmpJob in it. The window is
+    ''' modal, so the job runs from a timer once the window shows, and then closes it.
+    ''' </summary>
+    Private Shared Sub InAddSongWindow(ByVal TmpJob As Action(Of Form3AddSong))
+        Dim TmpFm As Form3AddSong = AddSongFm()
+        Dim TmpError As ExceptionDispatchInfo = Nothing
+        Dim TmpTimer As New Timer With {.Interval = 10}
+        AddHandler TmpTimer.Tick, Sub(s, e)
+                                      If Not TmpFm.Visible Then Return
+                                      TmpTimer.Stop()
+                                      Try
+                                          TmpJob(TmpFm)
+                                      Catch ex As Exception
+                                          TmpError = ExceptionDispatchInfo.Capture(ex)
+                                      End Try
+                                      TmpFm.Close()
+                                  End Sub
+        TmpTimer.Start()
+        Program.Main.Form1ToolStripMenuItemAddSong.PerformClick()
+        TmpTimer.Dispose()
+        If TmpError IsNot Nothing Then TmpError.Throw()
+    End Sub
+
+    Private Shared Function NewDir() As String
+        Dim TmpDir As String = Path.Combine(Path.GetTempPath, "AddSong" & Guid.NewGuid.ToString("N")) & "/"
+        Directory.CreateDirectory(TmpDir)
+        Return TmpDir
+    End Function
+
+    ''' <summary>
+    ''' Drops files on the list and parses their names as number, song name and singers.
+    ''' </summary>
+    Private Shared Sub DropFiles(ByVal Fm As Form3AddSong, ByVal ParamArray TmpFiles() As String)
+        Fm.ComboBoxColumn1.SelectedIndex = 0
+        Fm.ComboBoxColumn2.SelectedIndex = 1
+        Fm.ComboBoxColumn3.SelectedIndex = 2
+        Fm.JkDataView1.RemoveAllItem()
+        Dim TmpData As New DataObject(DataFormats.FileDrop, TmpFiles)
+        Program.Run(Fm, "JkDataView1_DragDrop", Fm.JkDataView1, New DragEventArgs(TmpData, 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
+    End Sub
+
+    <Fact>
+    Public Sub DroppedFileNamesAreParsedIntoNumberNameAndSingers()
+        Dim TmpDir As String = NewDir()
+        File.WriteAllBytes(TmpDir & "12345_月亮_歌手甲&歌手乙.MPG", {0})
+        File.WriteAllBytes(TmpDir & "notes.txt", {0})
+        InAddSongWindow(Sub(Fm)
+                            DropFiles(Fm, TmpDir & "12345_月亮_歌手甲&歌手乙.MPG", TmpDir & "notes.txt")
+                            Assert.Equal(1, Fm.JkDataView1.RowAllCount)
+                            Assert.Equal("12345", Fm.JkDataView1.Item(0, 1, True, ""))
+                            Assert.Equal("月亮", Fm.JkDataView1.Item(0, 7, True, ""))
+                            Assert.Equal("歌手甲&歌手乙", Fm.JkDataView1.Item(0, 9, True, ""))
+                            Assert.Equal("8", Fm.JkDataView1.Item(0, 12, True, ""))
+                        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SongListTxtInCodePage950GivesSongsWithLanguageIndexAndSinger()
+        Dim TmpDir As String = NewDir()
+        File.WriteAllText(TmpDir & "SongList.Txt", "SONGLIST" & vbCrLf & "12345M\國語\二字部\月亮_歌手甲.MPG" & vbCrLf, Text.Encoding.GetEncoding(950))
+        Dim TmpLoad As New ClassLoadUDBSongList With {.Drive = TmpDir}
+        Dim TmpData As ClassSongDataType = TmpLoad.LoadSongList(UdbBase.SingerData, BaseVar.PinyinIsCn, False, Nothing, True)
+        Assert.Equal(1, TmpData.SongCount)
+        Assert.Equal("12345", TmpData.SongNumber(0))
+        Assert.Equal("月亮", TmpData.SongName(0))
+        Assert.Equal("歌手甲", TmpData.SongSinger(0))
+        Assert.Equal({1, 2}, {CInt(TmpData.SongLang(0)), CInt(TmpData.SongNdx(0))})
+        Assert.Equal(TmpDir & "國語\二字部\月亮_歌手甲.MPG", TmpData.SongFilePathName(0))
+    End Sub
+
+    ''' <summary>
+    ''' Writes a one-sheet .xlsx (a zip of XML with inline strings) holding the rows.
+    ''' </summary>
+    Private Shared Sub WriteXlsx(ByVal TmpFile As String, ByVal ParamArray TmpRows()() As String)
+        Dim TmpSheet As New Text.StringBuilder("<worksheet xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main""><sheetData>")
+        For R As Integer = 0 To TmpRows.Length - 1
+            TmpSheet.Append("<row r=""" & (R + 1) & """>")
+            For C As Integer = 0 To TmpRows(R).Length - 1
+                TmpSheet.Append("<c r=""" & ChrW(65 + C) & (R + 1) & """ t=""inlineStr""><is><t>" & TmpRows(R)(C) & "</t></is></c>")
+            Next
+            TmpSheet.Append("</row>")
+        Next
+        TmpSheet.Append("</sheetData></worksheet>")
+        Dim TmpRel As String = "<Relationships xmlns=""http://schemas.openxmlformats.org/package/2006/relationships""><Relationship Id=""rId1"" Type=""http://schemas.openxmlformats.org/officeDocument/2006/relationships/{0}"" Target=""{1}""/></Relationships>"
+        Dim TmpParts As New Dictionary(Of String, String) From {
+            {"[Content_Types].xml", "<Types xmlns=""http://schemas.openxmlformats.org/package/2006/content-types""><Default Extension=""rels"" ContentType=""application/vnd.openxmlformats-package.relationships+xml""/><Default Extension=""xml"" ContentType=""application/xml""/><Override PartName=""/xl/workbook.xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml""/><Override PartName=""/xl/worksheets/sheet1.xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml""/></Types>"},
+            {"_rels/.rels", String.Format(TmpRel, "officeDocument", "xl/workbook.xml")},
+            {"xl/workbook.xml", "<workbook xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main"" xmlns:r=""http://schemas.openxmlformats.org/officeDocument/2006/relationships""><sheets><sheet name=""Sheet1"" sheetId=""1"" r:id=""rId1""/></sheets></workbook>"},
+            {"xl/_rels/workbook.xml.rels", String.Format(TmpRel, "worksheet", "worksheets/sheet1.xml")},
+            {"xl/worksheets/sheet1.xml", TmpSheet.ToString}}
+        Using TmpZip As New IO.Compression.ZipArchive(File.Create(TmpFile), IO.Compression.ZipArchiveMode.Create)
+            For Each TmpPart As KeyValuePair(Of String, String) In TmpParts
+                Using TmpWriter As New StreamWriter(TmpZip.CreateEntry(TmpPart.Key).Open)
+                    TmpWriter.Write(TmpPart.Value)
+                End Using
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SonglistXlsxIsReadThroughOleDbByColumn()
+        Dim TmpDir As String = NewDir()
+        File.WriteAllBytes(TmpDir & "rain.MPG", {0})
+        WriteXlsx(TmpDir & "songlist.xlsx",
+                  {"No", "Key", "Lang", "Ndx", "Groups", "Party", "Name", "PY", "S1", "S1PY", "S1Key", "S1Cty", "S2", "S2PY", "S2Key", "S2Cty", "File"},
+                  {"54321", "F", "台語", "三字部", "流行", "情歌", "雨夜花", "", "歌手丙", "", "F", "", "", "", "", "", "rain.MPG"})
+        Dim TmpLoad As New ClassLoadUDBSongList With {.Drive = TmpDir}
+        Dim TmpData As ClassSongDataType = TmpLoad.LoadExcelXls(UdbBase.SingerData, BaseVar.PinyinIsCn)
+        Assert.Equal(1, TmpData.SongCount)
+        Assert.Equal("54321", TmpData.SongNumber(0))
+        Assert.Equal("雨夜花", TmpData.SongName(0))
+        Assert.Equal("歌手丙", TmpData.SongSinger(0))
+        Assert.Equal({2, 3, 1, 1}, {CInt(TmpData.SongLang(0)), CInt(TmpData.SongNdx(0)), CInt(TmpData.Groups(0)), CInt(TmpData.Party(0))})
+        Assert.Equal(TmpDir & "rain.MPG", TmpData.SongFilePathName(0))
+    End Sub
+
+    ''' <summary>
+    ''' A VCD track: a 44-byte RIFF/CDXA header, then sectors of 24 + 2324 + 4 bytes whose data
+    ''' starts with an MPEG pack header. Returns the MPEG the sectors hold.
+    ''' </summary>
+    Private Shared Function MakeDat(ByVal TmpFile As String, ByVal TmpSectors As Integer) As Byte()
+        Dim TmpBytes(44 + TmpSectors * 2352 - 1) As Byte
+        Dim TmpMpeg(TmpSectors * 2324 - 1) As Byte
+        Text.Encoding.ASCII.GetBytes("RIFF").CopyTo(TmpBytes, 0)
+        Text.Encoding.ASCII.GetBytes("CDXAfmt ").CopyTo(TmpBytes, 8)
+        For I As Integer = 0 To TmpSectors - 1
+            Dim TmpData() As Byte = New Byte() {0, 0, 1, &HBA}.Concat(Enumerable.Repeat(CByte(I + 7), 2320)).ToArray
+            TmpData.CopyTo(TmpBytes, 44 + I * 2352 + 24)
+            TmpData.CopyTo(TmpMpeg, I * 2324)
+        Next
+        File.WriteAllBytes(TmpFile, TmpBytes)
+        Return TmpMpeg
+    End Function
+
+    <Fact>
+    Public Sub VcdDatIsListedAndItsSectorsBecomeAnMpeg()
+        Dim TmpDir As String = NewDir()
+        Directory.CreateDirectory(TmpDir & "MPEGAV")
+        Directory.CreateDirectory(TmpDir & "out")
+        Dim TmpMpeg() As Byte = MakeDat(TmpDir & "MPEGAV/AVSEQ01.DAT", 2)
+        Dim TmpData As ClassSongDataType = New ClassLoadUDBSongList().LoadVCDFileList(TmpDir)
+        Assert.Equal(1, TmpData.SongCount)
+        Assert.Equal(0, Program.Run(AddSongFm, "RunGetMpeg", TmpData.SongFilePathName(0), TmpDir & "out\a.MPG", "", False))
+        Assert.Equal(TmpMpeg, File.ReadAllBytes(TmpDir & "out/a.MPG"))
+    End Sub
+
+    <Fact>
+    Public Sub CdgBinBecomesAnMp3GHoldingLamesMp3()
+        Dim TmpDir As String = NewDir()
+        Dim TmpBin(4 * 2448 - 1) As Byte
+        For I As Integer = 0 To TmpBin.Length - 1
+            TmpBin(I) = CByte((I * 37) And &HFF)
+        Next
+        File.WriteAllBytes(TmpDir & "song.BIN", TmpBin)
+        Assert.Equal(0, Program.Run(AddSongFm, "RunBin2MP3G", TmpDir & "song.BIN", TmpDir & "FF0001.MP3", False))
+        Dim TmpMp3G() As Byte = File.ReadAllBytes(TmpDir & "FF0001.MP3")
+        Assert.Equal("MP3G", Text.Encoding.ASCII.GetString(TmpMp3G, 0, 4))
+        Assert.Equal(&HFF, CInt(TmpMp3G(1024)))
+    End Sub
+
+    <Fact>
+    Public Sub AviBecomesAnMp4ThroughFfmpeg()
+        Dim TmpDir As String = NewDir()
+        Dim TmpArgs As String = "-y -loglevel error -f lavfi -i testsrc=size=32x32:rate=5:duration=0.4 -f lavfi -i sine=duration=0.4 -c:v mjpeg -c:a pcm_s16le " & TmpDir & "clip.avi"
+        Process.Start(New ProcessStartInfo("ffmpeg", TmpArgs) With {.UseShellExecute = False}).WaitForExit()
+        Assert.Equal(0, Program.Run(AddSongFm, "RunAvi2MP4", TmpDir & "clip.avi", TmpDir & "FF0001.MP4", "", False))
+        Assert.Equal("ftyp", Text.Encoding.ASCII.GetString(File.ReadAllBytes(TmpDir & "FF0001.MP4"), 4, 4))
+    End Sub
+
+    <Fact>
+    Public Sub EncodedFileIsReEncodedFromTheOldCode()
+        Dim TmpDir As String = NewDir()
+        Dim TmpPlain() As Byte = {1, 2, 3, 250, 0}
+        File.WriteAllBytes(TmpDir & "a.MPG", TmpPlain)
+        Assert.Equal(0, Program.Run(AddSongFm, "RunGetEnc", TmpDir & "a.MPG", TmpDir & "a.MGX", 0))
+        Assert.NotEqual(TmpPlain, File.ReadAllBytes(TmpDir & "a.MGX"))
+        Assert.Equal(0, Program.Run(AddSongFm, "RunChangeEnc", TmpDir & "a.MGX", UdbBase.EncCode, TmpDir & "b.MGX", &H1234))
+        Dim TmpEnc As New ClassEvmeTorEnc With {.Code = &H1234, .Sou = File.ReadAllBytes(TmpDir & "b.MGX")}
+        TmpEnc.Run()
+        Assert.Equal(TmpPlain, TmpEnc.Dst)
+    End Sub
+
+    <Fact>
+    Public Sub EncoderMapsPlainAndEncodedExtensions()
+        Dim TmpEnc As New ClassEvmeTorEnc
+        Assert.Equal(".MGX", TmpEnc.ExtensionChangeToEnc(".MPG"))
+        Assert.Equal(".M4X", TmpEnc.ExtensionChangeToEnc(".AVI"))
+        Assert.Equal(".MP4", TmpEnc.ExtensionChangeToNoEnc(".M4X"))
+        Assert.Equal(".UBT", TmpEnc.ExtensionChangeToNoEnc(".UBX"))
+        Assert.True(TmpEnc.ExtensionIS(".CGX"))
+        Assert.False(TmpEnc.ExtensionIS(".CDG"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportEncodesIntoTheLibraryAndSavesItsList()
+        Dim TmpSrc As String = NewDir()
+        Dim TmpLib As String = NewDir()
+        File.WriteAllBytes(TmpSrc & "7701_月亮_歌手甲.MPG", {1, 2, 3})
+        File.WriteAllBytes(TmpSrc & "7702_雨夜花_歌手乙.MP3", {4, 5})
+        File.WriteAllBytes(TmpSrc & "7702_雨夜花_歌手乙.CDG", {6})
+        Program.Main.SelectHD = TmpLib
+        UdbBase.UdbFormat = ClassUdbSongType.UdbFormatType.SongS1
+        InAddSongWindow(Sub(Fm)
+                            DropFiles(Fm, Directory.GetFiles(TmpSrc))
+                            Assert.Equal(2, Fm.JkDataView1.RowAllCount)
+                            Fm.ButtonSelAll.PerformClick()
+                            Fm.ComboBoxLang.SelectedIndex = 0
+                            Fm.CheckBoxIsEnc.Checked = True
+                            Fm.TabControl1.SelectedTab = Fm.TabPageOptionOutput
+                            Fm.ButtonRunAddSong.PerformClick()
+                            Fm.ButtonSelAll.PerformClick()
+                            Fm.ButtonCheckFilterHaveSong.PerformClick()
+                            Assert.Equal("O", Fm.JkDataView1.Item(0, 0, True, ""))
+                        End Sub)
+        Dim TmpEnc As New ClassEvmeTorEnc With {.Code = UdbBase.EncCode, .Sou = File.ReadAllBytes(TmpLib & "Songs/FF/77/FF7701.MGX")}
+        TmpEnc.Run()
+        Assert.Equal(New Byte() {1, 2, 3}, TmpEnc.Dst)
+        Assert.True(File.Exists(TmpLib & "Songs/FF/77/FF7702.M3X"))
+        Dim TmpData As New ClassSongDataType
+        Assert.Equal(ClassUdbSongType.UdbFormatType.SongS1, New ClassLoadUDBSongList().LoadUdb(TmpData, New ClassUdbSingerDataType, False, TmpLib & "UDB/", True, False))
+        Dim TmpRow As Integer = Array.IndexOf(TmpData.SongNumber, "7702")
+        Assert.Equal("雨夜花", TmpData.SongName(TmpRow))
+        Assert.Equal("歌手乙", TmpData.SongSinger(TmpRow))
+        Assert.Equal(16, CInt(TmpData.SongFileTypeId(TmpRow)))
+        Assert.Equal(Format(Date.Now, "yyMM"), File.ReadAllText(TmpLib & "NEWSONGS.TXT").Split("="c, ChrW(13))(1))
+    End Sub
+End Class
