@@ -390,8 +390,11 @@ Partial Public Class Form1Main
         JkDataView1.ShowItemReturnMemory()
         ActInfo.Text = App.Lang("The song tabulation had already reduced memory until last time")
     End Sub
-    Private Sub ListBoxFilter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBoxFilter.SelectedIndexChanged
+    Friend Sub ListBoxFilter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBoxFilter.SelectedIndexChanged
         Dim TmpIndex As Int32
+        ' The add-songs window's filter comes here too, with its own controls of the same names.
+        Dim JkDataView1 As JkDataView.JkDataView = FmControl(sender, "JkDataView1"), ListBoxFilter As ListBox = FmControl(sender, "ListBoxFilter"), TextBoxFilter As TextBox = FmControl(sender, "TextBoxFilter")
+        Dim ComboBoxLangFilter As ComboBox = FmControl(sender, "ComboBoxLangFilter"), ComboBoxNdxFilter As ComboBox = FmControl(sender, "ComboBoxNdxFilter"), ComboBoxGroupsFilter As ComboBox = FmControl(sender, "ComboBoxGroupsFilter"), ComboBoxPartyFilter As ComboBox = FmControl(sender, "ComboBoxPartyFilter")
         TmpIndex = ListBoxFilter.SelectedIndex
         ' FilterIndexs maps each ListBoxFilter position to a SongColumn value; positions outside
         ' it are ignored.
@@ -429,7 +432,7 @@ Partial Public Class Form1Main
                         ReDim Preserve ChangeStr(StrIndex)
                         ComboBoxGroupsFilter.Items.AddRange(ChangeStr)
                     End If
-                    ComBoBoxFilterDisable()
+                    ComBoBoxFilterDisable(sender)
                     ComboBoxGroupsFilter.Visible = True
                 Case ClassColumnIndex.ColumnIndexType.PartyStr
                     Dim OldData As String
@@ -454,7 +457,7 @@ Partial Public Class Form1Main
                         ReDim Preserve ChangeStr(StrIndex)
                         ComboBoxPartyFilter.Items.AddRange(ChangeStr)
                     End If
-                    ComBoBoxFilterDisable()
+                    ComBoBoxFilterDisable(sender)
                     ComboBoxPartyFilter.Visible = True
                 Case ClassColumnIndex.ColumnIndexType.LangStr
                     Dim OldData As String
@@ -479,7 +482,7 @@ Partial Public Class Form1Main
                         ReDim Preserve ChangeStr(StrIndex)
                         ComboBoxLangFilter.Items.AddRange(ChangeStr)
                     End If
-                    ComBoBoxFilterDisable()
+                    ComBoBoxFilterDisable(sender)
                     ComboBoxLangFilter.Visible = True
                 Case ClassColumnIndex.ColumnIndexType.NdxStr
                     Dim OldData As String
@@ -504,12 +507,12 @@ Partial Public Class Form1Main
                         ReDim Preserve ChangeStr(StrIndex)
                         ComboBoxNdxFilter.Items.AddRange(ChangeStr)
                     End If
-                    ComBoBoxFilterDisable()
+                    ComBoBoxFilterDisable(sender)
                     ComboBoxNdxFilter.Visible = True
 
                 ' Columns without a fixed set of values are filtered by typed text.
                 Case Else
-                    ComBoBoxFilterDisable()
+                    ComBoBoxFilterDisable(sender)
                     TextBoxFilter.Visible = True
             End Select
         End If
@@ -517,13 +520,20 @@ Partial Public Class Form1Main
     ''' <summary>
     ''' Hides every filter input so the caller can show exactly one.
     ''' </summary>
-    Private Sub ComBoBoxFilterDisable()
-        ComboBoxLangFilter.Visible = False
-        ComboBoxNdxFilter.Visible = False
-        ComboBoxGroupsFilter.Visible = False
-        ComboBoxPartyFilter.Visible = False
-        TextBoxFilter.Visible = False
+    Private Sub ComBoBoxFilterDisable(ByVal sender As Object)
+        FmControl(sender, "ComboBoxLangFilter").Visible = False
+        FmControl(sender, "ComboBoxNdxFilter").Visible = False
+        FmControl(sender, "ComboBoxGroupsFilter").Visible = False
+        FmControl(sender, "ComboBoxPartyFilter").Visible = False
+        FmControl(sender, "TextBoxFilter").Visible = False
     End Sub
+
+    ''' <summary>
+    ''' The control of that name on the window that holds sender.
+    ''' </summary>
+    Private Function FmControl(ByVal sender As Object, ByVal TmpName As String) As Control
+        Return CType(sender, Control).FindForm.Controls.Find(TmpName, True)(0)
+    End Function
     Private Sub ComboBoxLangFilter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxLangFilter.SelectedIndexChanged
 
     End Sub

@@ -6,8 +6,11 @@ Partial Public Class Form1Main
     Inherits System.Windows.Forms.Form
 
 #Region "过滤"
-    Private Sub ButtonFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFilter.Click
+    Friend Sub ButtonFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFilter.Click
         Dim FilterIndex As Integer
+        ' The add-songs window's filter comes here too, with its own controls of the same names.
+        Dim JkDataView1 As JkDataView.JkDataView = FmControl(sender, "JkDataView1"), ListBoxFilter As ListBox = FmControl(sender, "ListBoxFilter"), TextBoxFilter As TextBox = FmControl(sender, "TextBoxFilter")
+        Dim ComboBoxLangFilter As ComboBox = FmControl(sender, "ComboBoxLangFilter"), ComboBoxNdxFilter As ComboBox = FmControl(sender, "ComboBoxNdxFilter"), ComboBoxGroupsFilter As ComboBox = FmControl(sender, "ComboBoxGroupsFilter"), ComboBoxPartyFilter As ComboBox = FmControl(sender, "ComboBoxPartyFilter")
         Dim SIndex As Integer
         SIndex = ListBoxFilter.SelectedIndex
         ' FilterIndexs maps list rows to column numbers. No selection, or a row beyond the map,
@@ -77,14 +80,18 @@ JumpOut:
         End If
     End Sub
 
-    Private Sub ButtonUnFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUnFilter.Click
+    Friend Sub ButtonUnFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUnFilter.Click
+        Dim JkDataView1 As JkDataView.JkDataView = FmControl(sender, "JkDataView1")
         ' Only the main filter is reset; the sub-filter column and text keep their values.
         JkDataView1.FilterColumnIndex = -1
         JkDataView1.FilterAll()
     End Sub
 
-    Private Sub ButtonFilterSub_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFilterSub.Click
+    Friend Sub ButtonFilterSub_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFilterSub.Click
         Dim FilterIndex As Integer
+        ' The add-songs window's filter comes here too, with its own controls of the same names.
+        Dim JkDataView1 As JkDataView.JkDataView = FmControl(sender, "JkDataView1"), ListBoxFilter As ListBox = FmControl(sender, "ListBoxFilter"), TextBoxFilter As TextBox = FmControl(sender, "TextBoxFilter")
+        Dim ComboBoxLangFilter As ComboBox = FmControl(sender, "ComboBoxLangFilter"), ComboBoxNdxFilter As ComboBox = FmControl(sender, "ComboBoxNdxFilter"), ComboBoxGroupsFilter As ComboBox = FmControl(sender, "ComboBoxGroupsFilter"), ComboBoxPartyFilter As ComboBox = FmControl(sender, "ComboBoxPartyFilter")
         Dim SIndex As Integer
         SIndex = ListBoxFilter.SelectedIndex
         If SIndex > -1 AndAlso SIndex < FilterIndexs.Count Then

@@ -104,4 +104,100 @@ Partial Public Class Form3AddSong
         FormEnabled = True
     End Sub
 
+    ''' <summary>
+    ''' The filter works as on the main window, on this window's list and filter controls.
+    ''' </summary>
+    Private Sub ButtonFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFilter.Click
+        Form1Main.ButtonFilter_Click(sender, e)
+    End Sub
+
+    Private Sub ButtonFilterSub_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFilterSub.Click
+        Form1Main.ButtonFilterSub_Click(sender, e)
+    End Sub
+
+    Private Sub ButtonUnFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUnFilter.Click
+        Form1Main.ButtonUnFilter_Click(sender, e)
+    End Sub
+
+    Private Sub ListBoxFilter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBoxFilter.SelectedIndexChanged
+        Form1Main.ListBoxFilter_SelectedIndexChanged(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Shows only the rows whose song name another row has too.
+    ''' </summary>
+    Private Sub ButtonAlikeSongName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAlikeSongName.Click
+        JkDataView1.ShowDuplicate(7)
+    End Sub
+
+    ''' <summary>
+    ''' Checks the selected rows as the import does, without importing: column 0 shows "Error" and
+    ''' CheckSong's bits for a row that would be rejected.
+    ''' </summary>
+    Private Sub ButtonCheckEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCheckEdit.Click
+        Dim TmpFoundIdx, TmpFoundNum, TmpFlag As Integer
+        For Each TmpIndex As Integer In JkDataView1.SelectIndices
+            TmpFlag = CheckSong(TmpIndex, TmpFoundIdx, TmpFoundNum)
+            JkDataView1.SourceItem(JkDataView1.IndexToSourceItemId(TmpIndex), 0, False, Nothing) = If(TmpFlag = 0, "", App.Lang("Error") & "  " & TmpFlag)
+        Next
+        JkDataView1.ReShowView(False)
+    End Sub
+
+    ''' <summary>
+    ''' Joins the selected rows into one song: the first keeps its data and takes the files and
+    ''' file types of the others, which are removed.
+    ''' </summary>
+    Private Sub ButtonSongJoin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSongJoin.Click
+        RemoveSongRows(JoinSongRows(JkDataView1.SelectIndices.Select(Function(TmpIndex) JkDataView1.IndexToSourceItemId(TmpIndex)).ToList))
+    End Sub
+
+    ''' <summary>
+    ''' Joins each set of rows with the same song name and singers. With CheckBoxSingerSpaceIsAlike a
+    ''' row without singers joins a row of the same name that has them.
+    ''' </summary>
+    Private Sub ButtonSongJoinAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSongJoinAll.Click
+        Dim TmpGroups As New Dictionary(Of String, List(Of Integer))
+        Dim TmpKey As String
+        For TmpId As Integer = 0 To JkDataView1.RowAllCount - 1
+            TmpKey = CStr(JkDataView1.SourceItem(TmpId, 7, True, "")).Trim.ToUpper & vbTab & CStr(JkDataView1.SourceItem(TmpId, 9, True, "")).Trim.ToUpper
+            If Not TmpGroups.ContainsKey(TmpKey) Then TmpGroups(TmpKey) = New List(Of Integer)
+            TmpGroups(TmpKey).Add(TmpId)
+        Next
+        If CheckBoxSingerSpaceIsAlike.Checked Then
+            For Each TmpBlank As String In TmpGroups.Keys.Where(Function(TmpX) TmpX.EndsWith(vbTab)).ToList
+                TmpKey = TmpGroups.Keys.FirstOrDefault(Function(TmpX) TmpX <> TmpBlank AndAlso TmpX.StartsWith(TmpBlank))
+                If TmpKey IsNot Nothing Then TmpGroups(TmpKey).AddRange(TmpGroups(TmpBlank)) : TmpGroups.Remove(TmpBlank)
+            Next
+        End If
+        RemoveSongRows(TmpGroups.Where(Function(TmpX) Not TmpX.Key.StartsWith(vbTab)).SelectMany(Function(TmpX) JoinSongRows(TmpX.Value)).ToList)
+    End Sub
+
+    ''' <summary>
+    ''' Gives the first row (a source id) the files (column 22, one per line) and file types (columns
+    ''' 12, 13) of the others, and returns the others.
+    ''' </summary>
+    Private Function JoinSongRows(ByVal TmpIds As List(Of Integer)) As List(Of Integer)
+        If TmpIds.Count < 2 Then Return New List(Of Integer)
+        Dim TmpTypeId As Integer = 0
+        Dim TmpFiles As New List(Of String)
+        For Each TmpId As Integer In TmpIds
+            TmpTypeId = TmpTypeId Or CInt(Val(JkDataView1.SourceItem(TmpId, 12, True, 0)))
+            TmpFiles.Add(CStr(JkDataView1.SourceItem(TmpId, 22, True, "")).Trim)
+        Next
+        JkDataView1.SourceItem(TmpIds(0), 12, False, Nothing) = TmpTypeId
+        JkDataView1.SourceItem(TmpIds(0), 13, False, Nothing) = UdbBase.SongFileType.TypeIdToStr(TmpTypeId, False)
+        JkDataView1.SourceItem(TmpIds(0), 22, False, Nothing) = String.Join(vbCrLf, TmpFiles)
+        Return TmpIds.Skip(1).ToList
+    End Function
+
+    ''' <summary>
+    ''' Removes rows by source id, the highest first so the others keep their ids.
+    ''' </summary>
+    Private Sub RemoveSongRows(ByVal TmpIds As List(Of Integer))
+        For Each TmpId As Integer In TmpIds.OrderByDescending(Function(TmpX) TmpX)
+            JkDataView1.RemoveAtInAll(TmpId, False)
+        Next
+        JkDataView1.ReShowView(False)
+    End Sub
+
 End Class

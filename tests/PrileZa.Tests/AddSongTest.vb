@@ -69,6 +69,39 @@ Public Class AddSongTest
     End Sub
 
     <Fact>
+    Public Sub FilterButtonsWorkOnTheWindowsOwnList()
+        Dim TmpDir As String = NewDir()
+        File.WriteAllBytes(TmpDir & "1_甲_x.MPG", {0})
+        File.WriteAllBytes(TmpDir & "2_乙_y.MPG", {0})
+        InAddSongWindow(Sub(Fm)
+                            DropFiles(Fm, Directory.GetFiles(TmpDir))
+                            Fm.ListBoxFilter.SelectedIndex = 1
+                            Fm.TextBoxFilter.Text = "乙"
+                            Fm.ButtonFilter.PerformClick()
+                            Assert.Equal(1, Fm.JkDataView1.RowCount)
+                            Assert.Equal("2", Fm.JkDataView1.Item(0, 1, True, ""))
+                            Fm.ButtonUnFilter.PerformClick()
+                            Assert.Equal(2, Fm.JkDataView1.RowCount)
+                        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub JoinAllMakesOneSongOfTheFilesOfOneNameAndSinger()
+        Dim TmpDir As String = NewDir()
+        File.WriteAllBytes(TmpDir & "12345_月亮_歌手甲.MPG", {0})
+        File.WriteAllBytes(TmpDir & "12345_月亮_歌手甲.DVD", {0})
+        File.WriteAllBytes(TmpDir & "12346_月亮_歌手乙.MPG", {0})
+        InAddSongWindow(Sub(Fm)
+                            DropFiles(Fm, Directory.GetFiles(TmpDir))
+                            Fm.ButtonSongJoinAll.PerformClick()
+                            Assert.Equal(2, Fm.JkDataView1.RowAllCount)
+                            Dim TmpRow As Integer = Fm.JkDataView1.FindAllItem(1, "12345", 0)
+                            Assert.Equal(12, CInt(Fm.JkDataView1.SourceItem(TmpRow, 12, True, 0)))
+                            Assert.Equal(2, Split(CStr(Fm.JkDataView1.SourceItem(TmpRow, 22, True, "")), vbCrLf).Length)
+                        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SongListTxtInCodePage950GivesSongsWithLanguageIndexAndSinger()
         Dim TmpDir As String = NewDir()
         File.WriteAllText(TmpDir & "SongList.Txt", "SONGLIST" & vbCrLf & "12345M\國語\二字部\月亮_歌手甲.MPG" & vbCrLf, Text.Encoding.GetEncoding(950))
