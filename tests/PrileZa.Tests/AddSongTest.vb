@@ -192,6 +192,32 @@ Public Class AddSongTest
     End Sub
 
     <Fact>
+    Public Sub VcdTrackTypedInIsImportedAsAnMpg()
+        Dim TmpSrc As String = NewDir()
+        Dim TmpLib As String = NewDir()
+        Directory.CreateDirectory(TmpSrc & "MPEGAV")
+        Dim TmpMpeg() As Byte = MakeDat(TmpSrc & "MPEGAV/AVSEQ01.DAT", 1)
+        Program.Main.SelectHD = TmpLib
+        UdbBase.UdbFormat = ClassUdbSongType.UdbFormatType.SongS1
+        InAddSongWindow(Sub(Fm)
+                            Fm.JkDataView1.RemoveAllItem()
+                            Program.Run(Fm, "TmpDataToJkView", New ClassLoadUDBSongList().LoadVCDFileList(TmpSrc), Fm.JkDataView1)
+                            Fm.ButtonSelAll.PerformClick()
+                            Fm.JkDataView1.SelectIndex = 0
+                            Fm.TextBoxNumber.Text = "7703"
+                            Fm.TextBoxSongName.Text = "雨"
+                            Fm.ComboBoxLang.SelectedIndex = 0
+                            Fm.CheckBoxIsEnc.Checked = False
+                            Fm.TabControl1.SelectedTab = Fm.TabPageOptionOutput
+                            Fm.ButtonRunAddSong.PerformClick()
+                        End Sub)
+        Assert.Equal(TmpMpeg, File.ReadAllBytes(TmpLib & "Songs/FF/77/FF7703.MPG"))
+        Dim TmpRow As Integer = Program.Main.JkDataView1.FindAllItem(1, "7703", 0)
+        Assert.Equal("雨", Program.Main.JkDataView1.SourceItem(TmpRow, 7, True, ""))
+        Assert.Equal(8, CInt(Program.Main.JkDataView1.SourceItem(TmpRow, 12, True, 0)))
+    End Sub
+
+    <Fact>
     Public Sub CdgBinBecomesAnMp3GHoldingLamesMp3()
         Dim TmpDir As String = NewDir()
         Dim TmpBin(4 * 2448 - 1) As Byte
