@@ -86,6 +86,25 @@ Public Class AddSongTest
     End Sub
 
     <Fact>
+    Public Sub SelectedRowsAreNumberedGivenASingerAndRemoved()
+        Dim TmpDir As String = NewDir()
+        File.WriteAllBytes(TmpDir & "1_甲_x.MPG", {0})
+        File.WriteAllBytes(TmpDir & "2_乙_y.MPG", {0})
+        InAddSongWindow(Sub(Fm)
+                            DropFiles(Fm, Directory.GetFiles(TmpDir))
+                            Fm.ButtonSelAll.PerformClick()
+                            Fm.TextBoxNumber.Text = "0099"
+                            Fm.ButtonAutoNumber.PerformClick()
+                            Assert.Equal({"0099", "0100"}, {Fm.JkDataView1.Item(0, 1, True, ""), Fm.JkDataView1.Item(1, 1, True, "")})
+                            Fm.TextBoxSinger1.Text = "歌手丁"
+                            Fm.ButtonSingerChange.PerformClick()
+                            Assert.Equal("歌手丁", Fm.JkDataView1.Item(1, 9, True, ""))
+                            Fm.Form1ButtonDelete.PerformClick()
+                            Assert.Equal(0, Fm.JkDataView1.RowAllCount)
+                        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub JoinAllMakesOneSongOfTheFilesOfOneNameAndSinger()
         Dim TmpDir As String = NewDir()
         File.WriteAllBytes(TmpDir & "12345_月亮_歌手甲.MPG", {0})
