@@ -6,13 +6,25 @@ Partial Public Class Form3AddSong
     Friend WithEvents GroupBoxSelectSrcEnc As System.Windows.Forms.GroupBox
     Friend WithEvents CheckBoxAutoAssayFileName As System.Windows.Forms.CheckBox
 
-    Private Sub Form1ButtonDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' Shows the saved split string and "Auto Analysis" choice and offers the licence's old code as
+    ''' the source code of re-encoding; from then on the choices are saved.
+    ''' </summary>
+    Private Sub Form3AddSong_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        TextBoxSplitStr.Text = My.Settings.AddSongSplitStr
+        If App.Ini("Auto Analysis") <> "" Then CheckBoxAutoAssayFileName.Checked = CBool(App.Ini("Auto Analysis"))
+        OldCodeValue = New Integer() {App.License.OldEncCode}
+        ComboBoxOldCodeName.Items.Add(App.License.Text)
+        ActOk = True
+    End Sub
+
+    Private Sub Form1ButtonDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Form1ButtonDelete.Click
         Dim count As Integer = JkDataView1.SelectedCount
         If count > 0 Then
             Call JkDataView1.RemoveSelect()
         End If
     End Sub
-    Private Sub CheckBoxChangeEnc_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxChangeEnc_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxChangeEnc.CheckedChanged
         If CheckBoxChangeEnc.Checked = True Then
             GroupBoxSelectSrcEnc.Enabled = True
         Else
@@ -20,27 +32,27 @@ Partial Public Class Form3AddSong
         End If
     End Sub
 
-    Private Sub TextBoxSplitStr_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBoxSplitStr_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxSplitStr.TextChanged
         ' Saved trimmed on every keystroke.
         My.Settings.AddSongSplitStr = TextBoxSplitStr.Text.Trim
         Call My.Settings.Save()
     End Sub
 
-    Private Sub CheckBoxAutoAssayFileName_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ' Until ActOk is true only the in-memory flag changes and the ini file is left alone.
+    Private Sub CheckBoxAutoAssayFileName_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxAutoAssayFileName.CheckedChanged
+        ' Until the window has loaded the saved choice, only the in-memory flag changes.
         If ActOk = True Then
             Call App.Ini.setKey("Auto Analysis", CheckBoxAutoAssayFileName.Checked)
         End If
         BaseVar.Assay.IsAutoAssay = CheckBoxAutoAssayFileName.Checked
     End Sub
 
-    Private Sub CheckBoxIsMP3G_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxIsMP3G_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxIsMP3G.CheckedChanged
     End Sub
 
-    Private Sub CheckBoxIoSearchOption_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxIoSearchOption_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxIoSearchOption.CheckedChanged
     End Sub
 
-    Private Sub CheckBoxIsDelOldSong_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxIsDelOldSong_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxIsDelOldSong.CheckedChanged
     End Sub
 
     ''' <summary>
@@ -48,7 +60,7 @@ Partial Public Class Form3AddSong
     ''' column 1, and with "X" when it is not. Nothing runs unless the main list has rows and
     ''' something is selected here.
     ''' </summary>
-    Private Sub ButtonCheckFilterHaveSong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonCheckFilterHaveSong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCheckFilterHaveSong.Click
         Dim IDandName: Dim SelctID() As Integer
         IDandName = Form1Main.JkDataView1.ColumnAllItemS(1) : SelctID = JkDataView1.SelectIndices
         Dim m0 As Boolean '結果
@@ -72,7 +84,7 @@ Partial Public Class Form3AddSong
                     If Row <> "" Then
                         ' Exact, case-sensitive match against the main list values, which are not
                         ' trimmed.
-                        If Array.IndexOf(Of String)(IDandName, Row) > -1 Then
+                        If Array.IndexOf(IDandName, Row) > -1 Then
                             ColName = "O"
                         Else : ColName = "X"
                         End If
@@ -86,10 +98,106 @@ Partial Public Class Form3AddSong
         End If
     End Sub
 
-    Private Sub MenuItemOutPutTxt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItemOutPutTxt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemOutPutTxt.Click
         FormEnabled = False
         Form1Main.OutPutTxtFile(JkDataView1)
         FormEnabled = True
+    End Sub
+
+    ''' <summary>
+    ''' The filter works as on the main window, on this window's list and filter controls.
+    ''' </summary>
+    Private Sub ButtonFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFilter.Click
+        Form1Main.ButtonFilter_Click(sender, e)
+    End Sub
+
+    Private Sub ButtonFilterSub_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFilterSub.Click
+        Form1Main.ButtonFilterSub_Click(sender, e)
+    End Sub
+
+    Private Sub ButtonUnFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUnFilter.Click
+        Form1Main.ButtonUnFilter_Click(sender, e)
+    End Sub
+
+    Private Sub ListBoxFilter_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBoxFilter.SelectedIndexChanged
+        Form1Main.ListBoxFilter_SelectedIndexChanged(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Shows only the rows whose song name another row has too.
+    ''' </summary>
+    Private Sub ButtonAlikeSongName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAlikeSongName.Click
+        JkDataView1.ShowDuplicate(7)
+    End Sub
+
+    ''' <summary>
+    ''' Checks the selected rows as the import does, without importing: column 0 shows "Error" and
+    ''' CheckSong's bits for a row that would be rejected.
+    ''' </summary>
+    Private Sub ButtonCheckEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCheckEdit.Click
+        Dim TmpFoundIdx, TmpFoundNum, TmpFlag As Integer
+        For Each TmpIndex As Integer In JkDataView1.SelectIndices
+            TmpFlag = CheckSong(TmpIndex, TmpFoundIdx, TmpFoundNum)
+            JkDataView1.SourceItem(JkDataView1.IndexToSourceItemId(TmpIndex), 0, False, Nothing) = If(TmpFlag = 0, "", App.Lang("Error") & "  " & TmpFlag)
+        Next
+        JkDataView1.ReShowView(False)
+    End Sub
+
+    ''' <summary>
+    ''' Joins the selected rows into one song: the first keeps its data and takes the files and
+    ''' file types of the others, which are removed.
+    ''' </summary>
+    Private Sub ButtonSongJoin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSongJoin.Click
+        RemoveSongRows(JoinSongRows(JkDataView1.SelectIndices.Select(Function(TmpIndex) JkDataView1.IndexToSourceItemId(TmpIndex)).ToList))
+    End Sub
+
+    ''' <summary>
+    ''' Joins each set of rows with the same song name and singers. With CheckBoxSingerSpaceIsAlike a
+    ''' row without singers joins a row of the same name that has them.
+    ''' </summary>
+    Private Sub ButtonSongJoinAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSongJoinAll.Click
+        Dim TmpGroups As New Dictionary(Of String, List(Of Integer))
+        Dim TmpKey As String
+        For TmpId As Integer = 0 To JkDataView1.RowAllCount - 1
+            TmpKey = CStr(JkDataView1.SourceItem(TmpId, 7, True, "")).Trim.ToUpper & vbTab & CStr(JkDataView1.SourceItem(TmpId, 9, True, "")).Trim.ToUpper
+            If Not TmpGroups.ContainsKey(TmpKey) Then TmpGroups(TmpKey) = New List(Of Integer)
+            TmpGroups(TmpKey).Add(TmpId)
+        Next
+        If CheckBoxSingerSpaceIsAlike.Checked Then
+            For Each TmpBlank As String In TmpGroups.Keys.Where(Function(TmpX) TmpX.EndsWith(vbTab)).ToList
+                TmpKey = TmpGroups.Keys.FirstOrDefault(Function(TmpX) TmpX <> TmpBlank AndAlso TmpX.StartsWith(TmpBlank))
+                If TmpKey IsNot Nothing Then TmpGroups(TmpKey).AddRange(TmpGroups(TmpBlank)) : TmpGroups.Remove(TmpBlank)
+            Next
+        End If
+        RemoveSongRows(TmpGroups.Where(Function(TmpX) Not TmpX.Key.StartsWith(vbTab)).SelectMany(Function(TmpX) JoinSongRows(TmpX.Value)).ToList)
+    End Sub
+
+    ''' <summary>
+    ''' Gives the first row (a source id) the files (column 22, one per line) and file types (columns
+    ''' 12, 13) of the others, and returns the others.
+    ''' </summary>
+    Private Function JoinSongRows(ByVal TmpIds As List(Of Integer)) As List(Of Integer)
+        If TmpIds.Count < 2 Then Return New List(Of Integer)
+        Dim TmpTypeId As Integer = 0
+        Dim TmpFiles As New List(Of String)
+        For Each TmpId As Integer In TmpIds
+            TmpTypeId = TmpTypeId Or CInt(Val(JkDataView1.SourceItem(TmpId, 12, True, 0)))
+            TmpFiles.Add(CStr(JkDataView1.SourceItem(TmpId, 22, True, "")).Trim)
+        Next
+        JkDataView1.SourceItem(TmpIds(0), 12, False, Nothing) = TmpTypeId
+        JkDataView1.SourceItem(TmpIds(0), 13, False, Nothing) = UdbBase.SongFileType.TypeIdToStr(TmpTypeId, False)
+        JkDataView1.SourceItem(TmpIds(0), 22, False, Nothing) = String.Join(vbCrLf, TmpFiles)
+        Return TmpIds.Skip(1).ToList
+    End Function
+
+    ''' <summary>
+    ''' Removes rows by source id, the highest first so the others keep their ids.
+    ''' </summary>
+    Private Sub RemoveSongRows(ByVal TmpIds As List(Of Integer))
+        For Each TmpId As Integer In TmpIds.OrderByDescending(Function(TmpX) TmpX)
+            JkDataView1.RemoveAtInAll(TmpId, False)
+        Next
+        JkDataView1.ReShowView(False)
     End Sub
 
 End Class
