@@ -52,43 +52,21 @@ Public Class ClassPrintAreaInfo
         ' A printer that reports no printable area (Mono's) aligns against the whole page.
         Dim TmpWidth As Single = If(Width > 0, Width, PageWidth)
         Dim TmpHeight As Single = If(Height > 0, Height, PageHeight)
-        Dim TmpLeft As Single = Left
-        Dim TmpCenter As Single = Left + (TmpWidth - TmpSize.Width) / 2
-        Dim TmpRight As Single = Left + TmpWidth - TmpSize.Width
-        Dim TmpTop As Single = Top
-        Dim TmpMiddle As Single = Top + (TmpHeight - TmpSize.Height) / 2
-        Dim TmpBottom As Single = Top + TmpHeight - TmpSize.Height
         Select Case TmpAlign
-            Case ClassPrintControlEnum.ControlAlignType.TopLeft
-                TmpLocation = New Point(CInt(TmpLeft), CInt(TmpTop))
-            Case ClassPrintControlEnum.ControlAlignType.TopCenter
-                TmpLocation = New Point(CInt(TmpCenter), CInt(TmpTop))
-            Case ClassPrintControlEnum.ControlAlignType.TopRight
-                TmpLocation = New Point(CInt(TmpRight), CInt(TmpTop))
-            Case ClassPrintControlEnum.ControlAlignType.MiddleLeft
-                TmpLocation = New Point(CInt(TmpLeft), CInt(TmpMiddle))
-            Case ClassPrintControlEnum.ControlAlignType.MiddleCenter
-                TmpLocation = New Point(CInt(TmpCenter), CInt(TmpMiddle))
-            Case ClassPrintControlEnum.ControlAlignType.MiddleRight
-                TmpLocation = New Point(CInt(TmpRight), CInt(TmpMiddle))
-            Case ClassPrintControlEnum.ControlAlignType.BottomLeft
-                TmpLocation = New Point(CInt(TmpLeft), CInt(TmpBottom))
-            Case ClassPrintControlEnum.ControlAlignType.BottomCenter
-                TmpLocation = New Point(CInt(TmpCenter), CInt(TmpBottom))
-            Case ClassPrintControlEnum.ControlAlignType.BottomRight
-                TmpLocation = New Point(CInt(TmpRight), CInt(TmpBottom))
-            Case ClassPrintControlEnum.ControlAlignType.Left
-                TmpLocation.X = CInt(TmpLeft)
-            Case ClassPrintControlEnum.ControlAlignType.Center
-                TmpLocation.X = CInt(TmpCenter)
-            Case ClassPrintControlEnum.ControlAlignType.Right
-                TmpLocation.X = CInt(TmpRight)
-            Case ClassPrintControlEnum.ControlAlignType.Top
-                TmpLocation.Y = CInt(TmpTop)
-            Case ClassPrintControlEnum.ControlAlignType.Middle
-                TmpLocation.Y = CInt(TmpMiddle)
-            Case ClassPrintControlEnum.ControlAlignType.Bottom
-                TmpLocation.Y = CInt(TmpBottom)
+            Case ClassPrintControlEnum.ControlAlignType.TopLeft, ClassPrintControlEnum.ControlAlignType.MiddleLeft, ClassPrintControlEnum.ControlAlignType.BottomLeft, ClassPrintControlEnum.ControlAlignType.Left
+                TmpLocation.X = CInt(Left)
+            Case ClassPrintControlEnum.ControlAlignType.TopCenter, ClassPrintControlEnum.ControlAlignType.MiddleCenter, ClassPrintControlEnum.ControlAlignType.BottomCenter, ClassPrintControlEnum.ControlAlignType.Center
+                TmpLocation.X = CInt(Left + (TmpWidth - TmpSize.Width) / 2)
+            Case ClassPrintControlEnum.ControlAlignType.TopRight, ClassPrintControlEnum.ControlAlignType.MiddleRight, ClassPrintControlEnum.ControlAlignType.BottomRight, ClassPrintControlEnum.ControlAlignType.Right
+                TmpLocation.X = CInt(Left + TmpWidth - TmpSize.Width)
+        End Select
+        Select Case TmpAlign
+            Case ClassPrintControlEnum.ControlAlignType.TopLeft, ClassPrintControlEnum.ControlAlignType.TopCenter, ClassPrintControlEnum.ControlAlignType.TopRight, ClassPrintControlEnum.ControlAlignType.Top
+                TmpLocation.Y = CInt(Top)
+            Case ClassPrintControlEnum.ControlAlignType.MiddleLeft, ClassPrintControlEnum.ControlAlignType.MiddleCenter, ClassPrintControlEnum.ControlAlignType.MiddleRight, ClassPrintControlEnum.ControlAlignType.Middle
+                TmpLocation.Y = CInt(Top + (TmpHeight - TmpSize.Height) / 2)
+            Case ClassPrintControlEnum.ControlAlignType.BottomLeft, ClassPrintControlEnum.ControlAlignType.BottomCenter, ClassPrintControlEnum.ControlAlignType.BottomRight, ClassPrintControlEnum.ControlAlignType.Bottom
+                TmpLocation.Y = CInt(Top + TmpHeight - TmpSize.Height)
         End Select
         Return TmpLocation
     End Function

@@ -543,7 +543,9 @@ Partial Public Class Form1Main
     ''' Shows only the songs alike in name: the same song name and the same singer. With
     ''' CheckBoxSingerSpaceIsAlike the singers are compared without their spaces.
     ''' </summary>
-    Private Sub ButtonAlikeSongName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAlikeSongName.Click
+    Friend Sub ButtonAlikeSongName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAlikeSongName.Click
+        ' The add-songs window's button comes here too, with its own controls of the same names.
+        Dim JkDataView1 As JkDataView.JkDataView = FmControl(sender, "JkDataView1"), CheckBoxSingerSpaceIsAlike As CheckBox = FmControl(sender, "CheckBoxSingerSpaceIsAlike")
         Dim TmpGroups As New Dictionary(Of String, List(Of Integer))
         Dim TmpKey As String
         For TmpIndex As Integer = 0 To JkDataView1.RowCount - 1

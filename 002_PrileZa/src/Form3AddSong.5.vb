@@ -123,11 +123,8 @@ Partial Public Class Form3AddSong
         Form1Main.ListBoxFilter_SelectedIndexChanged(sender, e)
     End Sub
 
-    ''' <summary>
-    ''' Shows only the rows whose song name another row has too.
-    ''' </summary>
     Private Sub ButtonAlikeSongName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAlikeSongName.Click
-        JkDataView1.ShowDuplicate(7)
+        Form1Main.ButtonAlikeSongName_Click(sender, e)
     End Sub
 
     ''' <summary>
@@ -152,23 +149,19 @@ Partial Public Class Form3AddSong
     End Sub
 
     ''' <summary>
-    ''' Joins each set of rows with the same song name and singers. With CheckBoxSingerSpaceIsAlike a
-    ''' row without singers joins a row of the same name that has them.
+    ''' Joins each set of rows with the same song name and singers; with CheckBoxSingerSpaceIsAlike
+    ''' the singers are compared without their spaces, as the same-name button does.
     ''' </summary>
     Private Sub ButtonSongJoinAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSongJoinAll.Click
         Dim TmpGroups As New Dictionary(Of String, List(Of Integer))
         Dim TmpKey As String
         For TmpId As Integer = 0 To JkDataView1.RowAllCount - 1
-            TmpKey = CStr(JkDataView1.SourceItem(TmpId, 7, True, "")).Trim.ToUpper & vbTab & CStr(JkDataView1.SourceItem(TmpId, 9, True, "")).Trim.ToUpper
+            TmpKey = CStr(JkDataView1.SourceItem(TmpId, 9, True, "")).Trim.ToUpper
+            If CheckBoxSingerSpaceIsAlike.Checked Then TmpKey = TmpKey.Replace(" ", "")
+            TmpKey = CStr(JkDataView1.SourceItem(TmpId, 7, True, "")).Trim.ToUpper & vbTab & TmpKey
             If Not TmpGroups.ContainsKey(TmpKey) Then TmpGroups(TmpKey) = New List(Of Integer)
             TmpGroups(TmpKey).Add(TmpId)
         Next
-        If CheckBoxSingerSpaceIsAlike.Checked Then
-            For Each TmpBlank As String In TmpGroups.Keys.Where(Function(TmpX) TmpX.EndsWith(vbTab)).ToList
-                TmpKey = TmpGroups.Keys.FirstOrDefault(Function(TmpX) TmpX <> TmpBlank AndAlso TmpX.StartsWith(TmpBlank))
-                If TmpKey IsNot Nothing Then TmpGroups(TmpKey).AddRange(TmpGroups(TmpBlank)) : TmpGroups.Remove(TmpBlank)
-            Next
-        End If
         RemoveSongRows(TmpGroups.Where(Function(TmpX) Not TmpX.Key.StartsWith(vbTab)).SelectMany(Function(TmpX) JoinSongRows(TmpX.Value)).ToList)
     End Sub
 

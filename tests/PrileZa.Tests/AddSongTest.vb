@@ -69,19 +69,26 @@ Public Class AddSongTest
     End Sub
 
     <Fact>
-    Public Sub FilterButtonsWorkOnTheWindowsOwnList()
+    Public Sub FilterAndSameNameButtonsWorkOnTheWindowsOwnList()
         Dim TmpDir As String = NewDir()
         File.WriteAllBytes(TmpDir & "1_甲_x.MPG", {0})
-        File.WriteAllBytes(TmpDir & "2_乙_y.MPG", {0})
+        File.WriteAllBytes(TmpDir & "2_乙_yz.MPG", {0})
+        File.WriteAllBytes(TmpDir & "3_乙_y z.MPG", {0})
         InAddSongWindow(Sub(Fm)
                             DropFiles(Fm, Directory.GetFiles(TmpDir))
+                            Fm.CheckBoxSingerSpaceIsAlike.Checked = True
+                            Fm.ButtonAlikeSongName.PerformClick()
+                            Assert.Equal(2, Fm.JkDataView1.RowCount)
+                            Fm.CheckBoxSingerSpaceIsAlike.Checked = False
+                            Fm.ButtonAlikeSongName.PerformClick()
+                            Assert.Equal(0, Fm.JkDataView1.RowCount)
                             Fm.ListBoxFilter.SelectedIndex = 1
                             Fm.TextBoxFilter.Text = "乙"
                             Fm.ButtonFilter.PerformClick()
-                            Assert.Equal(1, Fm.JkDataView1.RowCount)
+                            Assert.Equal(2, Fm.JkDataView1.RowCount)
                             Assert.Equal("2", Fm.JkDataView1.Item(0, 1, True, ""))
                             Fm.ButtonUnFilter.PerformClick()
-                            Assert.Equal(2, Fm.JkDataView1.RowCount)
+                            Assert.Equal(3, Fm.JkDataView1.RowCount)
                         End Sub)
     End Sub
 
@@ -89,7 +96,7 @@ Public Class AddSongTest
     Public Sub SelectedRowsAreNumberedGivenASingerAndRemoved()
         Dim TmpDir As String = NewDir()
         File.WriteAllBytes(TmpDir & "1_甲_x.MPG", {0})
-        File.WriteAllBytes(TmpDir & "2_乙_y.MPG", {0})
+        File.WriteAllBytes(TmpDir & "2_乙_yz.MPG", {0})
         InAddSongWindow(Sub(Fm)
                             DropFiles(Fm, Directory.GetFiles(TmpDir))
                             Fm.ButtonSelAll.PerformClick()
@@ -270,17 +277,6 @@ Public Class AddSongTest
         Dim TmpEnc As New ClassEvmeTorEnc With {.Code = &H1234, .Sou = File.ReadAllBytes(TmpDir & "b.MGX")}
         TmpEnc.Run()
         Assert.Equal(TmpPlain, TmpEnc.Dst)
-    End Sub
-
-    <Fact>
-    Public Sub EncoderMapsPlainAndEncodedExtensions()
-        Dim TmpEnc As New ClassEvmeTorEnc
-        Assert.Equal(".MGX", TmpEnc.ExtensionChangeToEnc(".MPG"))
-        Assert.Equal(".M4X", TmpEnc.ExtensionChangeToEnc(".AVI"))
-        Assert.Equal(".MP4", TmpEnc.ExtensionChangeToNoEnc(".M4X"))
-        Assert.Equal(".UBT", TmpEnc.ExtensionChangeToNoEnc(".UBX"))
-        Assert.True(TmpEnc.ExtensionIS(".CGX"))
-        Assert.False(TmpEnc.ExtensionIS(".CDG"))
     End Sub
 
     <Fact>

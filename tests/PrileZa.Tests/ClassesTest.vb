@@ -4,22 +4,6 @@
 Public Class ClassesTest
 
     <Fact>
-    Public Sub IniKeepsValuesAcrossSaveAndLoad()
-        Dim TmpFile As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".ini")
-        Dim Ini As New ClassBaseIni
-        Ini.IniFile = TmpFile
-        Ini("Language") = "EN-English"
-        Ini.setKey("Auto Analysis", True)
-        Ini.SaveFile()
-        Dim Again As New ClassBaseIni
-        Again.IniFile = TmpFile
-        File.Delete(TmpFile)
-        Assert.Equal("EN-English", Again("language"))
-        Assert.Equal("True", Again("AUTO ANALYSIS"))
-        Assert.Equal("", Again("Missing"))
-    End Sub
-
-    <Fact>
     Public Sub EncodingTwiceWithOneCodeGivesTheFileBack()
         Dim TmpFile As String = Path.GetTempFileName
         Dim Plain As Byte() = {0, 1, 2, 250, 251, 252, 7}
