@@ -1566,6 +1566,7 @@ Public Class ClassLoadUDBSongList
                         ' 0x0512 and become "512".
                         LoadUDBS1.SongNewDate(DataCount) = Hex(BitConverter.ToInt16(TmpSongBytes, DataOffset + 30))
                         LoadUDBS1.SongFilePathName(DataCount) = TmpSongListFile
+                        LoadUDBS1.SongFileIsHave(DataCount) = If(TmpSongListFile <> "", "O", "X")
 
                         'SongS1 read Song Name
                         TmpSongNamePH = ""
@@ -1839,6 +1840,7 @@ RtSub:
                         LoadUDBS0.SongFileTypeIdStr(DataCount) = UdbSongTypeToPrintStr(TmpNumber1, False)
                         LoadUDBS0.SongGender(DataCount) = TmpSongBytes(DataOffset + 25)
                         LoadUDBS0.SongFilePathName(DataCount) = TmpSongListFile
+                        LoadUDBS0.SongFileIsHave(DataCount) = If(TmpSongListFile <> "", "O", "X")
 
                         TmpString = ""
                         If FindBytesEnd(TmpSongBytes, DataOffset + 26, Tmp, tmp1) > -1 Then

@@ -26,7 +26,7 @@ Partial Public Class Form1Main
             If UdbBase.UdbFormat = ClassUdbSongType.UdbFormatType.None Then
                 SelectHD = ""
             Else
-                SelectHD = App.Drive.Data(Me.Form1ListBoxHd.SelectedIndex).Name
+                SelectHD = App.AddPath(App.Drive.Data(Me.Form1ListBoxHd.SelectedIndex).Name)
                 ' Columns are filled only when songs were read; the counts below then report the
                 ' empty grid.
                 If tmpSongType.SongCount > 0 Then

@@ -604,15 +604,15 @@ Partial Public Class Form3AddSong
     End Function
 
     ''' <summary>
-    ''' Adds an MP3 at TmpDistance, encoded when TmpIsEnc. With IsMP3G checked, an MP3 that has a .CDG of
-    ''' the same name beside it goes in as one MP3G file. Returns 0 on success.
+    ''' Adds an MP3 at TmpDistance, encoded when TmpIsEnc. With IsMP3G checked and the licence's MP3G flag
+    ''' set, an MP3 that has a .CDG of the same name beside it goes in as one MP3G file. Returns 0 on success.
     ''' </summary>
     Private Function RunAddMp3File(ByVal TmpSource As String, ByVal TmpDistance As String, ByVal TmpIsEnc As Boolean) As Integer
         Dim Result As Integer = 0
         Dim TmpFileData() As String = SplitFileName(TmpSource)
         Dim TmpCdgFile As String = TmpFileData(0) & TmpFileData(1) & ".CDG"
         Dim TmpMp3File As String = TmpSource
-        If CheckBoxIsMP3G.Checked AndAlso File.Exists(TmpCdgFile) Then
+        If ModuleBase.App.License.IsSupperMp3G AndAlso CheckBoxIsMP3G.Checked AndAlso File.Exists(TmpCdgFile) Then
             TmpMp3File = ModuleBase.App.AddPath(My.Computer.FileSystem.SpecialDirectories.Temp) & "AddMp3File.mp3g"
             Dim TmpMp3G As New ClassEvmetorMp3GBase
             TmpMp3G.Mp3Cdg2EvmetorMp3GFile(TmpMp3File, TmpSource, TmpCdgFile)

@@ -35,6 +35,17 @@ Public Class AddSongTest
         If TmpError IsNot Nothing Then TmpError.Throw()
     End Sub
 
+    ''' <summary>
+    ''' Opens a drive holding a one-song library from the main window's drive list.
+    ''' </summary>
+    Private Shared Function OpenLibrary() As String
+        Dim TmpDrive As String = MakeDrive()
+        FillGrid({New Song("1001", "月亮代表我的心", "鄧麗君")})
+        Save(TmpDrive, ClassUdbSongType.UdbFormatType.SongS1)
+        Open()
+        Return TmpDrive
+    End Function
+
     Private Shared Function NewDir() As String
         Dim TmpDir As String = Path.Combine(Path.GetTempPath, "AddSong" & Guid.NewGuid.ToString("N")) & "/"
         Directory.CreateDirectory(TmpDir)
@@ -206,25 +217,11 @@ Public Class AddSongTest
     End Function
 
     <Fact>
-    Public Sub VcdDatIsListedAndItsSectorsBecomeAnMpeg()
-        Dim TmpDir As String = NewDir()
-        Directory.CreateDirectory(TmpDir & "MPEGAV")
-        Directory.CreateDirectory(TmpDir & "out")
-        Dim TmpMpeg() As Byte = MakeDat(TmpDir & "MPEGAV/AVSEQ01.DAT", 2)
-        Dim TmpData As ClassSongDataType = New ClassLoadUDBSongList().LoadVCDFileList(TmpDir)
-        Assert.Equal(1, TmpData.SongCount)
-        Assert.Equal(0, Program.Run(AddSongFm, "RunGetMpeg", TmpData.SongFilePathName(0), TmpDir & "out\a.MPG", "", False))
-        Assert.Equal(TmpMpeg, File.ReadAllBytes(TmpDir & "out/a.MPG"))
-    End Sub
-
-    <Fact>
     Public Sub VcdTrackTypedInIsImportedAsAnMpg()
         Dim TmpSrc As String = NewDir()
-        Dim TmpLib As String = NewDir()
+        Dim TmpLib As String = OpenLibrary()
         Directory.CreateDirectory(TmpSrc & "MPEGAV")
         Dim TmpMpeg() As Byte = MakeDat(TmpSrc & "MPEGAV/AVSEQ01.DAT", 1)
-        Program.Main.SelectHD = TmpLib
-        UdbBase.UdbFormat = ClassUdbSongType.UdbFormatType.SongS1
         InAddSongWindow(Sub(Fm)
                             Fm.JkDataView1.RemoveAllItem()
                             Program.Run(Fm, "TmpDataToJkView", New ClassLoadUDBSongList().LoadVCDFileList(TmpSrc), Fm.JkDataView1)
@@ -282,12 +279,10 @@ Public Class AddSongTest
     <Fact>
     Public Sub ImportEncodesIntoTheLibraryAndSavesItsList()
         Dim TmpSrc As String = NewDir()
-        Dim TmpLib As String = NewDir()
+        Dim TmpLib As String = OpenLibrary()
         File.WriteAllBytes(TmpSrc & "7701_月亮_歌手甲.MPG", {1, 2, 3})
         File.WriteAllBytes(TmpSrc & "7702_雨夜花_歌手乙.MP3", {4, 5})
         File.WriteAllBytes(TmpSrc & "7702_雨夜花_歌手乙.CDG", {6})
-        Program.Main.SelectHD = TmpLib
-        UdbBase.UdbFormat = ClassUdbSongType.UdbFormatType.SongS1
         InAddSongWindow(Sub(Fm)
                             DropFiles(Fm, Directory.GetFiles(TmpSrc))
                             Assert.Equal(2, Fm.JkDataView1.RowAllCount)
@@ -303,13 +298,24 @@ Public Class AddSongTest
         Dim TmpEnc As New ClassEvmeTorEnc With {.Code = UdbBase.EncCode, .Sou = File.ReadAllBytes(TmpLib & "Songs/FF/77/FF7701.MGX")}
         TmpEnc.Run()
         Assert.Equal(New Byte() {1, 2, 3}, TmpEnc.Dst)
-        Assert.True(File.Exists(TmpLib & "Songs/FF/77/FF7702.M3X"))
-        Dim TmpData As New ClassSongDataType
-        Assert.Equal(ClassUdbSongType.UdbFormatType.SongS1, New ClassLoadUDBSongList().LoadUdb(TmpData, New ClassUdbSingerDataType, False, TmpLib & "UDB/", True, False))
-        Dim TmpRow As Integer = Array.IndexOf(TmpData.SongNumber, "7702")
-        Assert.Equal("雨夜花", TmpData.SongName(TmpRow))
-        Assert.Equal("歌手乙", TmpData.SongSinger(TmpRow))
-        Assert.Equal(16, CInt(TmpData.SongFileTypeId(TmpRow)))
+        ' Without the licence's MP3G flag the MP3 goes in plain, though its CDG is beside it.
+        TmpEnc.Sou = File.ReadAllBytes(TmpLib & "Songs/FF/77/FF7702.M3X")
+        TmpEnc.Run()
+        Assert.Equal(New Byte() {4, 5}, TmpEnc.Dst)
         Assert.Equal(Format(Date.Now, "yyMM"), File.ReadAllText(TmpLib & "NEWSONGS.TXT").Split("="c, ChrW(13))(1))
+        ' The library opened again finds the new songs' files; the old song has none.
+        Open()
+        Dim TmpView As MelnoNor.JkDataView = Program.Main.JkDataView1
+        Dim TmpRow As Integer = TmpView.FindAllItem(1, "7702", 0)
+        Assert.Equal({"雨夜花", "歌手乙", "16", "O"}, {TmpView.SourceItem(TmpRow, 7, True, ""), TmpView.SourceItem(TmpRow, 9, True, ""), TmpView.SourceItem(TmpRow, 12, True, ""), TmpView.SourceItem(TmpRow, 20, True, "")})
+        Assert.Equal("X", TmpView.SourceItem(TmpView.FindAllItem(1, "1001", 0), 20, True, ""))
+        ' With the flag, as after a passed licence check, the MP3 and its CDG become one MP3G.
+        ModuleBase.App.License.IsSupperMp3G = True
+        Try
+            Assert.Equal(0, Program.Run(AddSongFm, "RunAddMp3File", TmpSrc & "7702_雨夜花_歌手乙.MP3", TmpSrc & "g.MP3", False))
+        Finally
+            ModuleBase.App.License.IsSupperMp3G = False
+        End Try
+        Assert.Equal("MP3G", Text.Encoding.ASCII.GetString(File.ReadAllBytes(TmpSrc & "g.MP3"), 0, 4))
     End Sub
 End Class

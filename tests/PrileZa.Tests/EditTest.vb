@@ -135,7 +135,7 @@ Public Class EditTest
         Dim TmpDrive As String = OpenLibrary()
         Dim TmpMain As Form1Main = Program.Main
         SelectRows(1)
-        TmpMain.SaveFileDialog1.FileName = TmpDrive & "OutPut.TXT"
+        TmpMain.SaveFileDialog1.FileName = ""
         Program.Answering(Sub() TmpMain.MenuItemOutPutTxt.PerformClick())
         Dim TmpLines() As String = Split(File.ReadAllText(TmpDrive & "OutPut.TXT", Text.Encoding.Unicode), vbCrLf)
         Assert.Equal(3, TmpLines.Length)

@@ -20,15 +20,15 @@ Public Module Library
     End Class
 
     ''' <summary>
-    ''' Makes an empty drive folder and puts it first in the drive list, as the listing of the
-    ''' machine's drives would.
+    ''' Makes an empty drive folder and puts it first in the drive list, named as Mono names a
+    ''' mount point (no trailing separator). Returns the folder with its separator.
     ''' </summary>
     Public Function MakeDrive() As String
-        Dim TmpDrive As String = Path.Combine(Path.GetTempPath, "drive" & Guid.NewGuid.ToString("N")) & "/"
+        Dim TmpDrive As String = Path.Combine(Path.GetTempPath, "drive" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(TmpDrive)
         GetType(ClassDriveData).GetField("_Name", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(App.Drive.Data(0), TmpDrive)
         Program.Run(Program.Main, "ChangeHdListLang")
-        Return TmpDrive
+        Return TmpDrive & "/"
     End Function
 
     ''' <summary>
