@@ -600,7 +600,7 @@ Public Class ClassMdbViewData
                                 GoTo GoEndIsFind
                             End If
                         Case 2 'TAIL
-                            TmpFirstIndex = TmpTextUpper.IndexOf(TmpArray(v))
+                            TmpFirstIndex = TmpTextUpper.LastIndexOf(TmpArray(v))
                             If TmpFirstIndex > -1 Then
                                 If TmpFirstIndex = TmpTextUpper.Length - TmpArray(v).Length Then
                                     TmpIsFind = True
@@ -763,7 +763,7 @@ GoEndIsFind:
                                 GoTo GoEndIsFind
                             End If
                         Case 2 'TAIL
-                            TmpFirstIndex = TmpTextUpper.IndexOf(TmpArray(v))
+                            TmpFirstIndex = TmpTextUpper.LastIndexOf(TmpArray(v))
                             If TmpFirstIndex > -1 Then
                                 If TmpFirstIndex = TmpTextUpper.Length - TmpArray(v).Length Then
                                     TmpIsFind = True
@@ -1931,8 +1931,8 @@ GoEndIsFind:
             Me.SourceItem(x).DataType = System.Type.GetTypeCode(Me.SQLReader.GetFieldType(x))
         Next
         Me.SQLReader.Close()
-        Me.MakekListViewItems()
         Me.SourceItemCount = SqlRowSum
+        Me.MakekListViewItems()
         Me.ShowItemID = TmpShowItem
         Return SqlRowSum
     End Function

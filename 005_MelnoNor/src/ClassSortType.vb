@@ -159,7 +159,7 @@ Public Class ClassSortType
         Get
             Dim Ret As String = ""
             Dim nIdx As Integer
-            nIdx = Array.IndexOf(_TypeValues, _Type)
+            nIdx = Array.IndexOf(_TypeValues, CInt(_Type))
             ' A _Type value that is not one of the enum members gives an empty string.
             If nIdx < 0 Then
                 Ret = ""

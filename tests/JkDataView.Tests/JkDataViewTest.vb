@@ -41,14 +41,14 @@ Public Class JkDataViewTest
 
     <Theory>
     <InlineData("ab,CD", "ab,cd")>
-    <InlineData("*", "ab,abc,cd,xab,12,5")>
+    <InlineData("*", "ab,abc,cd,xab,12,5,Hey Jude")>
     <InlineData("ab*", "ab,abc")>
-    <InlineData("*ab", "ab,xab")>
+    <InlineData("*ab,*e", "ab,xab,Hey Jude")>
     <InlineData("*b*", "ab,abc,xab")>
     <InlineData("???", "abc,xab")>
     <InlineData("4-12", "12,5")>
     Public Sub FilterTermsFollowTheirPatternRules(ByVal Terms As String, ByVal Expected As String)
-        Dim View As JkDataView = MakeView({"1", "2", "3", "4", "5", "6"}, {"ab", "abc", "cd", "xab", "12", "5"})
+        Dim View As JkDataView = MakeView({"1", "2", "3", "4", "5", "6", "7"}, {"ab", "abc", "cd", "xab", "12", "5", "Hey Jude"})
         View.FilterColumnIndex = 1
         View.FilterStr = Terms
         View.FilterAll()
@@ -57,14 +57,14 @@ Public Class JkDataViewTest
 
     <Fact>
     Public Sub SubFilterNarrowsTheShownRowsAndShowAllClears()
-        Dim View As JkDataView = MakeView({"10", "11", "20"}, {"ab", "cd", "ab"})
+        Dim View As JkDataView = MakeView({"10", "11", "202"}, {"ab", "cd", "ab"})
         View.FilterColumnIndex = 1
         View.FilterStr = "ab"
         View.FilterAll()
         View.SubFilterColumnIndex = 0
-        View.SubFilterStr = "2*"
+        View.SubFilterStr = "*2"
         View.FilterSub()
-        Assert.Equal("20", Shown(View, 0))
+        Assert.Equal("202", Shown(View, 0))
         View.ShowAllItem()
         Assert.Equal(3, View.RowCount)
     End Sub
@@ -72,6 +72,7 @@ Public Class JkDataViewTest
     <Fact>
     Public Sub SortOrdersTheShownRows()
         Dim View As JkDataView = MakeView({"3", "1", "2"}, {"c", "a", "b"})
+        Assert.Equal("TW_STROKE", View.SortStr)
         View.Sort(1, SortOrder.Ascending, -1)
         Assert.Equal("a,b,c", Shown(View))
         View.Sort(1, SortOrder.Descending, -1)
@@ -176,6 +177,9 @@ Public Class JkDataViewTest
             End Using
         End Using
         Dim View As New JkDataView
+        Dim Host As New Form
+        Host.Controls.Add(View)
+        Host.Show()
         View.SetSqlSource = Path
         View.SetSqlTable = "Song"
         View.LoadMdb()
@@ -188,5 +192,6 @@ Public Class JkDataViewTest
         Assert.Equal("x,", Shown(View, 2))
         View.Sort(2, SortOrder.Ascending, -1)
         Assert.Equal(",x", Shown(View, 2))
+        Host.Dispose()
     End Sub
 End Class
