@@ -97,10 +97,10 @@ Public Class ClassPrint
         Dim LocIsOk As Boolean = True
         If TmpSrcIndex <> TmpDstIndex AndAlso TmpSrcIndex >= 0 AndAlso TmpDstIndex >= 0 AndAlso TmpSrcIndex < _Controls.Count AndAlso TmpDstIndex < _Controls.Count Then
             Dim LocTmpControl As Object
-            LocTmpControl = _Controls.Item(TmpSrcIndex).Clone
+            LocTmpControl = _Controls.Item(TmpSrcIndex)
 
-            _Controls.Item(TmpSrcIndex) = _Controls.Item(TmpDstIndex).Clone
-            _Controls.Item(TmpDstIndex) = LocTmpControl.Clone
+            _Controls.Item(TmpSrcIndex) = _Controls.Item(TmpDstIndex)
+            _Controls.Item(TmpDstIndex) = LocTmpControl
             RaiseEvent OnChangeArrayListControlValue(_Controls.Item(TmpDstIndex), "", "")
         End If
         Return LocIsOk
@@ -225,8 +225,8 @@ Public Class ClassPrint
                 Exit For
             End If
         Next
-        PrinterArea.PageWidth = PrintDocument1.DefaultPageSettings.Bounds.Width
-        PrinterArea.PageHeight = PrintDocument1.DefaultPageSettings.Bounds.Height
+        PrinterArea.PageWidth = PrintDocument1.DefaultPageSettings.PaperSize.Width
+        PrinterArea.PageHeight = PrintDocument1.DefaultPageSettings.PaperSize.Height
 
         PrinterArea.Left = PrintDocument1.DefaultPageSettings.PrintableArea.Left
         PrinterArea.Top = PrintDocument1.DefaultPageSettings.PrintableArea.Top
@@ -703,6 +703,9 @@ Public Class ClassPrint
 
                 Dim LocIndex As Integer
                 Dim LocUbound As Integer
+                ' The page is painted by the preview's code into a page-sized bitmap, since Mono
+                ' draws text on the printer's Graphics larger than shapes.
+                Dim LocPage As New Bitmap(PrintDocument1.DefaultPageSettings.PaperSize.Width, PrintDocument1.DefaultPageSettings.PaperSize.Height)
 
                 For i As Integer = 0 To Controls.Count - 1
                     If Controls(i).GetType Is LocClassPrintLabel.GetType Then
@@ -722,15 +725,15 @@ Public Class ClassPrint
                             LocClassPrintLabel.Text = LocClassPrintLabel.Text.Replace("{Date}", Format(DateTime.Today, LocClassPrintLabel.Tag))
                         End If
 
-                        LocClassPrintLabel.Print(e.Graphics, PrintDocument1, PrinterArea)
+                        LocClassPrintLabel.ViewPaint(LocPage, PrinterArea)
 
                         LocClassPrintLabel.Text = LocTextStr
                     ElseIf Controls(i).GetType Is LocClassPrintTable.GetType Then
                         LocClassPrintTable = Controls(i)
-                        LocClassPrintTable.Print(e.Graphics, PrintDocument1, PrinterArea)
+                        LocClassPrintTable.ViewPaint(LocPage, PrinterArea)
                     ElseIf Controls(i).GetType Is LocClassPrintImage.GetType Then
                         LocClassPrintImage = Controls(i)
-                        LocClassPrintImage.Print(e.Graphics, PrintDocument1, PrinterArea)
+                        LocClassPrintImage.ViewPaint(LocPage, PrinterArea)
                     ElseIf Controls(i).GetType Is LocClassPrintSongTable.GetType Then
                         LocClassPrintSongTable = Controls(i)
                         ' Cleared first so rows from an earlier page cannot remain when this page
@@ -746,10 +749,15 @@ Public Class ClassPrint
                                 Next
                             End If
 
-                            LocClassPrintSongTable.Print(e.Graphics, PrintDocument1, PrinterArea)
+                            LocClassPrintSongTable.ViewPaint(LocPage, PrinterArea)
                         End If
                     End If
                 Next
+                ' The printer gets a copy that it alone holds: Mono's printer surface keeps reading the
+                ' drawn image, and the paint code leaves Graphics open on LocPage.
+                Using LocCopy As New Bitmap(LocPage)
+                    e.Graphics.DrawImage(LocCopy, -PrintDocument1.DefaultPageSettings.HardMarginX, -PrintDocument1.DefaultPageSettings.HardMarginY, LocPage.Width, LocPage.Height)
+                End Using
                 If IsPrintOnePage = False Then
                     _PrintPageIndex = _PrintPageIndex + 1
                 End If

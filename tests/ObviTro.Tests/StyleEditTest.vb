@@ -92,6 +92,21 @@ Public Class StyleEditTest
         Mouse("MouseUp", X2, Y2)
     End Sub
 
+    ''' <summary>
+    ''' Picks row Name of the selected element's attribute list, types Text and presses Enter.
+    ''' </summary>
+    Private Sub TypeAttrib(ByVal Name As String, ByVal Text As String)
+        Dim Attribs As ListView = CType(Member(Form, "ListViewAttrib"), ListView)
+        Dim Rows As ClassAttribType() = CType(Member(Member(Form, "SelData"), "ControlAttrib"), ClassAttribType())
+        Attribs.SelectedItems.Clear()
+        Attribs.Items(Array.FindIndex(Rows, Function(R) R.Name = Name)).Selected = True
+        Call_("SelectAttrib")
+        Dim Box As TextBox = CType(Member(Form, "TextBoxAttrib"), TextBox)
+        Assert.True(Box.Visible)
+        Box.Text = Text
+        Call_("TextBoxAttrib_KeyUp", Box, New KeyEventArgs(Keys.Enter))
+    End Sub
+
     Private Function StyleWithEveryElement() As ClassPrint
         Dim Print As New ClassPrint
         Dim Label As New ClassPrintLabel
@@ -130,6 +145,23 @@ Public Class StyleEditTest
             Next
         Next
         Return Count
+    End Function
+
+    ''' <summary>
+    ''' The share of A's dark pixels that have a dark pixel of B at most one pixel away.
+    ''' </summary>
+    Private Shared Function Ink(ByVal A As Bitmap, ByVal B As Bitmap) As Double
+        Dim Dark = Function(Image As Bitmap, X As Integer, Y As Integer) X >= 0 AndAlso Y >= 0 AndAlso X < Image.Width AndAlso Y < Image.Height AndAlso Image.GetPixel(X, Y).A > 127 AndAlso Image.GetPixel(X, Y).GetBrightness < 0.5
+        Dim Count As Integer = 0, Found As Integer = 0
+        For X As Integer = 0 To A.Width - 1
+            For Y As Integer = 0 To A.Height - 1
+                If Dark(A, X, Y) Then
+                    Count += 1
+                    If Enumerable.Range(0, 9).Any(Function(N) Dark(B, X + N Mod 3 - 1, Y + N \ 3 - 1)) Then Found += 1
+                End If
+            Next
+        Next
+        Return Found / Count
     End Function
 #End Region
 
@@ -203,10 +235,16 @@ Public Class StyleEditTest
         Assert.Equal(1, Combo.SelectedIndex)
         Call_("ToolStripButtonDown_Click", Form, EventArgs.Empty)
         Assert.Equal("TitleLabel,TitleLabel1", ElementNames())
+        ' Both elements that changed places still tell the list when they are renamed.
+        TypeAttrib("Name", "Moved")
+        Combo.SelectedIndex = 1
+        TypeAttrib("Name", "Moved1")
+        Assert.Equal("Moved,Moved1", ComboNames())
+        Assert.Equal(ComboNames(), ElementNames())
 
         ' Delete removes the selected element from the page and the list.
         Call_("PictureBox1_PreviewKeyDown", Picture, New PreviewKeyDownEventArgs(Keys.Delete))
-        Assert.Equal("TitleLabel1", ComboNames())
+        Assert.Equal("Moved", ComboNames())
         Assert.Equal(ComboNames(), ElementNames())
     End Sub
 
@@ -224,14 +262,7 @@ Public Class StyleEditTest
     Public Sub AttributeTextTypedWithEnterChangesTheElement()
         OpenEditor()
         Draw(1, 20, 20, 119, 59)
-        Dim Attribs As ListView = CType(Member(Form, "ListViewAttrib"), ListView)
-        Dim Rows As ClassAttribType() = CType(Member(Member(Form, "SelData"), "ControlAttrib"), ClassAttribType())
-        Attribs.Items(Array.FindIndex(Rows, Function(R) R.Name = "Text")).Selected = True
-        Call_("SelectAttrib")
-        Dim Box As TextBox = CType(Member(Form, "TextBoxAttrib"), TextBox)
-        Assert.True(Box.Visible)
-        Box.Text = "Index"
-        Call_("TextBoxAttrib_KeyUp", Box, New KeyEventArgs(Keys.Enter))
+        TypeAttrib("Text", "Index")
         Assert.Equal("Index", CType(View.Controls(0), ClassPrintLabel).Text)
     End Sub
 
@@ -273,7 +304,7 @@ Public Class StyleEditTest
         Dim Print As New ClassPrint
         Dim Area As RectangleF = Print.PrintDocument1.DefaultPageSettings.PrintableArea
         ' A printer that reports no printable area (Mono's PDF printer) gives the whole page.
-        If Area.Width = 0 Then Area.Size = Print.PrintDocument1.DefaultPageSettings.Bounds.Size
+        If Area.Width = 0 Then Area.Size = New SizeF(Print.PrintDocument1.DefaultPageSettings.PaperSize.Width, Print.PrintDocument1.DefaultPageSettings.PaperSize.Height)
         Dim Label As New ClassPrintLabel
         Label.Name = "Page Label"
         Label.Text = "1 / 1"
@@ -302,7 +333,7 @@ Public Class StyleEditTest
     End Sub
 
     <Fact>
-    Public Sub TestPrintWritesAPdfPage()
+    Public Sub TestPrintWritesThePreviewToAPdfPage()
         Dim Folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim Before As Integer = If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf").Length, 0)
         ' The editor prints its page with its own sample songs.
@@ -323,5 +354,16 @@ Public Class StyleEditTest
         Dim Content As String = File.ReadAllText(Newest, System.Text.Encoding.ASCII)
         Assert.StartsWith("%PDF", Content)
         Assert.Contains("/Type /Page", Content.Replace("/Type/Page", "/Type /Page"))
+        ' Its first page, read at the preview's 100 dots an inch (by the PDF printer's Ghostscript),
+        ' shows the preview's texts at their size and place.
+        Dim Png As String = Path.Combine(Dir, "page.png")
+        Process.Start(New ProcessStartInfo("gs", "-q -dSAFER -dBATCH -dNOPAUSE -sDEVICE=png16m -r100 -dLastPage=1 -sOutputFile=""" & Png & """ """ & Newest & """") With {.UseShellExecute = False}).WaitForExit()
+        View.ViewZoom = 1
+        View.ViewRefresh()
+        Dim Preview As Bitmap = View.ViewImage
+        Dim Printed As New Bitmap(Png)
+        Dim PreviewInPrint As Double = Ink(Preview, Printed), PrintInPreview As Double = Ink(Printed, Preview)
+        Printed.Dispose()
+        Assert.True(PreviewInPrint > 0.9 AndAlso PrintInPreview > 0.9, PreviewInPrint & " of the preview printed, " & PrintInPreview & " of the print in the preview")
     End Sub
 End Class
