@@ -882,15 +882,18 @@ Partial Public Class Form1Main
     ''' update3.upd (UpUpDate) in the program folder names the newest version as "Version = ...".
     ''' When that is not the running App.Version, the user is asked with HaveUpDateStr and, on Yes,
     ''' the updater runs as from the Update menu. A missing file or the running version does
-    ''' nothing.
+    ''' nothing. It runs on the CheckAutoUpdate thread, so the question and the update are handed
+    ''' to the window's thread.
     ''' </summary>
     Private Sub RunAutoUpDate()
         If System.IO.File.Exists(App.Path & UpUpDate) Then
             Dim TmpUpDate As New ClassIni(App.Path & UpUpDate)
             If TmpUpDate("Version") <> "" AndAlso TmpUpDate("Version") <> App.Version Then
-                If MessageBox.Show(HaveUpDateStr, App.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                    MenuItemUpData_Click(Nothing, Nothing)
-                End If
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If MessageBox.Show(HaveUpDateStr, App.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                                                    MenuItemUpData_Click(Nothing, Nothing)
+                                                End If
+                                            End Sub))
             End If
         End If
     End Sub

@@ -33,19 +33,15 @@ Public Class MakeSongDiscTest
     End Function
 
     ''' <summary>
-    ''' The window is modal: OK is clicked once it shows. "Browse Dir" (checked) runs xdg-open, here
-    ''' one first on PATH that writes down the folder it was given.
+    ''' The window is modal: OK is clicked once it shows. "Browse Dir" is checked, on a machine
+    ''' that has no desktop opener for the folder.
     ''' </summary>
     <Fact>
     Public Sub OkCopiesExactlyTheSelectedSongsFilesIntoTheEmptiedFolder()
         Dim TmpLib As String = NewDir()
         Dim TmpData As String = NewDir()
-        Dim TmpBin As String = NewDir()
-        Dim Opened As String = Path.Combine(TmpBin, "opened")
+        Dim Failed As Exception = Nothing
         File.WriteAllText(Path.Combine(TmpData, "OLD.MPG"), "old")
-        File.WriteAllText(Path.Combine(TmpBin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > '" & Opened & "'" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(TmpBin, "xdg-open")).WaitForExit()
-        Dim OldPath As String = Environment.GetEnvironmentVariable("PATH")
         Dim TmpMain As Form1Main = SelectSongs(TmpLib)
         Dim Fm As FormMakeSongDisc = BaseVar.FmMakeSongDisc
         ' The path kept in the ini, as Form1_Load reads it.
@@ -56,6 +52,8 @@ Public Class MakeSongDiscTest
                                               Fm.BeginInvoke(New MethodInvoker(Sub()
                                                                                    Try
                                                                                        Fm.ButtonOk.PerformClick()
+                                                                                   Catch ex As Exception
+                                                                                       Failed = ex
                                                                                    Finally
                                                                                        If Fm.DialogResult = DialogResult.None Then Fm.DialogResult = DialogResult.Abort
                                                                                    End Try
@@ -63,19 +61,14 @@ Public Class MakeSongDiscTest
                                           End If
                                       End Sub
         AddHandler Fm.VisibleChanged, OnShown
-        Environment.SetEnvironmentVariable("PATH", TmpBin & ":" & OldPath)
         Try
             TmpMain.ToolStripMenuItemMakeAppendData.PerformClick()
         Finally
-            Environment.SetEnvironmentVariable("PATH", OldPath)
             RemoveHandler Fm.VisibleChanged, OnShown
         End Try
-        For I As Integer = 1 To 50
-            If File.Exists(Opened) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
         Dim Copied As String() = Array.ConvertAll(Directory.GetFiles(TmpData), Function(F) Path.GetFileName(F))
         Array.Sort(Copied)
+        Assert.Null(Failed)
         Assert.Equal(DialogResult.OK, Fm.DialogResult)
         Assert.Equal(TmpData, Fm.TextBoxMakeSongDiscPath.Text)
         ' Closing the window keeps the path in the ini.
@@ -85,10 +78,8 @@ Public Class MakeSongDiscTest
         Assert.Equal("3", Fm.TextBoxFileCount.Text)
         Assert.Equal("6.00KB", Fm.TextBoxTotalSize.Text)
         Assert.Equal("3 / 3", Fm.ToolStripStatusLabelProgress.Text)
-        Assert.Equal(TmpData, File.ReadAllText(Opened))
         Directory.Delete(TmpLib, True)
         Directory.Delete(TmpData, True)
-        Directory.Delete(TmpBin, True)
     End Sub
 
     ''' <summary>

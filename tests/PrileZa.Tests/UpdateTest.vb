@@ -4,7 +4,8 @@
 Public Class UpdateTest
 
     ''' <summary>
-    ''' Runs the check once and returns the captions of the questions it asked, each answered No.
+    ''' Runs the check once on its own thread, as Form1_Load starts it, and returns the captions of
+    ''' the questions it asked, each answered No; a question not on the window's thread is marked.
     ''' </summary>
     Private Shared Function Check(ByVal TmpUpd As String) As List(Of String)
         Dim TmpFile As String = App.Path & "update3.upd"
@@ -14,13 +15,18 @@ Public Class UpdateTest
         AddHandler TmpTimer.Tick, Sub()
                                       For Each TmpForm As Form In Application.OpenForms.Cast(Of Form).ToArray
                                           If TmpForm.Modal AndAlso TmpForm.Visible Then
-                                              TmpAsked.Add(TmpForm.Text)
+                                              TmpAsked.Add(TmpForm.Text & If(TmpForm.InvokeRequired, " (not on the window's thread)", ""))
                                               TmpForm.DialogResult = DialogResult.No
                                           End If
                                       Next
                                   End Sub
         TmpTimer.Start()
-        Program.Run(Program.Main, "RunAutoUpDate")
+        Dim TmpMain As Form1Main = Program.Main
+        Dim TmpCheck As New Threading.Thread(Sub() Program.Run(TmpMain, "RunAutoUpDate"))
+        TmpCheck.Start()
+        While Not TmpCheck.Join(10)
+            Application.DoEvents()
+        End While
         TmpTimer.Dispose()
         File.Delete(TmpFile)
         Return TmpAsked
