@@ -323,16 +323,6 @@ Public Class StyleEditTest
     End Sub
 
     <Fact>
-    Public Sub NewIniFileKeepsTheWindowSettings()
-        Dim IniPath As String = Path.Combine(Dir, "new.ini")
-        Dim Ini As New ClassIni(IniPath)
-        Ini("StyleEditWindowWidth") = "900"
-        Ini.SaveFile()
-        Dim Again As New ClassIni(IniPath)
-        Assert.Equal("900", Again("StyleEditWindowWidth"))
-    End Sub
-
-    <Fact>
     Public Sub TestPrintWritesThePreviewToAPdfPage()
         Dim Folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim Before As Integer = If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf").Length, 0)

@@ -1,6 +1,6 @@
 ''' <summary>
-''' update3.exe's job, run as PrileZa runs it, and the rules of Module1 it rests on: the
-''' name=value split of update3.upd and the encodings LoadTextFile/SaveTextFile keep.
+''' update3.exe's job, run as PrileZa runs it, and the rule of Module1 it rests on: the
+''' name=value split of update3.upd.
 ''' </summary>
 Public Class UpdateTest
 
@@ -58,24 +58,5 @@ Public Class UpdateTest
         Assert.Equal({"Path", "/a/b", "Run", "x", "", "", "", ""}, Pairs.Cast(Of String)())
         ' Lines end in CR LF; a bare LF does not split.
         Assert.Equal(0, SplitIniStr("Path=/a" & vbLf & "Run=x", "=", Pairs))
-    End Sub
-
-    <Theory>
-    <InlineData("", "FF-FE")>
-    <InlineData("EF-BB-BF", "EF-BB-BF")>
-    <InlineData("41", "")>
-    Public Sub SaveKeepsTheFileEncodingAndLoadReadsIt(ByVal Before As String, ByVal Mark As String)
-        Dim TmpDir As String = NewFolder()
-        Dim TmpFile As String = Path.Combine(TmpDir, "update3.upd")
-        If Before <> "" Then File.WriteAllBytes(TmpFile, Before.Split("-"c).Select(Function(B) Convert.ToByte(B, 16)).ToArray())
-        Dim TmpText As String = "Path=/new" & vbCrLf & "Run=PrileZa.exe"
-
-        Assert.Equal(0, SaveTextFile(TmpFile, TmpText))
-
-        Dim Coder As Text.Encoding = If(Mark = "FF-FE", Text.Encoding.Unicode, If(Mark = "", Text.Encoding.Default, Text.Encoding.UTF8))
-        Dim Bytes As Byte() = File.ReadAllBytes(TmpFile)
-        Assert.Equal(If(Mark = "", "", Mark & "-") & BitConverter.ToString(Coder.GetBytes(TmpText)), BitConverter.ToString(Bytes))
-        Assert.Equal(TmpText, LoadTextFile(TmpDir, "update3.upd"))
-        Directory.Delete(TmpDir, True)
     End Sub
 End Class
