@@ -35,17 +35,6 @@ Public Class AddSongTest
         If TmpError IsNot Nothing Then TmpError.Throw()
     End Sub
 
-    ''' <summary>
-    ''' Opens a drive holding a one-song library from the main window's drive list.
-    ''' </summary>
-    Private Shared Function OpenLibrary() As String
-        Dim TmpDrive As String = MakeDrive()
-        FillGrid({New Song("1001", "月亮代表我的心", "鄧麗君")})
-        Save(TmpDrive, ClassUdbSongType.UdbFormatType.SongS1)
-        Open()
-        Return TmpDrive
-    End Function
-
     Private Shared Function NewDir() As String
         Dim TmpDir As String = Path.Combine(Path.GetTempPath, "AddSong" & Guid.NewGuid.ToString("N")) & "/"
         Directory.CreateDirectory(TmpDir)
@@ -219,7 +208,7 @@ Public Class AddSongTest
     <Fact>
     Public Sub VcdTrackTypedInIsImportedAsAnMpg()
         Dim TmpSrc As String = NewDir()
-        Dim TmpLib As String = OpenLibrary()
+        Dim TmpLib As String = OpenLibrary({New Song("1001", "月亮代表我的心", "鄧麗君")})
         Directory.CreateDirectory(TmpSrc & "MPEGAV")
         Dim TmpMpeg() As Byte = MakeDat(TmpSrc & "MPEGAV/AVSEQ01.DAT", 1)
         InAddSongWindow(Sub(Fm)
@@ -279,7 +268,7 @@ Public Class AddSongTest
     <Fact>
     Public Sub ImportEncodesIntoTheLibraryAndSavesItsList()
         Dim TmpSrc As String = NewDir()
-        Dim TmpLib As String = OpenLibrary()
+        Dim TmpLib As String = OpenLibrary({New Song("1001", "月亮代表我的心", "鄧麗君")})
         File.WriteAllBytes(TmpSrc & "7701_月亮_歌手甲.MPG", {1, 2, 3})
         File.WriteAllBytes(TmpSrc & "7702_雨夜花_歌手乙.MP3", {4, 5})
         File.WriteAllBytes(TmpSrc & "7702_雨夜花_歌手乙.CDG", {6})

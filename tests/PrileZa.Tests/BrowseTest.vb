@@ -5,17 +5,9 @@ Public Class BrowseTest
 
     Private Shared ReadOnly Songs() As Song = {New Song("1001", "月亮代表我的心", "鄧麗君"), New Song("1002", "甜蜜蜜", "鄧麗君"), New Song("1003", "甜蜜蜜", "鄧 麗君"), New Song("20003", "K歌之王", "陳奕迅", 3)}
 
-    Private Shared Function OpenLibrary() As String
-        Dim TmpDrive As String = MakeDrive()
-        FillGrid(Songs)
-        Save(TmpDrive, ClassUdbSongType.UdbFormatType.SongS1)
-        Open()
-        Return TmpDrive
-    End Function
-
     <Fact>
     Public Sub FilterSubFilterAndShowAll()
-        OpenLibrary()
+        OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         TmpMain.ListBoxFilter.SelectedIndex = TmpMain.FilterIndexs.IndexOf(ClassColumnIndex.ColumnIndexType.Name)
         TmpMain.TextBoxFilter.Text = "甜, K"
@@ -32,7 +24,7 @@ Public Class BrowseTest
 
     <Fact>
     Public Sub MemoryGivesTheRememberedListBack()
-        OpenLibrary()
+        OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         TmpMain.ListBoxFilter.SelectedIndex = TmpMain.FilterIndexs.IndexOf(ClassColumnIndex.ColumnIndexType.Number)
         TmpMain.TextBoxFilter.Text = "100*"
@@ -45,7 +37,7 @@ Public Class BrowseTest
 
     <Fact>
     Public Sub FindMarksTheNextMatchingSong()
-        OpenLibrary()
+        OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         ' A character the machine can't show (not in Relation\EnabledChar.Txt) in a song name.
         TmpMain.JkDataView1.Item(1, ClassColumnIndex.ColumnIndexType.Name) = "甜蜜蜜" & ChrW(&H2603)
@@ -62,7 +54,7 @@ Public Class BrowseTest
 
     <Fact>
     Public Sub SelectAllInvertAndNone()
-        OpenLibrary()
+        OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         TmpMain.Form1MenuEditSelectAll.PerformClick()
         Assert.Equal(4, TmpMain.JkDataView1.SelectedCount)
@@ -74,7 +66,7 @@ Public Class BrowseTest
 
     <Fact>
     Public Sub SameNameShowsTheSongsAlike()
-        OpenLibrary()
+        OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         TmpMain.CheckBoxSingerSpaceIsAlike.Checked = True
         TmpMain.ButtonAlikeSongName.PerformClick()
@@ -87,7 +79,7 @@ Public Class BrowseTest
 
     <Fact>
     Public Sub ChoosingASongShowsItAndPreviewsItsMpeg()
-        Dim TmpDrive As String = OpenLibrary()
+        Dim TmpDrive As String = OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         Dim TmpFile As String = TmpDrive & "Songs/FF/10/FF1002.MPG"
         Directory.CreateDirectory(Path.GetDirectoryName(TmpFile))
@@ -102,7 +94,7 @@ Public Class BrowseTest
 
     <Fact>
     Public Sub NewSongDatesAndRankingLoadIntoTheListAndSave()
-        Dim TmpDrive As String = OpenLibrary()
+        Dim TmpDrive As String = OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         File.WriteAllText(TmpDrive & "UDB/NEWSONGS.TXT", "1002=1412" & vbCrLf & "9999=1301")
         File.WriteAllText(TmpDrive & "UDB/HITSONGS.TXT", "20003(1)" & vbCrLf & "1001(2)")

@@ -5,14 +5,6 @@ Public Class EditTest
 
     Private Shared ReadOnly Songs() As Song = {New Song("1001", "月亮代表我的心", "鄧麗君"), New Song("1002", "甜蜜蜜", "鄧麗君", 1, 2, 16), New Song("20003", "K歌之王", "陳奕迅", 3)}
 
-    Private Shared Function OpenLibrary(Optional ByVal TmpFormat As ClassUdbSongType.UdbFormatType = ClassUdbSongType.UdbFormatType.SongS1) As String
-        Dim TmpDrive As String = MakeDrive()
-        FillGrid(Songs)
-        Save(TmpDrive, TmpFormat)
-        Open()
-        Return TmpDrive
-    End Function
-
     Private Shared Function SongFile(ByVal TmpDrive As String, ByVal TmpNumber As String, ByVal TmpExtension As String) As String
         Dim TmpFile As String = UdbBase.NumberToPath(TmpNumber, TmpDrive).Replace("\", "/") & StrDup(6 - TmpNumber.Length, "F") & TmpNumber & TmpExtension
         Directory.CreateDirectory(Path.GetDirectoryName(TmpFile))
@@ -35,7 +27,7 @@ Public Class EditTest
 
     <Fact>
     Public Sub EditingASongsNumberMovesItsFilesAndSaves()
-        Dim TmpDrive As String = OpenLibrary()
+        Dim TmpDrive As String = OpenLibrary(Songs)
         Dim TmpOld As String = SongFile(TmpDrive, "1002", ".MP3")
         Dim TmpMain As Form1Main = Program.Main
         SelectRows(1)
@@ -51,7 +43,7 @@ Public Class EditTest
 
     <Fact>
     Public Sub TheEditChecksRefuseAnEmptyNameAndATakenNumber()
-        OpenLibrary()
+        OpenLibrary(Songs)
         Dim TmpSaid As String = Program.Run(Program.Main, "CheckChange", 1, "1001", "")
         Assert.Contains(App.Lang("InputNumberIsHave"), TmpSaid)
         Assert.Contains(App.Lang("NoInputSongName"), TmpSaid)
@@ -61,7 +53,7 @@ Public Class EditTest
 
     <Fact>
     Public Sub EditingSeveralSongsNumbersThemInTurn()
-        OpenLibrary()
+        OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         SelectRows(0, 2)
         TmpMain.TextBoxNumber.Text = "5001"
@@ -72,7 +64,7 @@ Public Class EditTest
 
     <Fact>
     Public Sub TheSingerBoxFindsAKnownSingerOrStartsANewOne()
-        OpenLibrary()
+        OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         SelectRows(2)
         TmpMain.TextBoxSinger1.Text = "鄧麗君"
@@ -87,7 +79,7 @@ Public Class EditTest
 
     <Fact>
     Public Sub DeleteRemovesTheSongsAndTheirFiles()
-        Dim TmpDrive As String = OpenLibrary()
+        Dim TmpDrive As String = OpenLibrary(Songs)
         Dim TmpFile As String = SongFile(TmpDrive, "1001", ".MPG")
         Program.Main.JkDataView1.Item(0, ClassColumnIndex.ColumnIndexType.FilePath) = TmpFile
         SelectRows(0, 2)
@@ -99,7 +91,7 @@ Public Class EditTest
 
     <Fact>
     Public Sub JoinMovesTheOtherSongsFilesIntoTheChosenOne()
-        Dim TmpDrive As String = OpenLibrary()
+        Dim TmpDrive As String = OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         TmpMain.JkDataView1.Item(1, ClassColumnIndex.ColumnIndexType.FilePath) = SongFile(TmpDrive, "1002", ".MP3")
         SelectRows(0, 1)
@@ -112,7 +104,7 @@ Public Class EditTest
 
     <Fact>
     Public Sub SortedSaveWritesTheSongsInPinyinOrder()
-        OpenLibrary()
+        OpenLibrary(Songs)
         Program.Main.ButtonSortUdb.PerformClick()
         Open()
         Assert.Equal("K歌之王,甜蜜蜜,月亮代表我的心", Shown(7))
@@ -120,7 +112,7 @@ Public Class EditTest
 
     <Fact>
     Public Sub ConvertingBetweenTheMenuFormatsKeepsTheSongs()
-        Dim TmpDrive As String = OpenLibrary()
+        Dim TmpDrive As String = OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         Program.Answering(Sub() TmpMain.Form1MenuTransform4Menu.PerformClick())
         Assert.Equal(ClassUdbSongType.UdbFormatType.SongS0, UdbBase.UdbFormat)
@@ -132,7 +124,7 @@ Public Class EditTest
 
     <Fact>
     Public Sub ExportWritesTheSelectedSongsAsUnicodeLines()
-        Dim TmpDrive As String = OpenLibrary()
+        Dim TmpDrive As String = OpenLibrary(Songs)
         Dim TmpMain As Form1Main = Program.Main
         SelectRows(1)
         TmpMain.SaveFileDialog1.FileName = ""

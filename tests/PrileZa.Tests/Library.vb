@@ -72,6 +72,17 @@ Public Module Library
     End Sub
 
     ''' <summary>
+    ''' Makes a drive, writes the songs to it as a SongS1 library and opens it from the drive list.
+    ''' </summary>
+    Public Function OpenLibrary(ByVal Songs() As Song) As String
+        Dim TmpDrive As String = MakeDrive()
+        FillGrid(Songs)
+        Save(TmpDrive, ClassUdbSongType.UdbFormatType.SongS1)
+        Open()
+        Return TmpDrive
+    End Function
+
+    ''' <summary>
     ''' Chooses the drive in the drive list, which loads its library.
     ''' </summary>
     Public Sub Open()
