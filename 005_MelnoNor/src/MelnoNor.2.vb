@@ -249,6 +249,8 @@ System.ComponentModel.DefaultValue(1)> _
         ' VirtualListSize has to follow the shown row count, because RetrieveVirtualItem only
         ' serves indices below ShowItemCount.
         ListView1.VirtualListSize = TmpCount
+        ' A list shrunk while scrolled down keeps its old scroll position and shows no row.
+        If TmpCount > 0 AndAlso ListView1.TopItem Is Nothing Then TopIndex = 0
         RaiseEvent OnRowCountChange(Me, TmpCount)
     End Sub
 

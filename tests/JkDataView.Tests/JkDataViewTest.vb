@@ -70,6 +70,19 @@ Public Class JkDataViewTest
     End Sub
 
     <Fact>
+    Public Sub AFilterOfFewerRowsScrolledDownShowsItsFirstRowAtTheTop()
+        Dim Numbers As String() = Enumerable.Range(0, 60).Select(Function(I) CStr(I)).ToArray
+        Dim View As JkDataView = MakeView(Numbers, Numbers.Select(Function(N) If(N.Length = 1, "few", "many")).ToArray)
+        Dim Host As New Form
+        Host.Controls.Add(View)
+        Host.Show()
+        View.TopIndex = 30
+        View.Filter(1, "few", False)
+        Assert.Equal(0, View.TopIndex)
+        Host.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub SortOrdersTheShownRows()
         Dim View As JkDataView = MakeView({"3", "1", "2"}, {"c", "a", "b"})
         Assert.Equal("TW_STROKE", View.SortStr)
