@@ -137,6 +137,8 @@ Partial Public Class Form1Main
                     MessageBox.Show("Move " & fileFrom(LoopI).FullName & " To" & vbCrLf & ToFileName & " Error." & vbCrLf & ex.Message, _
                                     "Move File Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
+                ' Column 22 lists the song's files; MoveTo has given each moved file its new name.
+                JkDataView1.Item(TmpIndex, 22, False, Nothing) = String.Join(vbCrLf, fileFrom.Select(Function(TmpFile) TmpFile.FullName))
 
 
             End If

@@ -39,6 +39,12 @@ Public Class EditTest
         Open()
         Assert.Equal("1001,3002,20003", Shown(1))
         Assert.Equal("月亮代表我的心,甜蜜蜜2,K歌之王", Shown(7))
+        ' Right after a number change, a delete finds the song's files where they now are.
+        SelectRows(1)
+        TmpMain.TextBoxNumber.Text = "4002"
+        TmpMain.FormButtonEditChange.PerformClick()
+        TmpMain.Form1ButtonDelete.PerformClick()
+        Assert.Empty(Directory.GetFiles(TmpDrive, "FF*", SearchOption.AllDirectories))
     End Sub
 
     <Fact>
