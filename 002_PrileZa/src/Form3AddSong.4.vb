@@ -97,7 +97,7 @@ Partial Public Class Form3AddSong
             End If
 
             str2 = My.Forms.Form1Main.SelectHD
-            NewSongData = New ClassNewSong(str2)
+            NewSongData = New ClassNewSong(str2 & UdbBase.UdbFilePath)
             NewSongData.LoadNewSongData()
             Dim newClassUdbSongFileType As New ClassElriliaSongFileType
             Dim is_have_add As Boolean = False

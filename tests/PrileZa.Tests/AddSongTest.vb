@@ -291,7 +291,7 @@ Public Class AddSongTest
         TmpEnc.Sou = File.ReadAllBytes(TmpLib & "Songs/FF/77/FF7702.M3X")
         TmpEnc.Run()
         Assert.Equal(New Byte() {4, 5}, TmpEnc.Dst)
-        Assert.Equal(Format(Date.Now, "yyMM"), File.ReadAllText(TmpLib & "NEWSONGS.TXT").Split("="c, ChrW(13))(1))
+        Assert.Equal(Format(Date.Now, "yyMM"), File.ReadAllText(TmpLib & "UDB/NEWSONGS.TXT").Split("="c, ChrW(13))(1))
         ' The library opened again finds the new songs' files; the old song has none.
         Open()
         Dim TmpView As MelnoNor.JkDataView = Program.Main.JkDataView1
