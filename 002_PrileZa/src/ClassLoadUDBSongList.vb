@@ -601,7 +601,8 @@ Public Class ClassLoadUDBSongList
                      MessageBoxButtons.OKCancel, _
                      System.Windows.Forms.MessageBoxIcon.Error, _
                      System.Windows.Forms.MessageBoxDefaultButton.Button1) = DialogResult.OK Then
-                    Shell("notepad " & TmpFile, AppWinStyle.NormalFocus, False, -1)
+                    ' Where there is no notepad the log is not opened and the list still loads.
+                    Try : Shell("notepad " & TmpFile, AppWinStyle.NormalFocus, False, -1) : Catch ex As Exception : End Try
                 End If
             End If
         Else

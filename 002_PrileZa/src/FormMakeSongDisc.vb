@@ -105,14 +105,14 @@ Public Class FormMakeSongDisc
                 ButtonStop.Enabled = False
 
                 ' After a stop the dialog stays open with the flag cleared; OK is returned only
-                ' when every file was copied, and then "Browse Dir" opens the folder as a link is
-                ' opened; where nothing can open it, nothing is shown.
+                ' when every file was copied, and then "Browse Dir" hands the folder to xdg-open;
+                ' where there is none, nothing is shown.
                 If IsStop Then
                     IsStop = False
                 Else
                     Me.DialogResult = Windows.Forms.DialogResult.OK
                     If CheckBoxMakeOkBrowse.Checked Then
-                        Try : Process.Start(BaseVar.FmMakeSongDiscDataPath) : Catch ex As Exception : End Try
+                        Try : Process.Start("xdg-open", """" & BaseVar.FmMakeSongDiscDataPath & """") : Catch ex As Exception : End Try
                     End If
                 End If
 
