@@ -12,7 +12,7 @@ Public Class ClassColor
         End Get
         Set(ByVal value As Color)
             _Color = value
-            _SolidBrush = New SolidBrush(_Color)
+            _SolidBrush.Color = _Color
             _Pen.Color = _Color
         End Set
     End Property
