@@ -127,8 +127,11 @@ Public Class ClassSongData
         ' GetColumnIndex needs the column names that SqlGetAllData writes. SqlOpen's error string
         ' is not checked, so a failed open shows up only as Count = -1.
         SqlOpen()
-        Count = SqlGetAllData()
-        SqlClose()
+        Try
+            Count = SqlGetAllData()
+        Finally
+            SqlClose()
+        End Try
         GetColumnIndex()
     End Sub
 
