@@ -142,7 +142,6 @@ Public Class ClassPrint
                 If ViewZoom = 1 Then
                     Return _ViewImage.Clone
                 Else
-                    Dim LocGraphics As Graphics = Graphics.FromImage(_ViewImage)
                     LocBitmap = New Bitmap(_ViewImage, CInt(_ViewImage.Width * ViewZoom), CInt(_ViewImage.Height * ViewZoom))
                 End If
             End If
@@ -186,6 +185,7 @@ Public Class ClassPrint
 #Region "顯示更新影像"
     Public Sub ViewRefresh(Optional ByVal TmpIsChangeStr As Boolean = True)
         ' A new blank bitmap of the paper size discards the previous drawing.
+        If IsNothing(_ViewImage) = False Then _ViewImage.Dispose()
         _ViewImage = New Bitmap(PrintDocument1.DefaultPageSettings.PaperSize.Width, PrintDocument1.DefaultPageSettings.PaperSize.Height)
         ViewPaint(TmpIsChangeStr)
     End Sub
@@ -384,7 +384,8 @@ Public Class ClassPrint
         ' With no songs or no table lines, PageInfo ends empty and PageCount is 1, so preview and
         ' printing show one page without song rows.
         If SongData.Count > 0 AndAlso LocMaxSongTableLineCount > 0 Then
-            ' Sized by the song count, then trimmed after the loop to the pages actually built.
+            ' Sized by the song count, grown when headings need more pages than there are songs,
+            ' then trimmed after the loop to the pages actually built.
             ReDim PageInfo(SongData.Count - 1)
 
             LocPageIndex = -1
@@ -399,6 +400,7 @@ Public Class ClassPrint
 
             Do
                 LocPageIndex += 1
+                If LocPageIndex > PageInfo.Length - 1 Then ReDim Preserve PageInfo(LocPageIndex)
 
                 PageInfo(LocPageIndex) = New ClassPageInfo
                 ReDim Preserve PageInfo(LocPageIndex).Data(LocUbound)
@@ -509,7 +511,7 @@ Public Class ClassPrint
                         End If
                     End If
                 Next
-            Loop While LocColumnIndex < SongData.Count
+            Loop While LocColumnIndex < SongData.Count - 1
 
             ReDim Preserve PageInfo(LocPageIndex)
             _PageCount = LocPageIndex + 1
@@ -612,6 +614,8 @@ Public Class ClassPrint
             Dim LocPen As New Pen(Color.Silver, 2)
             LocPen.DashStyle = System.Drawing.Drawing2D.DashStyle.DashDotDot
             LocGraphics.DrawRectangle(LocPen, LocLeft, LocTop, LocWidth, LocHeight)
+            LocPen.Dispose()
+            LocGraphics.Dispose()
 
         End If
 
