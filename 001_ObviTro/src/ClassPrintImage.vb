@@ -74,6 +74,7 @@ Partial Public Class ClassPrintImage
         End Get
         Set(ByVal value As String)
             Dim TmpStr As String
+            Dim TmpOldImage As Bitmap = _Image
             _ImagePath = value
             If IO.File.Exists(_ImagePath) = True Then
                 _Image = New Bitmap(_ImagePath)
@@ -105,6 +106,7 @@ Partial Public Class ClassPrintImage
                     End If
                 End With
             End If
+            If TmpOldImage IsNot Nothing AndAlso TmpOldImage IsNot _Image Then TmpOldImage.Dispose()
             ' Runs after _Image is set so that it sees the newly loaded picture.
             ChangeAutoSize()
             ' Handlers receive the value as passed in, not the resolved path now held in
@@ -321,10 +323,11 @@ Partial Public Class ClassPrintImage
     Public Overridable Sub ViewPaint(ByRef TmpImage As Bitmap, ByVal TmpArea As ClassPrintAreaInfo)
         If TmpImage IsNot Nothing Then
             ChangeAlign(TmpArea)
-            Dim TmpPrintGraphics As Graphics = Graphics.FromImage(TmpImage)
-            Dim TmpBeginX As Integer = Location.X
-            Dim TmpBeginY As Integer = Location.Y
-            PaintPrint(TmpPrintGraphics, TmpBeginX, TmpBeginY)
+            Using TmpPrintGraphics As Graphics = Graphics.FromImage(TmpImage)
+                Dim TmpBeginX As Integer = Location.X
+                Dim TmpBeginY As Integer = Location.Y
+                PaintPrint(TmpPrintGraphics, TmpBeginX, TmpBeginY)
+            End Using
         End If
     End Sub
     ''' <summary>
@@ -357,11 +360,11 @@ Partial Public Class ClassPrintImage
                 TmpDrawImage = _Image
             Else
                 TmpDrawImage = New Bitmap(Me.Width, Me.Height)
-                With Graphics.FromImage(TmpDrawImage)
-                    .DrawRectangle(New Pen(Color.Black, 4), 0, 0, Me.Width - 2, Me.Height - 2)
-                    .DrawLine(New Pen(Color.Red, 3), 0, 0, Me.Width - 1, Me.Height - 1)
-                    .DrawLine(New Pen(Color.Red, 3), Me.Width - 1, 0, 0, Me.Height - 1)
-                End With
+                Using TmpGraphics As Graphics = Graphics.FromImage(TmpDrawImage), TmpBorderPen As New Pen(Color.Black, 4), TmpCrossPen As New Pen(Color.Red, 3)
+                    TmpGraphics.DrawRectangle(TmpBorderPen, 0, 0, Me.Width - 2, Me.Height - 2)
+                    TmpGraphics.DrawLine(TmpCrossPen, 0, 0, Me.Width - 1, Me.Height - 1)
+                    TmpGraphics.DrawLine(TmpCrossPen, Me.Width - 1, 0, 0, Me.Height - 1)
+                End Using
             End If
             TmpPrintLeft = 0
             TmpPrintTop = 0
@@ -401,6 +404,7 @@ Partial Public Class ClassPrintImage
             TmpX = TmpPrintLeft + TmpBeginX
             TmpY = TmpPrintTop + TmpBeginY
             TmpPrintGraphics.DrawImage(TmpDrawImage, TmpX, TmpY)
+            If TmpDrawImage IsNot _Image Then TmpDrawImage.Dispose()
         End If
     End Sub
     ''' <summary>
