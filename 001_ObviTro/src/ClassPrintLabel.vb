@@ -190,6 +190,7 @@ Partial Public Class ClassPrintLabel
             ' while the image is cleared. If the file exists but Bitmap cannot load it, the path
             ' is kept and the image is Nothing. The event below always carries the requested
             ' value, stored or not.
+            If Me.BackgroundImage IsNot Nothing Then Me.BackgroundImage.Dispose()
             If System.IO.File.Exists(Value) = True Then
                 _BackgroundImagePath = Value
                 Try
@@ -278,11 +279,12 @@ Partial Public Class ClassPrintLabel
     ''' </summary>
     Public Overridable Sub ViewPaint(ByRef TmpImage As Bitmap, ByVal TmpArea As ClassPrintAreaInfo)
         If TmpImage IsNot Nothing Then
-            Dim TmpPrintGraphics As Graphics = Graphics.FromImage(TmpImage)
-            ChangeAlign(TmpArea)
-            Dim TmpBeginX As Integer = Me.Location.X
-            Dim TmpBeginY As Integer = Me.Location.Y
-            Me.PaintPrint(TmpPrintGraphics, TmpBeginX, TmpBeginY)
+            Using TmpPrintGraphics As Graphics = Graphics.FromImage(TmpImage)
+                ChangeAlign(TmpArea)
+                Dim TmpBeginX As Integer = Me.Location.X
+                Dim TmpBeginY As Integer = Me.Location.Y
+                Me.PaintPrint(TmpPrintGraphics, TmpBeginX, TmpBeginY)
+            End Using
         End If
     End Sub
 
@@ -376,17 +378,19 @@ Partial Public Class ClassPrintLabel
                 ' With LineHeight 0 or no CRLF in the text, one DrawString call handles the whole
                 ' text, line breaks included, with the font's own spacing.
                 If _LineHeight = 0 OrElse _Text.IndexOf(ControlChars.CrLf) < 0 Then
+                    TmpTextFont.Font.Dispose()
                     TmpTextFont = New ClassFont(TextFont.FontName, TextFont.Size, TextFont.Style, TextFont.Unit)
                     x = TmpDataLocationX + TmpBeginX
                     y = TmpDataLocationY + TmpBeginY
-                    TmpPrintGraphics.DrawString(_Text, TmpTextFont.Font, Me.TextColor.SolidBrush, x, y)
+                    TmpPrintGraphics.DrawString(TmpText, TmpTextFont.Font, Me.TextColor.SolidBrush, x, y)
                 Else
                     Dim mm As Integer
                     ' TrimEnd drops trailing whitespace and line breaks, so no empty last line is
                     ' drawn. Each line starts LineHeight below the previous one: with LineHeight
                     ' 20 and three lines, they sit at offsets 0, 20 and 40 from the aligned Y.
                     ' Vertical alignment still uses the measured height of the whole text.
-                    Dim MuiHeng() As String = Split(_Text.TrimEnd(), ControlChars.CrLf)
+                    Dim MuiHeng() As String = Split(TmpText.TrimEnd(), ControlChars.CrLf)
+                    TmpTextFont.Font.Dispose()
                     TmpTextFont = New ClassFont(TextFont.FontName, TextFont.Size, TextFont.Style, TextFont.Unit)
                     x = TmpDataLocationX + TmpBeginX
                     For mm = 0 To MuiHeng.Length - 1
@@ -396,7 +400,9 @@ Partial Public Class ClassPrintLabel
                     Next
                 End If
             End If
+            TmpFont.Dispose()
         End If
+        TmpTextFont.Font.Dispose()
     End Sub
 
 #End Region
@@ -430,7 +436,10 @@ Partial Public Class ClassPrintLabel
 
         ' This runs after the BackgroundImagePath setter has loaded the image from disk, so the
         ' copy ends with a clone of the image in memory, even if the file has since gone.
-        If IsNothing(Me.BackgroundImage) = False Then TmpClassPrintLabel.BackgroundImage = CType(Me.BackgroundImage.Clone(), Bitmap)
+        If IsNothing(Me.BackgroundImage) = False Then
+            If TmpClassPrintLabel.BackgroundImage IsNot Nothing Then TmpClassPrintLabel.BackgroundImage.Dispose()
+            TmpClassPrintLabel.BackgroundImage = CType(Me.BackgroundImage.Clone(), Bitmap)
+        End If
         TmpClassPrintLabel.TextFont = Me.TextFont.Clone()
         TmpClassPrintLabel.TextColor = Me.TextColor.Clone()
 
