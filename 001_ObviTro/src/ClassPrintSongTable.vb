@@ -1034,10 +1034,10 @@ Public Class ClassPrintSongTable
                                 Dim TmpSizeF As System.Drawing.SizeF
                                 TmpSizeF = TmpPrintGraphics.MeasureString(TmpStr, TmpFont2)
                                 ' The category font shrinks until the text fits strictly inside
-                                ' the band. If it never fits, the size falls to 0, and the Font
-                                ' constructor rejects a non-positive size with ArgumentException.
+                                ' the band. If it never fits, shrinking stops at size 1 and the
+                                ' text is drawn at that size.
                                 ' This branch has no Try.
-                                Do While TmpSizeF.Width >= Tmpw OrElse TmpSizeF.Height >= Tmph
+                                Do While (TmpSizeF.Width >= Tmpw OrElse TmpSizeF.Height >= Tmph) AndAlso TmpFontSize > 1
                                     TmpFontSize = TmpFontSize - 1
                                     TmpFont2 = New Font(TmpFont2.FontFamily, TmpFontSize, TmpFont2.Style, TmpFont2.Unit)
                                     ' 轉換字型，量測得到的字串大小就會改變。
@@ -1113,10 +1113,9 @@ Public Class ClassPrintSongTable
                                 ' of 120 at size 24 keeps 120 - 24/4 = 114. NumberLen 0 measures
                                 ' an empty string.
                                 TmpSizeF = TmpPrintGraphics.MeasureString(StrDup(_NumberLen, "0"), TmpFont)
-                                ' NumberOffsetX moves the name start a second time here, on top of
-                                ' the one already inside TmpVerticalBeginX. Tmpw shrinks by it
-                                ' only once.
-                                Tmpi = TmpVerticalBeginX + TmpSizeF.Width - TmpY / WordDivisor + Me.NumberOffsetX
+                                ' NumberOffsetX is already inside TmpVerticalBeginX, so the name
+                                ' start moves by it once, and Tmpw shrinks by it once.
+                                Tmpi = TmpVerticalBeginX + TmpSizeF.Width - TmpY / WordDivisor
                                 Tmpw = Tmpw - (TmpSizeF.Width - TmpY / WordDivisor + Me.NumberOffsetX)
 
                                 ' 加入歌本編號後的空格
@@ -1311,10 +1310,16 @@ Public Class ClassPrintSongTable
     End Function
     Private Sub GetSongTypeDataBase(ByVal TmpStr As String, ByRef TmpIndex As Integer, ByRef TmpColor As ClassColor, ByRef TmpData As ClassSongTypeSymbolItem, ByRef TmpPrintGraphics As Graphics)
         Dim CheckSymbol As Boolean = False
-        ' A symbol is skipped only when its text already occurs in SymbolAll and the colour check
+        ' A symbol is skipped only when its text matches an added symbol and the colour check
         ' passes. The first symbol is always added because TmpIndex starts at -1. Each added
         ' symbol increments TmpIndex, which the caller reads back as the last used index.
-        Dim I As Integer = TmpData.SymbolAll.IndexOf(TmpStr)
+        Dim I As Integer = -1
+        For K As Integer = 0 To TmpIndex
+            If TmpData.Items(K).Text = TmpStr Then
+                I = K
+                Exit For
+            End If
+        Next
         If TmpIndex > -1 AndAlso I > -1 Then
             If TmpData.Items(I).Color.ARGB = TmpColor.ARGB Then
                 CheckSymbol = True
@@ -1665,6 +1670,7 @@ Public Class ClassPrintSongTable
         NewSongTable.TextColor = Me.TextColor.Clone
         NewSongTable.Tag = Me.Tag
         If Not IsNothing(Me.BackgroundImage) Then
+            If NewSongTable.BackgroundImage IsNot Nothing Then NewSongTable.BackgroundImage.Dispose()
             NewSongTable.BackgroundImage = CType(Me.BackgroundImage.Clone, Bitmap)
         End If
         NewSongTable.ForeColor = Me.ForeColor.Clone
@@ -1699,12 +1705,12 @@ Public Class ClassPrintSongTable
         NewSongTable.NumberOffsetY = Me.NumberOffsetY
         NewSongTable.NumberSpacingName = Me.NumberSpacingName
         NewSongTable.PinyinColor = Me.PinyinColor.Clone
-        NewSongTable.PinyinFont = Me.PinyinFont
+        NewSongTable.PinyinFont = Me.PinyinFont.Clone
         NewSongTable.PinyinOffsetX = Me.PinyinOffsetX
         NewSongTable.PinyinOffsetY = Me.PinyinOffsetY
         NewSongTable.PinyinWidth = Me.PinyinWidth
         NewSongTable.SingerColor = Me.SingerColor.Clone
-        NewSongTable.SingerFont = Me.SingerFont
+        NewSongTable.SingerFont = Me.SingerFont.Clone
         NewSongTable.SingerOffsetX = Me.SingerOffsetX
         NewSongTable.SingerOffsetY = Me.SingerOffsetY
         NewSongTable.SingerWidth = Me.SingerWidth
