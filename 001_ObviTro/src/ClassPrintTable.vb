@@ -255,12 +255,15 @@ Partial Public Class ClassPrintTable
                                 '**************************縮小(增加字符數,縮小字體大小)
                                 Do While xg.Height < Htmp AndAlso xg.Width < Wtmp
                                     TmpFontSize = TmpFontSize + 0.1
+                                    Dim OldFont As Font = TmpFont
                                     TmpFont = New Font(TmpFont.FontFamily, TmpFontSize, TmpFont.Style, TmpFont.Unit)
+                                    If aaa Then OldFont.Dispose()
+                                    aaa = True
                                     xg = TmpPrintGraphics.MeasureString(showText, TmpFont)
                                 Loop
 
                                 '**************************放大(減少字符數,放大字體大小)
-                                Do While xg.Height >= Htmp AndAlso xg.Width >= Wtmp
+                                Do While (xg.Height >= Htmp OrElse xg.Width >= Wtmp) AndAlso TmpFontSize > 0.1
                                     TmpFontSize = TmpFontSize - 0.1
                                     TmpFont = New Font(TmpFont.FontFamily, TmpFontSize, TmpFont.Style, TmpFont.Unit)
                                     xg = TmpPrintGraphics.MeasureString(showText, TmpFont)
@@ -334,6 +337,7 @@ Partial Public Class ClassPrintTable
                     x1 = x1 + Wtmp
                     y1 = 0
                 Next
+                pen1.Dispose()
             End If
         End If
     End Sub
@@ -403,6 +407,7 @@ Partial Public Class ClassPrintTable
                         Dim PenTemp As Pen
                         PenTemp = New Pen(pen1.Color, pen1.Width)
                         Graphics1.DrawRectangle(PenTemp, TmpX, TmpY, TmpW, TmpH)
+                        PenTemp.Dispose()
                         showText = CStr(TableText(i, j)).Trim
                         If showText <> "" Then
                             Dim xg As SizeF
@@ -418,12 +423,15 @@ Partial Public Class ClassPrintTable
                                     '***************************自動調整字體大小
                                     TmpFontSize = TmpFontSize + 0.1
                                     ' Same fitting as Print: grow while the text fits both ways,
-                                    ' then shrink only while it overflows both ways.
+                                    ' then shrink while it overflows either way.
+                                    Dim OldFont As Font = TmpFont2
                                     TmpFont2 = New Font(TmpFont2.FontFamily, TmpFontSize, TmpFont2.Style, TmpFont2.Unit)
+                                    If aaa Then OldFont.Dispose()
+                                    aaa = True
                                     xg = Graphics1.MeasureString(showText, TmpFont2)
                                 Loop
                                 '**************************放大(減少字符數,放大字體大小)
-                                Do While xg.Height >= Htmp AndAlso xg.Width >= Wtmp
+                                Do While (xg.Height >= Htmp OrElse xg.Width >= Wtmp) AndAlso TmpFontSize > 0.1
                                     TmpFontSize = TmpFontSize - 0.1
                                     TmpFont2 = New Font(TmpFont2.FontFamily, TmpFontSize, TmpFont2.Style, TmpFont2.Unit)
                                     xg = Graphics1.MeasureString(showText, TmpFont2)
@@ -499,7 +507,9 @@ Partial Public Class ClassPrintTable
                     x1 = x1 + Wtmp
                     y1 = 0
                 Next
+                pen1.Dispose()
             End If
+            Graphics1.Dispose()
         End If
     End Sub
 
