@@ -31,7 +31,7 @@ Public Class ClassRegKey
         Get
             ' Example: root HKEY_CURRENT_USER and stored path "Software\\App" give
             ' "HKEY_CURRENT_USER\Software\App".
-            SubKey = CStr(SubKeyRoot.ToString + "\\" + _SubKey)
+            SubKey = CStr(If(SubKeyRoot Is Nothing, "", SubKeyRoot.ToString + "\\") + _SubKey)
             SubKey = SubKey.Replace("\\", "\")
         End Get
         Set(ByVal Value As String)
@@ -53,6 +53,7 @@ Public Class ClassRegKey
         Dim MainPath As String
         Try
             JoinStrings = _SubKey
+            If Not regVersion Is Nothing Then regVersion.Close()
             regVersion = Nothing                          '用於對註冊表的操作
             SubKeyRoot = Nothing                          '根鍵目錄
             ' All state is cleared first, so an invalid path leaves no key from an earlier path
@@ -209,7 +210,7 @@ Public Class ClassRegKey
             Try
                 ' CreateSubKey also creates any missing parent keys. The key is then reopened
                 ' writable so later calls can use it.
-                SubKeyRoot.CreateSubKey(_SubKey)
+                SubKeyRoot.CreateSubKey(_SubKey).Close()
                 regVersion = SubKeyRoot.OpenSubKey(_SubKey, True)
                 AddSubKey = RegKeyMess.Action_Ok               '執行操作成功完成
             Catch ex As Exception
@@ -227,7 +228,7 @@ Public Class ClassRegKey
             AddSubKey = RegKeyMess.Dont_Have_SubKey            '不存在子路徑
         Else
             '************************添加
-            SubKeyRoot.CreateSubKey(CStr(_SubKey + "\\" + TmpKey))
+            SubKeyRoot.CreateSubKey(CStr(_SubKey + "\\" + TmpKey)).Close()
             AddSubKey = RegKeyMess.Action_Ok                   '執行操作成功完成
         End If
     End Function
@@ -241,6 +242,7 @@ Public Class ClassRegKey
                 ' This removes the key with all its subkeys and values. SubKeyRoot and _SubKey are
                 ' kept, so AddSubKey() can recreate the same path.
                 SubKeyRoot.DeleteSubKeyTree(_SubKey)
+                regVersion.Close()
                 regVersion = Nothing
                 DelSubKey = RegKeyMess.Action_Ok               '執行操作成功完成
             Catch ex As Exception
@@ -261,6 +263,7 @@ Public Class ClassRegKey
             Else
                 '****************存在子鍵準備刪除
                 Try
+                    TmpValue.Close()
                     SubKeyRoot.DeleteSubKeyTree(CStr(_SubKey + "\\" + TmpKey))
                     DelSubKey = RegKeyMess.Action_Ok           '執行操作成功完成
                 Catch ex As Exception
