@@ -31,6 +31,7 @@ Public Class ClassSQLCtrl
                     _ConnectionStr = " Provider = Microsoft.Jet.OLEDB.4.0 ; Data Source = " & _Source
                 Else
                     'SQLServer不支援
+                    _ConnectionStr = ""
                 End If
             Else
                 _ConnectionStr = ""
@@ -188,9 +189,9 @@ Public Class ClassSQLCtrl
             SQLCommand.CommandText = SqlStr
             SQLReader = SQLCommand.ExecuteReader(CommandBehavior.Default)
             SQLReader.Read()
-            TmpReturnStr = SQLReader(TmpColumn).ToString & ""
+            TmpReturnStr = SQLReader(0).ToString & ""
         End If
-        SQLReader.Close()
+        If SQLReader IsNot Nothing Then SQLReader.Close()
         Return TmpReturnStr
     End Function
 
@@ -227,10 +228,10 @@ Public Class ClassSQLCtrl
         SQLCommand.CommandText = SqlStr
         SQLReader = SQLCommand.ExecuteReader(CommandBehavior.Default)
         SQLReader.Read()
-        TmpReturnStr = SQLReader(TmpColumn).ToString & ""
+        TmpReturnStr = SQLReader(0).ToString & ""
         If RowsSum > 1 Then
             While SQLReader.Read
-                TmpReturnStr = TmpReturnStr + TmpSplitChar + (SQLReader(TmpColumn).ToString & "").Trim
+                TmpReturnStr = TmpReturnStr + TmpSplitChar + (SQLReader(0).ToString & "").Trim
             End While
         End If
         SQLReader.Close()
