@@ -89,6 +89,8 @@ Partial Public Class FormStyleEdit
                     Mouse.ActType = ClassMouse.ActTypeEnum.PaintControl
                     Mouse.BeginPoint.X = e.X
                     Mouse.BeginPoint.Y = e.Y
+                    Mouse.Size.Width = 0
+                    Mouse.Size.Height = 0
             End Select
         End If
     End Sub
@@ -520,10 +522,18 @@ Partial Public Class FormStyleEdit
                     SelData.SelectType = ClassSelectType.SelectTypeEnum.Control
                     SelectIndex = ListView1.SelectedIndices(0)
                 Else
-                    ' Choosing the tool is undone: the select tool is chosen again and the combo
-                    ' goes back to SelData.Index, which this branch leaves unchanged.
+                    ' Choosing the tool is undone: the select tool is chosen again and SelData
+                    ' follows the element the combo currently shows, if any.
                     ListView1.Items(ListView1.Items.Count - 1).Selected = False
                     ListView1.Items(0).Selected = True
+                    If ComboBoxUseControl.SelectedIndex > -1 Then
+                        SelData.SelectType = ClassSelectType.SelectTypeEnum.UseControl
+                        SelectIndex = ComboBoxUseControl.SelectedIndex
+                    Else
+                        SelData.SelectType = ClassSelectType.SelectTypeEnum.None
+                        SelectIndex = -1
+                    End If
+                    Cursor = Cursors.Default
                     ComboBoxUseControl.SelectedIndex = SelectIndex
                     CheckSelUseControl()
                 End If
