@@ -88,6 +88,7 @@ Partial Public Class FormStyleEdit
                 ChangeMouseXy()
                 RePaintPicture()
             End If
+            IsAttribChange = True
         End If
     End Sub
 
@@ -132,6 +133,7 @@ Partial Public Class FormStyleEdit
                 ShowView()
 
             End If
+            IsAttribChange = True
             ChangeMouseXy()
             RePaintPicture()
         End If
@@ -184,6 +186,7 @@ Partial Public Class FormStyleEdit
                 ShowView()
 
             End If
+            IsAttribChange = True
             ChangeMouseXy()
             RePaintPicture()
         End If
