@@ -50,8 +50,8 @@ Public Class ClassNdxGroup
             Col_To = Me._GroupCount - 1
         End If
         If Col_From >= 0 Then
-            ' The buffer has room for 255 times GroupCount plus one texts for the whole call;
-            ' more non-empty texts than that throw IndexOutOfRangeException.
+            ' The buffer starts with room for 255 times GroupCount plus one texts for the whole
+            ' call and grows when more non-empty texts are found.
             ReDim ReturnList(255 * Me._GroupCount)
             LastI = -1
             For GI As Integer = Col_From To Col_To
@@ -63,6 +63,7 @@ Public Class ClassNdxGroup
                         For II As Integer = 0 To TmpCol
                             If Group(GI).Item(II).Text <> "" Then
                                 LastI += 1
+                                If LastI > UBound(ReturnList) Then ReDim Preserve ReturnList(LastI * 2)
                                 ReturnList(LastI) = Group(GI).Item(II).Text
                             End If
                         Next II
@@ -472,11 +473,11 @@ Public Class ClassLanguage
                                     ' position 0, or one as the last character), the whole
                                     ' text becomes the caption and the tooltip stays empty.
                                     ' The loop then ends because VL1 is no longer empty.
-                                    VL1(ColCount) = tmpText1
+                                    VL1(ColCount) = tmpText1.Replace("==", "=")
                                 End If
                             Loop While VL1(ColCount) = "" AndAlso TmpS1 >= 0
                             If TmpS1 = -1 Then
-                                VL1(ColCount) = tmpText1
+                                VL1(ColCount) = tmpText1.Replace("==", "=")
                             End If
                             ColCount += 1
                         End If
