@@ -403,14 +403,21 @@ Public Class ClassCdgBase
         Catch ex As Exception
             Return ErrorType.Read_SouFile_Error
         End Try
+        Dim Stream2 As System.IO.FileStream = Nothing
         Try
             ' Create truncates any existing file. Go rules that out beforehand through CheckInfo.
-            Dim Stream2 As New System.IO.FileStream(_DstFile, System.IO.FileMode.Create)
+            Stream2 = New System.IO.FileStream(_DstFile, System.IO.FileMode.Create)
             Dim Writer As System.IO.BinaryWriter = New System.IO.BinaryWriter(Stream2)
             Writer.BaseStream.Write(TmpSrcBin, 0, TmpSrcBin.Length)
             Writer.Close()
             Stream2.Close()
         Catch ex As Exception
+            If Stream2 IsNot Nothing Then
+                Try
+                    Stream2.Close()
+                Catch
+                End Try
+            End If
             Return ErrorType.Write_DstFile_Error
         End Try
 
@@ -531,10 +538,10 @@ Public Class ClassCdgBase
     Public Sub Bin2WaveCdgByteAddWaveTitle(ByVal TmpDiscCdBytes() As Byte, ByRef TmpWavBytes() As Byte, ByRef TmpDiscCdgBytes() As Byte)
         Dim TmpSrcBytes() As Byte = TmpDiscCdBytes
         Dim TmpLen As Integer = TmpSrcBytes.Length
-        ' "/" is floating-point division and the assignment rounds to the nearest integer.
-        ' Whole-sector input therefore gives the exact count: 4896 bytes gives 4895 / 2448 ≈
-        ' 1.9996, which rounds to 2.
-        Dim TmpSector As Integer = ((TmpLen - 1) / 2448)
+        ' "\" is integer division, so a partial last sector is not counted.
+        ' Whole-sector input therefore gives the exact count: 4896 bytes gives 4896 \ 2448 =
+        ' 2.
+        Dim TmpSector As Integer = TmpLen \ 2448
         Dim TmpWavBytesLen As Integer = TmpSector * 2352
 
         Dim TmpCdgBytesLen As Integer = TmpSector * 96
@@ -613,17 +620,20 @@ Public Class ClassCdgBase
         Dim TmpSector As Integer
         Dim BinReader As IO.BinaryReader
         Dim BinStream As New IO.FileStream(TmpBinFile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Delete)
+        Dim WavStream As IO.FileStream = Nothing
+        Dim CdgStream As IO.FileStream = Nothing
+        Try
         BinReader = New IO.BinaryReader(BinStream)
         TmpByteLen = CInt(BinReader.BaseStream.Length)
-        TmpSector = ((TmpByteLen - 1) / 2448)
+        TmpSector = TmpByteLen \ 2448
         Dim TmpWavBytesLen As Integer = TmpSector * 2352
         ' With no whole sector, neither output file is created.
         If TmpSector > 0 Then
             Dim WavWrite As IO.BinaryWriter
-            Dim WavStream As New IO.FileStream(TmpWavFile, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Delete)
+            WavStream = New IO.FileStream(TmpWavFile, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Delete)
             WavWrite = New System.IO.BinaryWriter(WavStream)
             Dim CdgWrite As IO.BinaryWriter
-            Dim CdgStream As New IO.FileStream(TmpCdgFile, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Delete)
+            CdgStream = New IO.FileStream(TmpCdgFile, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Delete)
             CdgWrite = New System.IO.BinaryWriter(CdgStream)
 
             Dim TmpSourceByte() As Byte
@@ -648,6 +658,11 @@ Public Class ClassCdgBase
         End If
         BinReader.Close()
         BinStream.Close()
+        Finally
+            If WavStream IsNot Nothing Then WavStream.Close()
+            If CdgStream IsNot Nothing Then CdgStream.Close()
+            BinStream.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -753,10 +768,10 @@ Public Class ClassCdgBase
                 TmpCdgResultPosS = TmpCounter * TmpSectorLen
                 CdgResultPosS = TmpCdgResultPosS + Wavelen
 
-                If CdgResultPosS <= TmpBinLen Then
+                If CdgResultPosS <= TmpBinLen AndAlso WavePos + Wavelen <= TmpLen Then
                     Array.Copy(TmpWaveBytes, WavePos, Result, TmpCdgResultPosS, Wavelen)
                 End If
-                If CdgResultPosS + Cdglen <= TmpBinLen Then
+                If CdgResultPosS + Cdglen <= TmpBinLen AndAlso CdgPos + Cdglen <= TmpCdgBytes.Length Then
                     Array.Copy(TmpCdgBytes, CdgPos, Result, CdgResultPosS, Cdglen)
                 End If
             Next
