@@ -75,7 +75,7 @@ Public Class ClassElriliaSongFileType
         Set(value As ClassElriliaSongTypeItem)
             Dim TmpClass As ClassElriliaSongTypeItem = Me.IdToClassItem(TmpID)
             If TmpClass IsNot Nothing AndAlso value IsNot Nothing Then
-                TmpClass = value
+                SetClassItem(TmpID, value)
             End If
         End Set
     End Property
@@ -91,7 +91,7 @@ Public Class ClassElriliaSongFileType
         Set(value As ClassElriliaSongTypeItem)
             Dim TmpClass As ClassElriliaSongTypeItem = Me.StrToTypeID(TmpIdStr.Trim.ToUpper)
             If TmpClass IsNot Nothing AndAlso value IsNot Nothing Then
-                TmpClass = value
+                SetClassItem(CType(TmpClass.ID, EnumSongTypeID), value)
             End If
         End Set
     End Property
@@ -122,6 +122,27 @@ Public Class ClassElriliaSongFileType
                 Return Nothing
         End Select
     End Function
+
+    Private Sub SetClassItem(ByVal TmpId As EnumSongTypeID, ByVal TmpValue As ClassElriliaSongTypeItem)
+        Select Case TmpId
+            Case EnumSongTypeID.CD
+                CD = TmpValue
+            Case EnumSongTypeID.CDG
+                CDG = TmpValue
+            Case EnumSongTypeID.DVD
+                DVD = TmpValue
+            Case EnumSongTypeID.MPG
+                MPG = TmpValue
+            Case EnumSongTypeID.MP3
+                MP3 = TmpValue
+            Case EnumSongTypeID.MIDI
+                MIDI = TmpValue
+            Case EnumSongTypeID.MP4
+                MP4 = TmpValue
+            Case EnumSongTypeID.SVC
+                SVC = TmpValue
+        End Select
+    End Sub
 
 
     ''' <summary>
