@@ -331,7 +331,9 @@ Public Class ClassEvmetorMp3GBase
              System.IO.File.Exists(TmpCdgPath) AndAlso _
              System.IO.Path.IsPathRooted(TmpMp3GPath) Then
 
-            Dim fs1 As New System.IO.FileStream(TmpMp3Path, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Delete)
+            Dim fs1 As System.IO.FileStream = Nothing
+            Try
+            fs1 = New System.IO.FileStream(TmpMp3Path, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Delete)
             Dim buffer1 As New System.IO.BinaryReader(fs1)
             Dim Mp3Len As Integer = CInt(fs1.Length)
             Dim MP3Bytes() As Byte = buffer1.ReadBytes(Mp3Len)
@@ -377,6 +379,9 @@ Public Class ClassEvmetorMp3GBase
                 fs1.Close()
 
             End If
+            Finally
+                If fs1 IsNot Nothing Then fs1.Close()
+            End Try
         End If
     End Sub
 
