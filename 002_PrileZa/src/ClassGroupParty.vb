@@ -41,13 +41,14 @@ Public Class ClassGroupParty
             Dim TmpPartyIndex As Integer
             Dim TmpPartyNumber As Integer
             TmpPartyIndex = -1
-            ' Numeric input is looked up as an ID. Negative numbers and non-numeric text are
-            ' looked up by name among every alias of the group's parties.
+            ' Numeric input is looked up as an ID. Negative numbers, decimals, numbers past the
+            ' Integer range and non-numeric text are looked up by name among every alias of the
+            ' group's parties.
             If IsNumeric(TmpPartyStr) Then
                 ' StrConv Narrow turns full-width characters into half-width before
-                ' Convert.ToInt32 parses them.
+                ' Integer.TryParse parses them.
                 TmpPartyStr = StrConv(TmpPartyStr, VbStrConv.Narrow)
-                TmpPartyNumber = Convert.ToInt32(TmpPartyStr)
+                If Not Integer.TryParse(TmpPartyStr, TmpPartyNumber) Then TmpPartyNumber = -1
                 If TmpPartyNumber > -1 Then
                     TmpPartyIndex = Array.IndexOf(Data.Item(TmpGroupIndex).SubItemAllIDs, Convert.ToInt32(TmpPartyNumber))
                 Else
@@ -75,7 +76,7 @@ Public Class ClassGroupParty
             TmpPartyIndex = -1
             If IsNumeric(TmpPartyStr) Then
                 TmpPartyStr = StrConv(TmpPartyStr, VbStrConv.Narrow)
-                TmpPartyID = Convert.ToInt32(TmpPartyStr)
+                If Not Integer.TryParse(TmpPartyStr, TmpPartyID) Then TmpPartyID = -1
                 If TmpPartyID > -1 Then
                     TmpPartyIndex = Array.IndexOf(Data.Item(TmpGroupIndex).SubItemAllIDs, Convert.ToInt32(TmpPartyID))
                 Else
@@ -102,7 +103,7 @@ Public Class ClassGroupParty
             TmpGroupIndex = -1
             If IsNumeric(TmpGroupStr) Then
                 TmpGroupStr = StrConv(TmpGroupStr, VbStrConv.Narrow)
-                TmpGroupId = Convert.ToInt32(TmpGroupStr)
+                If Not Integer.TryParse(TmpGroupStr, TmpGroupId) Then TmpGroupId = -1
                 If TmpGroupId > -1 Then
                     TmpGroupIndex = Array.IndexOf(Data.ItemAllIDs, Convert.ToInt32(TmpGroupId))
                 Else
@@ -224,8 +225,10 @@ Public Class ClassGroupPartyFunction
         If File.Exists(TmpPath) Then
             ' The file is read as UTF-16, but a byte order mark for another encoding overrides
             ' that.
-            Dim TmpStreamReader As New StreamReader(TmpPath, Encoding.Unicode, True)
-            Dim TmpText As String = TmpStreamReader.ReadToEnd.Trim
+            Dim TmpText As String
+            Using TmpStreamReader As New StreamReader(TmpPath, Encoding.Unicode, True)
+                TmpText = TmpStreamReader.ReadToEnd.Trim
+            End Using
             TmpRtn = AnalysisTxt(TmpText)
         End If
         Return TmpRtn
