@@ -225,6 +225,12 @@ Public Class ClassLangNdx
         If Lang.Count > 0 Then
             Lang.ItemUbound(Lang.Count - 1, True)
             Lang.ItemSort()
+            For I = 0 To Lang.Count - 1
+                TmpLangId = Lang.Item(I).Id
+                If IsNothing(Ndx.Group(Lang.Item(I).GroupId)) = False AndAlso AllDataLangId2Str(TmpLangId) = Lang.Item(I).Text Then
+                    AllDataLangId2Index(TmpLangId) = I
+                End If
+            Next
         Else
             Lang = New ClassGroupItem
         End If
@@ -240,7 +246,7 @@ Public Class ClassLangNdx
         Nd = -1
         If TmpLangIndex >= 0 AndAlso TmpLangIndex < Lang.Count Then
             Lg = Lang.Item(TmpLangIndex).GroupId
-            If TmpNdxIndex >= 0 AndAlso TmpNdxIndex < Ndx.Group(Lg).Count Then
+            If TmpNdxIndex >= 0 AndAlso IsNothing(Ndx.Group(Lg)) = False AndAlso TmpNdxIndex < Ndx.Group(Lg).Count Then
                 Nd = Ndx.Group(Lg).Item(TmpNdxIndex).Id
             End If
         End If
@@ -367,7 +373,7 @@ Public Class ClassLangNdx
 
             If LangStrToLangId = 0 Then
                 I = LangIndexOf(TmpLangStr)
-                If I > 0 Then
+                If I >= 0 Then
                     LangStrToLangId = Lang.Item(I).Id
                 End If
             End If
@@ -603,6 +609,7 @@ Public Class ClassLangNdx
             Dim I, J As Integer
             Dim K, L As Integer
             Dim SQLValue As String
+            Try
             ' Table names are concatenated into the SQL, so they must be valid Access identifiers.
             strSQL = "delete from " & TmpLangTableName
             objCommand.CommandText = strSQL
@@ -638,7 +645,7 @@ Public Class ClassLangNdx
             ' language id.
             K = Ndx.GroupCount - 1
             For J = 0 To K
-                For I = 0 To Ndx.Group(J).Count - 1
+                For I = 0 To If(IsNothing(Ndx.Group(J)), -1, Ndx.Group(J).Count - 1)
                     L = I
                     SQLValue = "?,?,?"
                     strSQL = String.Format("Insert into " & TmpNdxTableName & " ({0}) VALUES ({1})", SQLStr, SQLValue)
@@ -651,7 +658,9 @@ Public Class ClassLangNdx
                     objectDataReader.Close()
                 Next
             Next
+            Finally
             objectConnection.Close()
+            End Try
         End If
     End Sub
 
