@@ -59,7 +59,7 @@ Public Class ClassLoadUDBSongList
         If XlsFileStr <> "" Then
             Dim Cn As New OleDb.OleDbConnection
             Dim pd As New OleDb.OleDbCommand
-            Dim dr As OleDb.OleDbDataReader
+            Dim dr As OleDb.OleDbDataReader = Nothing
             Dim SongCounts As Long
             Dim SelectStr As String, TableStr As String, xlSheet As System.Data.DataTable
             Dim Tmp As String, Tmp1 As String, TmpStr As String, TmpStr1 As String
@@ -69,6 +69,7 @@ Public Class ClassLoadUDBSongList
             Dim SongFile As Integer
             Dim TmpNo As Integer
             Cn.ConnectionString = ConnStr
+            Try
             Cn.Open()
             pd.Connection = Cn
             If Cn.State = ConnectionState.Open Then
@@ -154,6 +155,7 @@ Public Class ClassLoadUDBSongList
                                 End If
 
                                 If SongFilePathName <> "" Then
+                                    SongLang = 0 : SongNdx = 0 : Groups = 0 : Party = 0
                                     '取得語言與語種的ID
                                     TmpStr = (dr(2).ToString & "").Trim
                                     If TmpStr <> "" Then
@@ -278,7 +280,10 @@ Public Class ClassLoadUDBSongList
                     End If
                 End If
             End If
-            Cn.Close()
+            Finally
+                If dr IsNot Nothing Then dr.Close()
+                Cn.Close()
+            End Try
         End If
     End Function
     '讀取SongList.Txt 資料
@@ -380,7 +385,7 @@ Public Class ClassLoadUDBSongList
                     ' A song line has exactly four "\" fields: number plus gender key, language,
                     ' index, file name. Example: "12345M\Lang\Idx\Name_Singer.MPG".
                     TmpDatas1 = TmpDatas.Split("\"c)
-                    If UBound(TmpDatas1) = 3 Then
+                    If UBound(TmpDatas1) = 3 AndAlso TmpDatas1(0).Trim <> "" Then
 
                         TmpDatas1(0) = TmpDatas1(0).Trim
                         ' The last character of the first field is the gender key and the rest is
@@ -1088,10 +1093,10 @@ Public Class ClassLoadUDBSongList
                                             LoadAppendslTxt.SongSinger(TmpCount) = SongListFileOnlyName.Substring(TmpNo1 + 1).ToUpper
                                             ' A song with gender "X" or blank becomes "C" when its
                                             ' singer text contains "&".
-                                            If LoadAppendslTxt.SongGender(TmpCount) = "X" OrElse LoadAppendslTxt.SongGender(TmpCount) = "" Then
+                                            If LoadAppendslTxt.SongGender(TmpCount) = UdbBase.SongType.SongKeyToByte("X") OrElse LoadAppendslTxt.SongGender(TmpCount) = UdbBase.SongType.SongKeyToByte("") Then
                                                 TmpNo = LoadAppendslTxt.SongSinger(TmpCount).IndexOf("&")
                                                 If TmpNo > -1 Then
-                                                    LoadAppendslTxt.SongGender(TmpCount) = "C"
+                                                    LoadAppendslTxt.SongGender(TmpCount) = UdbBase.SongType.SongKeyToByte("C")
                                                 End If
                                             End If
 
@@ -1154,7 +1159,7 @@ Public Class ClassLoadUDBSongList
                     ' in TmpPath\1\23\, then "45.*" in that same folder. The first name returned
                     ' is used.
                     TmpSearchNumber = GetFileName(Tmp1, Tmp & ".*", Tmp2, IO.SearchOption.TopDirectoryOnly)
-                    If TmpSearchNumber < 1 Then
+                    If TmpSearchNumber < 1 AndAlso Tmp.Length >= 3 Then
                         Tmp1 = TmpPath & Tmp.Substring(0, 1) & "\" & Tmp.Substring(1, 2) & "\"
                         TmpSearchNumber = GetFileName(Tmp1, Tmp & ".*", Tmp2, IO.SearchOption.TopDirectoryOnly)
                         If TmpSearchNumber < 1 Then
@@ -1183,39 +1188,39 @@ Public Class ClassLoadUDBSongList
                         ' Other language letters set no language, and index numbers outside 1-10
                         ' set no index.
                         If Tmp = "C" Then
-                            Load900SongTxt.SongLang(SongDataCounts) = "國語"
+                            Load900SongTxt.SongLangStr(SongDataCounts) = "國語"
                         ElseIf Tmp = "T" Then
-                            Load900SongTxt.SongLang(SongDataCounts) = "台語"
+                            Load900SongTxt.SongLangStr(SongDataCounts) = "台語"
                         ElseIf Tmp = "H" Then
-                            Load900SongTxt.SongLang(SongDataCounts) = "客語"
+                            Load900SongTxt.SongLangStr(SongDataCounts) = "客語"
                         ElseIf Tmp = "E" Then
-                            Load900SongTxt.SongLang(SongDataCounts) = "英文"
+                            Load900SongTxt.SongLangStr(SongDataCounts) = "英文"
                         ElseIf Tmp = "J" Then
-                            Load900SongTxt.SongLang(SongDataCounts) = "日語"
+                            Load900SongTxt.SongLangStr(SongDataCounts) = "日語"
                         ElseIf Tmp = "R" Then
-                            Load900SongTxt.SongLang(SongDataCounts) = "粵語"
+                            Load900SongTxt.SongLangStr(SongDataCounts) = "粵語"
                         End If
                         TmpNum = Val(MyStr.MyMid(TmpArray(Cnt), 65, 2, Nothing, FileEncoding).Trim)
                         If TmpNum = 1 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "一字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "一字部"
                         ElseIf TmpNum = 2 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "二字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "二字部"
                         ElseIf TmpNum = 3 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "三字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "三字部"
                         ElseIf TmpNum = 4 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "四字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "四字部"
                         ElseIf TmpNum = 5 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "五字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "五字部"
                         ElseIf TmpNum = 6 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "六字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "六字部"
                         ElseIf TmpNum = 7 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "七字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "七字部"
                         ElseIf TmpNum = 8 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "八字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "八字部"
                         ElseIf TmpNum = 9 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "九字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "九字部"
                         ElseIf TmpNum = 10 Then
-                            Load900SongTxt.SongNdx(SongDataCounts) = "多字部"
+                            Load900SongTxt.SongNdxStr(SongDataCounts) = "多字部"
                         End If
                         Load900SongTxt.SongFilePathName(SongDataCounts) = Tmp2(0)
                         ' The type is taken from the last three characters of the found path.
@@ -1945,7 +1950,7 @@ RtSub:
     End Function
 
     ''' <summary>
-    ''' Copies the bytes from TmpBegin up to the first match of TmpEndByte at or after TmpBegin+1,
+    ''' Copies the bytes from TmpBegin up to the first match of TmpEndByte at or after TmpBegin+1 lying an even distance from TmpBegin,
     ''' and returns the match position. With no match it copies to the end of TmpBytes and returns
     ''' the last index. Exceptions are swallowed: the return is then whatever FindPos held (0 before
     ''' the search starts, -1 during it), and TmpGetBytes may be empty.
@@ -1958,9 +1963,9 @@ RtSub:
         CntE = TmpBytes.Length - 1
         CntM = TmpEndByte.Length - 1
         Try
-            ' The search starts one byte past TmpBegin and tests every byte position, not only
-            ' even ones. For a UTF-16 name "AB" stored as 41 00 42 00 00 00 at offset 100, the
-            ' pair 00 00 is first seen at 103, straddling the last character and the terminator.
+            ' The search starts one byte past TmpBegin and accepts only matches an even distance
+            ' from TmpBegin. For a UTF-16 name "AB" stored as 41 00 42 00 00 00 at offset 100, the
+            ' pair 00 00 at 103 straddles the last character and is passed over; 104 matches.
             CntS = Array.IndexOf(TmpBytes, TmpEndByte(0), TmpBegin + 1)
             FindPos = -1
             While CntS > -1
@@ -1969,12 +1974,12 @@ RtSub:
                     For CntX = CntS To CntS + CntM
                         If TmpBytes(CntX) <> TmpEndByte(CntX - CntS) Then FindChk = False
                     Next
-                    If FindChk Then
+                    If FindChk AndAlso (CntS - TmpBegin) Mod 2 = 0 Then
                         FindPos = CntS
                         ' The buffer is one byte longer than the CntS - TmpBegin bytes copied, so
-                        ' its last byte stays zero. In the "AB" example 3 bytes are copied into 4
-                        ' (41 00 42 00), which decodes back to "AB". When the terminator is
-                        ' aligned, the length comes out odd and callers pad it.
+                        ' its last byte stays zero. In the "AB" example 4 bytes are copied into 5
+                        ' (41 00 42 00 00). Since the terminator is aligned, the length comes out
+                        ' odd and callers pad it.
                         ReDim TmpGetBytes(CntS - TmpBegin)
                         Array.Copy(TmpBytes, TmpBegin, TmpGetBytes, 0, CntS - TmpBegin)
                         Exit While
