@@ -355,10 +355,11 @@ Public Class ClassPinYin
 				' IsAddDontHavePinYinStr is True.
 				tTmp = TmpStr.Substring(i0, 1).Trim
 				If tTmp <> "" Then
-					' The code unit indexes all three tables directly, so each table must
-					' reach the highest code in the text. A shorter table raises an exception.
+					' The code unit indexes all three tables directly. A code past the end of
+					' a table, or an empty table, counts as having no entry.
 					Dim Tint As Integer = AscW(tTmp)
-					Dim Ttmp1 As String = PinYinFullTable(Tint).Trim
+					Dim Ttmp1 As String = ""
+					If Tint < PinYinFullTable.Length Then Ttmp1 = PinYinFullTable(Tint).Trim
 					If Ttmp1 <> "" Then
 						' A trailing tone is stripped only from entries longer than one
 						' character, e.g. "ai4" becomes "ai".
@@ -375,7 +376,8 @@ Public Class ClassPinYin
 							Tmpstr4 &= tTmp
 						End If
 					End If
-					Dim Ttmp2 As String = PinYinTwFullTable(Tint).Trim
+					Dim Ttmp2 As String = ""
+					If Tint < PinYinTwFullTable.Length Then Ttmp2 = PinYinTwFullTable(Tint).Trim
 					If Ttmp2 <> "" Then
 						If IsHaveTone = False AndAlso Ttmp2.Length > 1 AndAlso Array.IndexOf(TwPinYinTone, Right(Ttmp2, 1)) > -1 Then
 							Ttmp2 = Ttmp2.Substring(0, Ttmp2.Length - 1)
@@ -390,7 +392,8 @@ Public Class ClassPinYin
 					End If
 					' The Japanese full and quick results get the same character, so for
 					' Chinese text they are identical.
-					Dim Jp As String = PinYinJpFullTable.Substring(Tint, 1).Trim
+					Dim Jp As String = ""
+					If Tint < PinYinJpFullTable.Length Then Jp = PinYinJpFullTable.Substring(Tint, 1).Trim
 					If Jp <> "" Then
 						Tmpstr3 &= Jp
 						Tmpstr6 &= Jp
