@@ -28,6 +28,7 @@ Public Class ClassSQLCtrl
                 If TmpExt = ".MDB" OrElse TmpExt = ".UBT" Then
                     _ConnectionStr = " Provider = Microsoft.Jet.OLEDB.4.0 ; Data Source = " & _Source
                 Else
+                    _ConnectionStr = ""
                 End If
             Else
                 _ConnectionStr = ""
@@ -250,11 +251,15 @@ Public Class ClassSQLCtrl
             If TmpSum > 0 Then
                 Dim TmpSQL As String = "SELECT " & TmpColumn & " FROM " & TmpTable
                 SQLCommand.CommandText = TmpSQL
-                SQLReader = SQLCommand.ExecuteReader(CommandBehavior.Default)
-                SQLReader.Read()
-                TmpOneData = SQLReader(TmpColumn).ToString & ""
+                Try
+                    SQLReader = SQLCommand.ExecuteReader(CommandBehavior.Default)
+                    SQLReader.Read()
+                    TmpOneData = If(TmpColumn.Trim = "*", SQLReader(0), SQLReader(TmpColumn)).ToString & ""
+                Finally
+                    SQLReader.Close()
+                End Try
             End If
-            SQLReader.Close()
+            If SQLReader IsNot Nothing Then SQLReader.Close()
             Return (TmpOneData)
         End If
     End Function
@@ -279,11 +284,15 @@ Public Class ClassSQLCtrl
                 'SELECT 欄位名稱List FROM 資料表 WHERE 條件
                 If TmpConditions.Trim <> "" Then TmpSQL &= " Where " & TmpConditions
                 SQLCommand.CommandText = TmpSQL
-                SQLReader = SQLCommand.ExecuteReader(CommandBehavior.Default)
-                SQLReader.Read()
-                TmpOneData = SQLReader(TmpColumn).ToString & ""
+                Try
+                    SQLReader = SQLCommand.ExecuteReader(CommandBehavior.Default)
+                    SQLReader.Read()
+                    TmpOneData = If(TmpColumn.Trim = "*", SQLReader(0), SQLReader(TmpColumn)).ToString & ""
+                Finally
+                    SQLReader.Close()
+                End Try
             End If
-            SQLReader.Close()
+            If SQLReader IsNot Nothing Then SQLReader.Close()
             Return (TmpOneData)
         End If
     End Function
@@ -310,11 +319,15 @@ Public Class ClassSQLCtrl
                 If TmpConditions.Trim <> "" Then TmpSQL &= " Where " & TmpConditions
                 If TmpSort.Trim <> "" Then TmpSQL &= " Order By " & TmpSort
                 SQLCommand.CommandText = TmpSQL
-                SQLReader = SQLCommand.ExecuteReader(CommandBehavior.Default)
-                SQLReader.Read()
-                TmpOneData = SQLReader(TmpColumn).ToString & ""
+                Try
+                    SQLReader = SQLCommand.ExecuteReader(CommandBehavior.Default)
+                    SQLReader.Read()
+                    TmpOneData = If(TmpColumn.Trim = "*", SQLReader(0), SQLReader(TmpColumn)).ToString & ""
+                Finally
+                    SQLReader.Close()
+                End Try
             End If
-            SQLReader.Close()
+            If SQLReader IsNot Nothing Then SQLReader.Close()
             Return (TmpOneData)
         End If
     End Function
@@ -338,7 +351,7 @@ Public Class ClassSQLCtrl
                 Return (-2)
             End If
         End If
-        Dim UB_Column As Integer = UBound(TmpData, 1)
+        Dim UB_Column As Integer = 0
         Dim UB_Row As Integer = 0
         'SELECT * FROM 資料表
         Dim TmpSQL As String = "SELECT * FROM " & TmpTable
@@ -388,7 +401,7 @@ Public Class ClassSQLCtrl
                 Return (-2)
             End If
         End If
-        Dim UB_Column As Integer = UBound(TmpData, 1)
+        Dim UB_Column As Integer = 0
         Dim UB_Row As Integer = 0
         'SELECT * FROM 資料表
         Dim TmpSQL As String = "SELECT * FROM " & TmpTable
@@ -504,7 +517,7 @@ Public Class ClassSQLCtrl
                 Return (-2)
             End If
         End If
-        Dim UB_Column As Integer = UBound(TmpData, 1)
+        Dim UB_Column As Integer = 0
         Dim UB_Row As Integer = 0
         'SELECT * FROM 資料表
         Dim TmpSQL As String = ""
