@@ -106,6 +106,15 @@ Public Class ClassSingerTypeText
 			TmpStr = Reader.ReadToEnd.Trim.ToUpper
 			SingerGender = Split(TmpStr, vbCrLf)
 			Reader.Close()
+
+			If SingerGender.Length < SingerName.Length Then
+				Max = SingerGender.Length
+				ReDim Preserve SingerGender(SingerName.Length - 1)
+
+				For I = Max To SingerName.Length - 1
+					SingerGender(I) = SingerTypeToValue(SingerType.NoTypeSinger)
+				Next
+			End If
 		End If
 
 		' Count follows the array length, which stays zero when no file was found.
@@ -150,9 +159,17 @@ Public Class ClassSingerTypeText
 										SingerGender(K) = TmpAry2(1)
 									End If
 								Else
-									SingerNameTmp(J) = TmpAry2(0)
-									SingerGenderTmp(J) = TmpAry2(1)
-									J += 1
+									Dim L As Integer = Array.IndexOf(Of String)(SingerNameTmp, TmpAry2(0), 0, J)
+
+									If L > -1 Then
+										If SingerGenderTmp(L) <> TmpAry2(1) AndAlso SingerGenderTmp(L) = "X" Then
+											SingerGenderTmp(L) = TmpAry2(1)
+										End If
+									Else
+										SingerNameTmp(J) = TmpAry2(0)
+										SingerGenderTmp(J) = TmpAry2(1)
+										J += 1
+									End If
 								End If
 							End If
 						End If
