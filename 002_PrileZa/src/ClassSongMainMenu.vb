@@ -73,6 +73,7 @@ Public Class ClassSongMainMenu
         Dim i As Integer
         Dim j As Integer
         Dim iList As Integer = -1
+        Dim TmpHasLang As Boolean = False
 
         Dim Lang As String
         Dim TmpSplit() As String = Nothing
@@ -174,10 +175,12 @@ Public Class ClassSongMainMenu
                             Else
                                 ' A "\language" header starts its category block; categories are
                                 ' numbered from 1 in line order.
-                                [Step] = 2
+                                [Step] = 0
                                 sData = sData.Substring(1).Trim
                                 For i = 0 To 9
                                     If LangNdx(i, 0) = sData Then
+                                        [Step] = 2
+                                        TmpHasLang = True
                                         iLangNow = i
                                         iType = 0
 
@@ -200,8 +203,10 @@ Public Class ClassSongMainMenu
                                 Case 1
                                     ' Lines after a lone "\" fill language names into rows 0, 1, 2
                                     ' and so on, in order.
-                                    LangNdx(iLangNow, 0) = sData
-                                    iLangNow += 1
+                                    If iLangNow <= 9 Then
+                                        LangNdx(iLangNow, 0) = sData
+                                        iLangNow += 1
+                                    End If
 
                                 Case 2
                                     iType += 1
@@ -230,14 +235,16 @@ Public Class ClassSongMainMenu
             Next
         End If
 
-        ' A missing file, or one without a usable language header, leaves iLangNow below 1.
-        If iLangNow < 1 Then
+        ' A missing file, or one without a usable language header, leaves iLangNow below 1 and
+        ' TmpHasLang False.
+        If iLangNow < 1 AndAlso TmpHasLang = False Then
             Dim DefMainMenuFile As String = ModuleBase.App.Relation & "DefMainMenu.Txt"
+            iLangNow = -1
             ' The case-insensitive check keeps the default file from loading itself again.
             If String.Compare(TmpMainMenuFile, DefMainMenuFile, True) <> 0 Then
                 iLangNow = LoadMainMenu(DefMainMenuFile)
             End If
-            If iLangNow < 1 Then
+            If iLangNow < 0 Then
                 ' BaseLangNdx sets only LangNdx; the favourite arrays are left as they are.
                 BaseLangNdx()
 
