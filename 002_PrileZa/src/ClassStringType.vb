@@ -45,7 +45,7 @@ Public Class ClassStringType
         Dim MyndX As Integer = 0
         Select Case StrType
             Case MyStringType.StrIsCh ''中文
-                MyndX = _Text.Length
+                MyndX = _Text.Replace(" ", "").Length
             Case MyStringType.StrIsEn '' 英文
                 ' 'B' or 'b' gives 66 - 64 = 2. A first character outside A-Z gives a value
                 ' outside 1-26.
