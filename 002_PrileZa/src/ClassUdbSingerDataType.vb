@@ -636,7 +636,7 @@ Public Class ClassUdbSingerAttrTypeBase
     '''取得所有Gender的顯示名稱
     ''' </summary>
     Public Function GetGenderShowTexts() As String()
-        Return GenderText
+        Return GenderShowText
     End Function
 
     ''' <summary>
@@ -809,7 +809,7 @@ Public Class ClassUdbSingerAttrTypeBase
                     If Not TmpData(0) = "" AndAlso 1 < TmpData.Length Then
                         ' Lines starting with "/" are comments.
                         If Not TmpData(0).Substring(0, 1) = "/" Then
-                            If IsNumeric(TmpData(0)) Then
+                            If UInt16.TryParse(TmpData(0), TmpIntID) Then
 
                                 TmpIntID = Convert.ToUInt16(TmpData(0))
                                 TmpStr2 = TmpData(1).Trim
