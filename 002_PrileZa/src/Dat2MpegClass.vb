@@ -141,6 +141,8 @@ Public Class Dat2Mpeg
 
     '执行函数
     Private Function RunGetMpeg() As Integer
+        Dim FileStat As System.IO.FileStream = Nothing
+        Dim mpegstat As System.IO.FileStream = Nothing
         Try
 
             '初始化错误
@@ -191,12 +193,10 @@ Public Class Dat2Mpeg
 
             '声明变量
             Dim DataType As New DatDataType
-            Dim FileStat As System.IO.FileStream
             Dim BinR As System.IO.BinaryReader
             Dim DataTitle As String
             Dim iOpen As Boolean
             Dim TmpStr As String
-            Dim mpegstat As System.IO.FileStream
             Dim BinW As System.IO.BinaryWriter
 
             '转换数据
@@ -262,7 +262,7 @@ Public Class Dat2Mpeg
                         Rate = BinR.BaseStream.Position
 
                         '检查是否是流的最后
-                        iLast = CByte(CByte(CByte(DataType.Data(0) + DataType.Data(1)) + DataType.Data(2)) + DataType.Data(3))
+                        iLast = CInt(DataType.Data(0)) + DataType.Data(1) + DataType.Data(2) + DataType.Data(3)
 
                         '中间写法
                         TmpStr = Hex(DataType.Data(0)) & "," & Hex(DataType.Data(1)) & "," & Hex(DataType.Data(2)) & "," & Hex(DataType.Data(3))
@@ -322,7 +322,7 @@ Public Class Dat2Mpeg
                         Array.Copy(ByteAll, SouiInt, ByteMPG, DstiInt, 2324)
 
                         '判断是否已经到了部分
-                        iLast = CByte(CByte(CByte(ByteMPG(DstiInt) + ByteMPG(DstiInt + 1)) + ByteMPG(DstiInt + 2)) + ByteMPG(DstiInt + 3))
+                        iLast = CInt(ByteMPG(DstiInt)) + ByteMPG(DstiInt + 1) + ByteMPG(DstiInt + 2) + ByteMPG(DstiInt + 3)
 
                         '中间写法
                         TmpStr = Hex(ByteMPG(DstiInt)) & "," & Hex(ByteMPG(DstiInt + 1)) & "," & Hex(ByteMPG(DstiInt + 2)) & "," & Hex(ByteMPG(DstiInt + 3))
@@ -434,6 +434,8 @@ Public Class Dat2Mpeg
         Catch ex As Exception
 
             ErrStr = ex.Message
+            If mpegstat IsNot Nothing Then mpegstat.Close()
+            If FileStat IsNot Nothing Then FileStat.Close()
             Return -99
 
         End Try
