@@ -239,6 +239,7 @@ Public Class ClassSongDataType
             ' removal index inside the tail gets overwritten or cut off. Row order is not kept.
             TmpNewSize = TmpOldSize - (TmpRemoveLimit - TmpLoop)
             TmpDtsIdx = TmpRemoveIndex(TmpLoop)
+            SongID(TmpDtsIdx) = SongID(TmpNewSize)
             SongNumber(TmpDtsIdx) = SongNumber(TmpNewSize)
             SongName(TmpDtsIdx) = SongName(TmpNewSize)
             SongNamePH(TmpDtsIdx) = SongNamePH(TmpNewSize)
