@@ -205,7 +205,7 @@ Partial Public Class Form1Main
                 Case 3076
                     MyStr = "TW-繁體中文"
                 Case 5124
-                    MyStr = "CN-简体中文"
+                    MyStr = "TW-繁體中文"
                 Case 4100
                     MyStr = "CN-简体中文"
                 Case 2052
