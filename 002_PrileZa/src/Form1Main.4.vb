@@ -75,7 +75,8 @@ Partial Public Class Form1Main
     ''' as its index.
     ''' </summary>
     Public Sub ChangeInputSelectListData()
-        ' With no singers the existing items are kept.
+        ' With no singers the list is left empty.
+        InputSelectList.Items.RemoveAll()
         If UdbBase.SingerData.Count > 0 Then
             ' Identity map, e.g. three singers give {0,1,2}, so a picked item leads straight back
             ' to its SingerData entry.
@@ -83,7 +84,6 @@ Partial Public Class Form1Main
             For Index As Int32 = 0 To UdbBase.SingerData.Count - 1
                 SelIndex(Index) = Index
             Next
-            InputSelectList.Items.RemoveAll()
             InputSelectList.Items.AddRange(UdbBase.SingerData.Name, UdbBase.SingerData.NameUpper, Nothing, SelIndex, True)
         End If
     End Sub
@@ -275,6 +275,8 @@ Partial Public Class Form1Main
                 ' Joining is offered only when more than one song is selected.
                 ButtonSongJoin.Enabled = True
                 TextBoxNumber.Text = ""
+                TextBoxSongName.Text = ""
+                TextBoxSongNamePinYin.Text = ""
                 ComboBoxGender.SelectedIndex = -1
                 ComboBoxLang.SelectedIndex = -1
                 ComboBoxNdx.Items.Clear()
