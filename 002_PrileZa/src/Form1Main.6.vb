@@ -456,6 +456,7 @@ Partial Public Class Form1Main
                 SubResult = Shell(tmpStr, AppWinStyle.NormalFocus, True)
 
             Catch ex As Exception
+                MyConnection.Close()
                 MessageBox.Show(ex.Message, "Error", _
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
 
