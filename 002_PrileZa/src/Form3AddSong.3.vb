@@ -229,7 +229,7 @@ Partial Public Class Form3AddSong
         If tStr = "" Then
             tCheckBit = tCheckBit Or 1
         Else
-            If Not IsNumeric(tStr) Then
+            If Not IsNumeric(tStr) OrElse tStr.Length > 6 Then
                 tCheckBit = tCheckBit Or 1
             End If
         End If
@@ -275,14 +275,17 @@ Partial Public Class Form3AddSong
         Next
 
         'filename
-        tFileNameString = StrDup(6 - tStr.Length, "F") & tStr
+        tFileNameString = StrDup(Math.Max(0, 6 - tStr.Length), "F") & tStr
 
         tSongPath = Form1Main.SelectHD & "Songs\" & tFileNameString.Substring(0, 2) & "\" & tFileNameString.Substring(2, 2) & "\"
 
         ' The check creates the song folder as a side effect; bit 32 is set only if it still
         ' does not exist.
         If Not Directory.Exists(tSongPath) Then
-            Directory.CreateDirectory(tSongPath)
+            Try
+                Directory.CreateDirectory(tSongPath)
+            Catch ex As Exception
+            End Try
             If Not Directory.Exists(tSongPath) Then
                 tCheckBit = tCheckBit Or 32
             End If
