@@ -74,7 +74,7 @@ Partial Public Class Form3AddSong
             For Idx As Integer = 0 To Count
                 ' Progress is refreshed once every 100 rows; with 250 rows that happens at rows
                 ' 100 and 200. DoEvents keeps the window painting in between.
-                If (Idx - IdxTmp) > 99 Then IdxTmp = Idx : ProgressBarAct.Value = IdxTmp : ActInfo.Text = "0 / " & (IdxTmp + 1) : Application.DoEvents()
+                If (Idx - IdxTmp) > 99 Then IdxTmp = Idx : ProgressBarAct.Value = IdxTmp : ActInfo.Text = IdxTmp & " / " & (Count + 1) : Application.DoEvents()
                 ColName = "" '變數先 不要NOTHING
                 ' Idx is a position in the view, where the selection is read; the data goes
                 ' through the source item id.
