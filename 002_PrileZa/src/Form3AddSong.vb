@@ -19,7 +19,7 @@ Partial Public Class Form3AddSong
 
         If Me.CheckBoxIoSearchOption.Checked Then TmpSearchOption = System.IO.SearchOption.AllDirectories
         FolderBrowserDialog1.Description = ModuleBase.App.Lang("SelectSourceFolder")
-        FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.DesktopDirectory
+        FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.Desktop
 
         If FolderBrowserDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return
         ActInfo.Text = ModuleBase.App.Lang("SonglistLoading")
@@ -265,7 +265,7 @@ Partial Public Class Form3AddSong
         Dim TmpStr As String
         Dim TmpIndexOf As Integer
 
-        If aFiles.Length > 0 Then
+        If aFiles IsNot Nothing AndAlso aFiles.Length > 0 Then
 
             ComboboxAssayColumn2ClassAssay()
 
