@@ -94,8 +94,14 @@ Public Class FormMakeSongDisc
                         Exit For
                     End If
                     ' With overwrite False, a second source with the same file name makes this
-                    ' throw, and nothing here catches it.
-                    sif.CopyTo(OneFileName, False)
+                    ' throw; the error is shown and the copy ends as if stopped.
+                    Try
+                        sif.CopyTo(OneFileName, False)
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message, "Copy Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        IsStop = True
+                        Exit For
+                    End Try
                 Next
 
                 ButtonOk.Enabled = True
