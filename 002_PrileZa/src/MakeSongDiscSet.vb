@@ -13,7 +13,7 @@ Public Class MakeSongDiscSet
         Dim dirinfo As System.IO.DirectoryInfo
         Dim folder As String
 
-        FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.DesktopDirectory
+        FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.Desktop
         '設定選擇路徑
         If TextBoxPath.Text <> "" Then
             FolderBrowserDialog1.SelectedPath = TextBoxPath.Text
