@@ -125,12 +125,12 @@ Module Module1
         Dim strTmp As String
 
 
-        ' The path is joined before the backslash check below, so FilePath must already end with a
-        ' separator or FileName must start with one.
-        FilePathName = FilePath & FileName
+        ' The path is joined after the backslash check below, so FilePath needs no trailing
+        ' separator.
         strTmp = ""
 
         If Right(FilePath, 1) <> "\" Then FilePath &= "\"
+        FilePathName = FilePath & FileName
 
         ' Returns 1 when the folder does not exist and 0 after writing; the file itself is created
         ' or overwritten.
@@ -218,15 +218,15 @@ Module Module1
             LastPtr = CInt(fs.Length)
 
             ReDim bstr(1)
-            ' The file needs at least two bytes, since a shorter file sets a negative position.
-            br.BaseStream.Position = LastPtr - 2
+            ' A file shorter than two bytes is read from its start.
+            br.BaseStream.Position = Math.Max(0, LastPtr - 2)
             bstr = br.ReadBytes(2)
             br.Close()
             fs.Close()
 
             ' Either of the last two bytes being 0A counts, so a file ending in CR LF also returns
             ' True.
-            If bstr(0) = 10 OrElse bstr(1) = 10 Then
+            If Array.IndexOf(bstr, CByte(10)) > -1 Then
                 Return True
             End If
         End If
