@@ -33,17 +33,23 @@ Public Class ClassMdbViewData
         End If
 
         NewData.SortType.Type = SortType.Type
+        NewData.SortIComparer.myComp = SortIComparer.myComp
+        NewData.SortReverserIComparer.myComp = SortReverserIComparer.myComp
 
-        Dim TmpCount As Integer = Me.SourceItem.Length - 1
-        ReDim NewData.SourceItem(TmpCount)
-        For x As Integer = 0 To TmpCount
-            NewData.SourceItem(x) = SourceItem(x).Clone()
-        Next
+        If IsNothing(Me.SourceItem) = False Then
+            Dim TmpCount As Integer = Me.SourceItem.Length - 1
+            ReDim NewData.SourceItem(TmpCount)
+            For x As Integer = 0 To TmpCount
+                NewData.SourceItem(x) = SourceItem(x).Clone()
+            Next
+        Else
+            NewData.SourceItem = Nothing
+        End If
 
 
-        NewData.SourceItemSelected = SourceItemSelected.Clone()
+        NewData.SourceItemSelected = If(IsNothing(SourceItemSelected), Nothing, SourceItemSelected.Clone())
         NewData._SourceItemCount = _SourceItemCount
-        NewData.ShowItemId = ShowItemId.Clone()
+        NewData.ShowItemId = If(IsNothing(ShowItemId), Nothing, ShowItemId.Clone())
         NewData._ShowItemCount = _ShowItemCount
         NewData.Column = Column.Clone
         NewData.FilterColumnIndex = FilterColumnIndex
@@ -224,7 +230,11 @@ Public Class ClassMdbViewData
 
             If LoadDatabase = "" Then
                 TmpSuccess = 1
-                TmpSuccess = SqlGetAllData(IsOnlyColumnName)
+                Try
+                    TmpSuccess = SqlGetAllData(IsOnlyColumnName)
+                Catch ex As Exception
+                    LoadDatabase = ex.Message
+                End Try
             End If
             ' Closed whether or not the open succeeded.
             SqlClose()
@@ -602,7 +612,7 @@ Public Class ClassMdbViewData
 
                         Case 2
 
-                            TmpStar = CompareStr.IndexOf(TmpFilterArray(x))
+                            TmpStar = CompareStr.LastIndexOf(TmpFilterArray(x))
                             If TmpStar > -1 AndAlso TmpStar = CompareStr.Length - TmpFilterArray(x).Length Then
                                 Find = True
                                 Exit For
@@ -764,7 +774,7 @@ Public Class ClassMdbViewData
 
                         Case 2
 
-                            TmpStar = CompareStr.IndexOf(TmpFilterArray(x))
+                            TmpStar = CompareStr.LastIndexOf(TmpFilterArray(x))
                             If TmpStar > -1 AndAlso TmpStar = CompareStr.Length - TmpFilterArray(x).Length Then
                                 Find = True
                                 Exit For
@@ -1068,8 +1078,8 @@ Public Class ClassMdbViewData
         Dim ShowItemIndex As Integer
         Dim z As Integer
 
-        ' Works like Remove(Integer), but TmpID is a source row index. The visible list changes
-        ' only if that row was visible.
+        ' Works like Remove(Integer), but TmpID is a source row index. The row leaves the visible
+        ' list only if it was visible; ids above it shift down either way.
         If TmpID > -1 AndAlso TmpID < SourceItemCount Then
             If TmpID < SourceItemCount - 1 Then
                 For z = 0 To TmpColumnCountCompare
@@ -1101,6 +1111,12 @@ Public Class ClassMdbViewData
                         End If
                     Next
                 End If
+            Else
+                For x = 0 To ShowItemCount - 1
+                    If ShowItemId(x) > TmpID Then
+                        ShowItemId(x) -= 1
+                    End If
+                Next
             End If
 
             SourceItemCount -= 1
@@ -1743,7 +1759,7 @@ Public Class ClassMdbViewData
 
                     ' Only text starting with "SELECT " is split. Any other text is stored as the
                     ' command but leaves the column, table, condition and sort parts as they were.
-                    If TmpUpCase.Substring(0, 7).ToUpper = "SELECT " Then
+                    If TmpUpCase.Length >= 7 AndAlso TmpUpCase.Substring(0, 7).ToUpper = "SELECT " Then
                         ' Keywords are searched in the upper-case copy, but the parts are cut from
                         ' the original text, so their case is kept. Example: "SELECT a,b FROM T
                         ' WHERE x=1 ORDER BY a" gives column "a,b", table "T", conditions "x=1"
@@ -2007,6 +2023,15 @@ Public Class ClassMdbViewData
 
                     TmpShowId += 1
 
+                    If TmpShowId > TmpRowSum Then
+                        TmpRowSum = TmpShowId * 2
+                        ReDim Preserve ShowItemId(TmpRowSum)
+                        ReDim Preserve SourceItemSelected(TmpRowSum)
+                        For x = 0 To TmpColumnCountCompare
+                            ReDim Preserve SourceItem(x).Data(TmpRowSum)
+                        Next
+                    End If
+
                     SourceItemSelected(TmpShowId) = False
                     ShowItemId(TmpShowId) = TmpShowId
 
@@ -2022,6 +2047,16 @@ Public Class ClassMdbViewData
                         End If
                     Next
                 End While
+
+                If TmpShowId < TmpRowSum Then
+                    TmpRowSum = TmpShowId
+                    ReDim Preserve ShowItemId(TmpRowSum)
+                    ReDim Preserve SourceItemSelected(TmpRowSum)
+                    For x = 0 To TmpColumnCountCompare
+                        ReDim Preserve SourceItem(x).Data(TmpRowSum)
+                    Next
+                End If
+                RowSum = TmpShowId + 1
 
             End If
 
