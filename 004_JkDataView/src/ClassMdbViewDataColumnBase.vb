@@ -12,9 +12,9 @@ Public Class ClassMdbViewDataColumnBase
             Return _Count
         End Get
         Set(ByVal Value As Integer)
-            ' Starts from the old last index; e.g. going from 3 to 5 resets indexes 2 to 4 to
+            ' Starts after the old last index; e.g. going from 3 to 5 resets indexes 3 to 4 to
             ' empty strings and width -1.
-            Dim TmpOldUbound As Integer = _Count - 1
+            Dim TmpOldUbound As Integer = _Count
             _Count = Value
             ' A count of zero or less leaves the arrays at their current size.
             If Count > 0 Then
