@@ -44,7 +44,7 @@ Public Class ClassMdbViewDataColumnBase
             Return _Count
         End Get
         Set(ByVal value As Integer)
-            Dim TmpCount As Integer = _Count - 1
+            Dim TmpCount As Integer = _Count
             _Count = value
             If Count > 0 Then
                 Dim i As Integer
@@ -55,7 +55,7 @@ Public Class ClassMdbViewDataColumnBase
                 ReDim Preserve Me.Width(_Count - 1)
                 ReDim Preserve Me.IsHide(_Count - 1)
 
-                ' With no previous columns the start index would be -1, so filling begins at 0.
+                ' Filling begins at the previous count, so existing columns keep their data.
                 If TmpCount < 0 Then TmpCount = 0
 
                 For i = TmpCount To _Count - 1
