@@ -65,11 +65,17 @@ Public Class ClassMdbViewData
             CloneData = TmpOldData
         End If
         CloneData.SortType.Type = Me.SortType.Type
-        n = Me.SourceItem.Length - 1
-        ReDim CloneData.SourceItem(n)
-        For i = 0 To n
-            CloneData.SourceItem(i) = Me.SourceItem(i).Clone
-        Next
+        CloneData.SortIComparer.myComp = Me.SortIComparer.myComp
+        CloneData.SortReverserIComparer.myComp = Me.SortReverserIComparer.myComp
+        If Not IsNothing(Me.SourceItem) Then
+            n = Me.SourceItem.Length - 1
+            ReDim CloneData.SourceItem(n)
+            For i = 0 To n
+                CloneData.SourceItem(i) = Me.SourceItem(i).Clone
+            Next
+        Else
+            CloneData.SourceItem = Nothing
+        End If
         CloneData._SourceItemCount = Me._SourceItemCount
         CloneData._ShowItemId = CType(Me._ShowItemId.Clone(), Integer())
         CloneData._ShowItemCount = Me._ShowItemCount
@@ -281,7 +287,11 @@ Public Class ClassMdbViewData
 
             If TmpStr = "" Then
                 Dim TMPSQLCount As Integer = 1
-                TMPSQLCount = Me.SqlGetAllData(IsOnlyColumnName)
+                Try
+                    TMPSQLCount = Me.SqlGetAllData(IsOnlyColumnName)
+                Catch e As Exception
+                    TmpStr = e.Message
+                End Try
             End If
             SqlClose()
             If TmpCount > 0 AndAlso Me.Column.Count > 0 Then
@@ -1086,6 +1096,12 @@ GoEndIsFind:
                     Next
                     Me.ShowItemCount -= 1
                 End If
+            Else
+                For x = 0 To Me.ShowItemCount - 1
+                    If Me._ShowItemId(x) > TmpID Then
+                        Me._ShowItemId(x) -= 1
+                    End If
+                Next
             End If
             Me.SourceItemCount -= 1
             If Me.SourceItemCount < 1 Then
@@ -1690,7 +1706,7 @@ GoEndIsFind:
                     ' Keywords are searched in the upper-case copy, but the parts are cut from the
                     ' stored text, so their case is kept. Text that does not start with "SELECT "
                     ' is stored as the command while the parts stay as they were.
-                    If NewTmp.Substring(0, 7).ToUpper = "SELECT " Then
+                    If NewTmp.Length >= 7 AndAlso NewTmp.Substring(0, 7).ToUpper = "SELECT " Then
                         tmpBeginFrom = NewTmp.IndexOf(" FROM ")
                         If tmpBeginFrom > 6 Then
                             Me.SetSqlColumn = Me._SetSqlCmdText.Substring(7, tmpBeginFrom - 7).Trim
@@ -1888,8 +1904,8 @@ GoEndIsFind:
         '建立欄位
         Me.Column.Count = Me.SQLReader.FieldCount
         i = Me.Column.Count - 1
-        ' Every column array is sized from the count, so the data query must return no more rows
-        ' than the count query counted.
+        ' Every column array is sized from the count, and resized below to the rows the data query
+        ' returns.
         TmpMaxSort = SqlRowSum - 1
         ReDim Me.SourceItem(i)
         For x = 0 To i
@@ -1907,6 +1923,13 @@ GoEndIsFind:
             x = -1
             Do While Me.SQLReader.Read()
                 x += 1
+                If x > TmpMaxSort Then
+                    TmpMaxSort = x * 2
+                    ReDim Preserve TmpShowItem(TmpMaxSort)
+                    For i = 0 To Me.Column.Count - 1
+                        ReDim Preserve Me.SourceItem(i).Data(TmpMaxSort)
+                    Next
+                End If
                 TmpShowItem(x) = x
                 For i = 0 To Me.Column.Count - 1
                     TmpValue = Me.SQLReader(i)
@@ -1917,6 +1940,14 @@ GoEndIsFind:
                     End If
                 Next
             Loop
+            If x < TmpMaxSort Then
+                TmpMaxSort = x
+                ReDim Preserve TmpShowItem(TmpMaxSort)
+                For i = 0 To Me.Column.Count - 1
+                    ReDim Preserve Me.SourceItem(i).Data(TmpMaxSort)
+                Next
+            End If
+            SqlRowSum = x + 1
         End If
         '欄位資料
 
