@@ -137,6 +137,15 @@ Public Class JkDataViewTest
     End Sub
 
     <Fact>
+    Public Sub RemoveAtInAllOfAHiddenRowKeepsTheShownRows()
+        Dim View As JkDataView = MakeView({"1", "2", "3"}, {"a", "b", "c"})
+        View.Filter(1, "c", False)
+        View.RemoveAtInAll(1)
+        Assert.Equal("c", Shown(View))
+        Assert.Equal("c", View.Item(0, 1))
+    End Sub
+
+    <Fact>
     Public Sub ItemRemoveLastReturnsTheLastRemainingIndex()
         Dim View As JkDataView = MakeView({"1", "2", "3", "4", "5"}, {"a", "b", "c", "d", "e"})
         Assert.Equal(3, View.ItemRemoveLast(1))
