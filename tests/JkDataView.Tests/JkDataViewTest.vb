@@ -216,4 +216,22 @@ Public Class JkDataViewTest
         Assert.Equal(",x", Shown(View, 2))
         Host.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub LoadMdbOfADistinctCommandKeepsOnlyItsRows()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".mdb")
+        Using Connection As New SqliteConnection("Data Source=" & Path)
+            Connection.Open()
+            Using Command As New SqliteCommand("CREATE TABLE Song (Number TEXT); INSERT INTO Song (Number) VALUES ('7'), ('7'), ('8')", Connection)
+                Command.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim View As New JkDataView
+        View.SetSqlSource = Path
+        View.SetSqlCmdText = "SELECT DISTINCT Number FROM Song"
+        View.LoadMdb()
+        IO.File.Delete(Path)
+        Assert.Equal(2, View.RowAllCount)
+        Assert.Equal("8", View.SourceItem(1, 0))
+    End Sub
 End Class
