@@ -157,9 +157,8 @@ Partial Public Class Form3AddSong
                 With newClassUdbSongFileType
                     .TypeIdToClassType(TmpTypeId, True)
                     ' Pads the number on the left with "F" to six characters, e.g. "1234" becomes
-                    ' "FF1234". StrDup needs a count of zero or more, so the number must be at
-                    ' most six characters.
-                    TmpIdStr = StrDup(6 - TmpStr.Length, "F") + TmpStr
+                    ' "FF1234". A longer number is left as it is; CheckSong rejects it.
+                    TmpIdStr = StrDup(Math.Max(0, 6 - TmpStr.Length), "F") + TmpStr
                 End With
                 ' Two-level folder taken from the padded number, e.g. "FF1234" goes to
                 ' Songs\FF\12\. The padding ensures both Substring calls have four characters to
