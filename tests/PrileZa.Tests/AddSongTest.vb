@@ -69,6 +69,15 @@ Public Class AddSongTest
     End Sub
 
     <Fact>
+    Public Sub DroppedTextAddsNoRow()
+        InAddSongWindow(Sub(Fm)
+                            Fm.JkDataView1.RemoveAllItem()
+                            Program.Run(Fm, "JkDataView1_DragDrop", Fm.JkDataView1, New DragEventArgs(New DataObject(DataFormats.Text, "月亮"), 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
+                            Assert.Equal(0, Fm.JkDataView1.RowAllCount)
+                        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FilterAndSameNameButtonsWorkOnTheWindowsOwnList()
         Dim TmpDir As String = NewDir()
         File.WriteAllBytes(TmpDir & "1_甲_x.MPG", {0})
@@ -227,6 +236,25 @@ Public Class AddSongTest
         Dim TmpRow As Integer = Program.Main.JkDataView1.FindAllItem(1, "7703", 0)
         Assert.Equal("雨", Program.Main.JkDataView1.SourceItem(TmpRow, 7, True, ""))
         Assert.Equal(8, CInt(Program.Main.JkDataView1.SourceItem(TmpRow, 12, True, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub ImportRefusesANumberOfMoreThanSixDigitsAndGoesOn()
+        Dim TmpSrc As String = NewDir()
+        OpenLibrary({New Song("1001", "月亮代表我的心", "鄧麗君")})
+        File.WriteAllBytes(TmpSrc & "1234567_月亮_歌手甲.MPG", {1})
+        File.WriteAllBytes(TmpSrc & "7704_雨_歌手乙.MPG", {2})
+        InAddSongWindow(Sub(Fm)
+                            DropFiles(Fm, Directory.GetFiles(TmpSrc))
+                            Fm.ButtonSelAll.PerformClick()
+                            Fm.ComboBoxLang.SelectedIndex = 0
+                            Fm.CheckBoxIsEnc.Checked = False
+                            Fm.TabControl1.SelectedTab = Fm.TabPageOptionOutput
+                            Fm.ButtonRunAddSong.PerformClick()
+                            Assert.StartsWith(App.Lang("Error"), CStr(Fm.JkDataView1.SourceItem(Fm.JkDataView1.FindAllItem(1, "1234567", 0), 0, True, "")))
+                        End Sub)
+        Assert.Equal(-1, Program.Main.JkDataView1.FindAllItem(1, "1234567", 0))
+        Assert.True(Program.Main.JkDataView1.FindAllItem(1, "7704", 0) > -1)
     End Sub
 
     <Fact>
