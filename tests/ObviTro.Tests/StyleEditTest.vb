@@ -93,6 +93,30 @@ Public Class StyleEditTest
     End Sub
 
     ''' <summary>
+    ''' Picks palette tool Index (0 is the arrow) without drawing.
+    ''' </summary>
+    Private Sub Pick(ByVal Index As Integer)
+        Dim Palette As ListView = CType(Member(Form, "ListView1"), ListView)
+        Palette.SelectedItems.Clear()
+        Palette.Items(Index).Selected = True
+        Call_("ListView1_MouseClick", Palette, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+    End Sub
+
+    ''' <summary>
+    ''' Runs Job while every dialog it opens is closed with Result.
+    ''' </summary>
+    Private Sub Answering(ByVal Result As DialogResult, ByVal Job As Action)
+        Dim Answer As New Timer With {.Interval = 100}
+        AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal AndAlso F.Visible).ToList.ForEach(Sub(F) F.DialogResult = Result)
+        Answer.Start()
+        Try
+            Job()
+        Finally
+            Answer.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Picks row Name of the selected element's attribute list, types Text and presses Enter.
     ''' </summary>
     Private Sub TypeAttrib(ByVal Name As String, ByVal Text As String)
@@ -262,6 +286,45 @@ Public Class StyleEditTest
     Public Sub AttributeTextTypedWithEnterChangesTheElement()
         OpenEditor()
         Draw(1, 20, 20, 119, 59)
+        TypeAttrib("Text", "Index")
+        Assert.Equal("Index", CType(View.Controls(0), ClassPrintLabel).Text)
+    End Sub
+
+    <Fact>
+    Public Sub ClickWithADrawingToolAddsNoElement()
+        OpenEditor()
+        Draw(1, 20, 20, 119, 59)
+        ' A click with the label tool, without a drag, draws no frame and adds nothing.
+        Pick(1)
+        Mouse("MouseDown", 200, 100)
+        Mouse("MouseUp", 200, 100)
+        Assert.Equal("TitleLabel", ComboNames())
+    End Sub
+
+    <Fact>
+    Public Sub RefusedSecondSongListKeepsTheSelectedElement()
+        OpenEditor()
+        Dim Palette As ListView = CType(Member(Form, "ListView1"), ListView)
+        Draw(Palette.Items.Count - 1, 10, 80, 300, 400)
+        ' The label tool, then the song list tool, which a page with a song list refuses.
+        Pick(1)
+        Answering(DialogResult.OK, Sub() Pick(Palette.Items.Count - 1))
+        Assert.Equal(0, Combo.SelectedIndex)
+        Assert.True(Palette.Items(0).Selected)
+    End Sub
+
+    <Fact>
+    Public Sub CancelledColourDialogLeavesTheNextEditToTheChosenElement()
+        OpenEditor()
+        Draw(1, 20, 20, 119, 59)
+        Draw(1, 20, 80, 119, 119)
+        Dim Attribs As ListView = CType(Member(Form, "ListViewAttrib"), ListView)
+        Dim Rows As ClassAttribType() = CType(Member(Member(Form, "SelData"), "ControlAttrib"), ClassAttribType())
+        Attribs.Items(Array.FindIndex(Rows, Function(R) R.Name = "TextColor")).Selected = True
+        Call_("SelectAttrib")
+        Answering(DialogResult.Cancel, Sub() Call_("ButtonAttribColor_Click", Form, EventArgs.Empty))
+        ' The first label, chosen in the list after the cancel, takes the next edit.
+        Combo.SelectedIndex = 0
         TypeAttrib("Text", "Index")
         Assert.Equal("Index", CType(View.Controls(0), ClassPrintLabel).Text)
     End Sub
