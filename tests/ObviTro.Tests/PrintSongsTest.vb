@@ -55,6 +55,13 @@ Public Class PrintSongsTest
         Assert.Equal("三字部", View.PageInfo(0).Data(31).SongNameValue)
         Assert.Equal("Song 38", View.PageInfo(0).Data(39).SongNameValue)
         Assert.Equal("Song 39", View.PageInfo(1).Data(0).SongNameValue)
+
+        ' A 1 x 1 list: each heading and each song fills a page of its own, and no blank page follows.
+        CType(View.Controls(0), ClassPrintSongTable).Rows = 1
+        CType(View.Controls(0), ClassPrintSongTable).Cols = 1
+        View.GetPageInfo()
+        Assert.Equal(47, View.PageCount)
+        Assert.Equal("Song 45", View.PageInfo(46).Data(0).SongNameValue)
     End Sub
 
     <Fact>
