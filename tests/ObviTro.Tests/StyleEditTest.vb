@@ -330,6 +330,16 @@ Public Class StyleEditTest
     End Sub
 
     <Fact>
+    Public Sub SongListHeadingBandTooNarrowForItsTextStillPaints()
+        OpenEditor()
+        Dim Palette As ListView = CType(Member(Form, "ListView1"), ListView)
+        Draw(Palette.Items.Count - 1, 10, 80, 300, 400)
+        ' The inset leaves the heading band of the sample songs no height: the page still paints.
+        TypeAttrib("ClassifyBackHeight", "10")
+        Assert.Equal(10, CType(View.Controls(0), ClassPrintSongTable).ClassifyBackHeight)
+    End Sub
+
+    <Fact>
     Public Sub OpenedStyleCountsAsSavedUntilItChanges()
         Dim File1 As String = Path.Combine(Dir, "open.style.xml")
         StyleWithEveryElement().SaveXml(File1)
