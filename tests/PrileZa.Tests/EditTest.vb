@@ -48,6 +48,25 @@ Public Class EditTest
     End Sub
 
     <Fact>
+    Public Sub EditingASongKeepsItsLanguageWhenTheLanguageFileIsNotInIdOrder()
+        Dim TmpMain As Form1Main = Program.Main
+        Dim TmpFile As String = App.LangPath & App.Lang("Lang ID FileName")
+        Dim TmpKept() As Byte = File.ReadAllBytes(TmpFile)
+        Try
+            File.WriteAllText(TmpFile, "1=1=國語" & vbCrLf & "1=3=客語" & vbCrLf & "1=2=台語", Text.Encoding.Unicode)
+            Program.Run(TmpMain, "ChangeLang", "EN-English")
+            OpenLibrary(Songs)
+            SelectRows(2)
+            TmpMain.FormButtonEditChange.PerformClick()
+            Open()
+            Assert.Equal("1,1,3", Shown(3))
+        Finally
+            File.WriteAllBytes(TmpFile, TmpKept)
+            Program.Run(TmpMain, "ChangeLang", "EN-English")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheEditChecksRefuseAnEmptyNameAndATakenNumber()
         OpenLibrary(Songs)
         Dim TmpSaid As String = Program.Run(Program.Main, "CheckChange", 1, "1001", "")
