@@ -91,4 +91,24 @@ Public Class LibraryTest
         Assert.Equal("F", TmpSingers.GetSingerGender("a"))
         Assert.Equal("M", TmpSingers.GetSingerGender("b"))
     End Sub
+
+    <Fact>
+    Public Sub ClosingSavesSingerNamesThatHaveNoGenderLineYet()
+        Dim TmpMain As Form1Main = Program.Main
+        Dim TmpTable As String = App.Relation & "SingerTable.txt"
+        Dim TmpKept() As Byte = File.ReadAllBytes(TmpTable)
+        Try
+            File.Delete(TmpTable)
+            File.WriteAllText(App.Relation & "SingerName.txt", "A" & vbCrLf & "B", Text.Encoding.Unicode)
+            File.WriteAllText(App.Relation & "SingerGender.txt", "F", Text.Encoding.Unicode)
+            SingerType = New ClassSingerTypeText
+            Program.Run(TmpMain, "Form1Main_FormClosing", TmpMain, New FormClosingEventArgs(CloseReason.UserClosing, False))
+            Assert.Equal("F" & vbCrLf & "X", File.ReadAllText(App.Relation & "SingerGender.txt"))
+        Finally
+            File.Delete(App.Relation & "SingerName.txt")
+            File.Delete(App.Relation & "SingerGender.txt")
+            File.WriteAllBytes(TmpTable, TmpKept)
+            SingerType = New ClassSingerTypeText
+        End Try
+    End Sub
 End Class
