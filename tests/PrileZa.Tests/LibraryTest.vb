@@ -25,6 +25,17 @@ Public Class LibraryTest
     End Sub
 
     ''' <summary>
+    ''' A Latin letter (high byte zero) before 一 (low byte zero) holds a 00 00 pair that is no
+    ''' end of the name.
+    ''' </summary>
+    <Fact>
+    Public Sub NamesWithALetterBeforeACharacterOfLowByteZeroLoadBackWhole()
+        OpenLibrary({New Song("1001", "Say一聲", "Mr一")})
+        Assert.Equal("Say一聲", Shown(7))
+        Assert.Equal("Mr一", Shown(9))
+    End Sub
+
+    ''' <summary>
     ''' Answers the format window as a user would, with the 8-menu format.
     ''' </summary>
     Private Shared Sub AnswerFormat(ByVal sender As Object, ByVal e As EventArgs)
