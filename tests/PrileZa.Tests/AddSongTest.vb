@@ -269,6 +269,9 @@ Public Class AddSongTest
         Dim TmpMp3G() As Byte = File.ReadAllBytes(TmpDir & "FF0001.MP3")
         Assert.Equal("MP3G", Text.Encoding.ASCII.GetString(TmpMp3G, 0, 4))
         Assert.Equal(&HFF, CInt(TmpMp3G(1024)))
+        ' A part sector at the end of the BIN is left out, not read as a whole one.
+        File.WriteAllBytes(TmpDir & "part.BIN", TmpBin.Concat(New Byte(1999) {}).ToArray)
+        Assert.Equal(0, Program.Run(AddSongFm, "RunBin2MP3G", TmpDir & "part.BIN", TmpDir & "FF0002.MP3", False))
     End Sub
 
     <Fact>
