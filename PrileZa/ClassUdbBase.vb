@@ -326,7 +326,7 @@ Public Class ClassUdbBase
             ReDim SortValues2(j)
             For i = 0 To j
                 SortValues(i) = i
-                SortValues2(i) = TmpJkDataView.DataItem.SourceItem(7).Data(i).ToString.ToUpper
+                SortValues2(i) = TmpJkDataView.DataItem.SourceItem(ClassColumnIndex.ColumnIndexType.Name).Data(i).ToString.ToUpper
             Next
             Array.Sort(Of String, Integer)(SortValues2, SortValues)
 
@@ -336,8 +336,8 @@ Public Class ClassUdbBase
             SortType = New JkDataView.ClassSortType
             For i = 0 To j
                 SortValues(i) = i
-                SortValues1(i) = TmpJkDataView.DataItem.SourceItem(8).Data(i)
-                SortValues2(i) = TmpJkDataView.DataItem.SourceItem(7).Data(i).ToString.ToUpper
+                SortValues1(i) = TmpJkDataView.DataItem.SourceItem(ClassColumnIndex.ColumnIndexType.PinYin).Data(i)
+                SortValues2(i) = TmpJkDataView.DataItem.SourceItem(ClassColumnIndex.ColumnIndexType.Name).Data(i).ToString.ToUpper
             Next
             SortType.Sort2Mode = JkDataView.ClassSortType.SortModeEnum.Add
             SortType.SortMode = JkDataView.ClassSortType.SortModeEnum.Add
@@ -356,16 +356,16 @@ Public Class ClassUdbBase
             SongDataLen = StartLen
             i1 = SortValues(i)
 
-            TmpNumber = TmpJkDataView.SourceItem(i1, 1, True, "")
+            TmpNumber = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Number, True, "")
             TmpNumber = TmpNumber.Trim()
             TmpNumber = (StrDup(SongNumberMaxLen - TmpNumber.Length, "F")) & TmpNumber
             TmpLen = 255
-            TmpStr = TmpJkDataView.SourceItem(i1, 18, True, "")
+            TmpStr = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Favorites, True, "")
             TmpStr = TmpStr.Trim
             If TmpStr <> "" Then
                 TmpLen = TmpLen - 1
             End If
-            TmpStr = TmpJkDataView.SourceItem(i1, 24, True, "")
+            TmpStr = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Protect, True, "")
             TmpStr = TmpStr.Trim
             If TmpStr <> "" Then
                 TmpLen = TmpLen - 2
@@ -397,7 +397,7 @@ Public Class ClassUdbBase
             StartHeadLen = StartHeadLen + StartIndexLen
 
             '資料歌手位址
-            SingerAddress = TmpJkDataView.SourceItem(i1, 10, False, Nothing)
+            SingerAddress = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing)
             ' A negative singer index writes nothing, so the 4-byte address stays zero.
             If SingerAddress >= 0 Then
                 TempResult = BitConverter.GetBytes(TmpSingerData.Address(SingerAddress))
@@ -410,7 +410,7 @@ Public Class ClassUdbBase
             StartLen = StartLen + SingerAddressLen
 
             '資料第二歌手位址
-            SingerAddress = TmpJkDataView.SourceItem(i1, 11, False, Nothing)
+            SingerAddress = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing)
             If SingerAddress >= 0 Then
                 TempResult = BitConverter.GetBytes(TmpSingerData.Address(SingerAddress))
                 j1 = TempResult.Length
@@ -422,7 +422,7 @@ Public Class ClassUdbBase
             StartLen = StartLen + SingerAddressLen
 
             '寫入歌名拼音
-            TmpNumber = TmpJkDataView.SourceItem(i1, 8, True, "")
+            TmpNumber = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.PinYin, True, "")
             ' Pinyin is cut to SongNamePinyinMaxLen characters. A shorter value leaves the rest of
             ' its 12-byte slot zero.
             If TmpNumber.Length > SongNamePinyinMaxLen Then
@@ -440,16 +440,16 @@ Public Class ClassUdbBase
             Array.Copy(BitConverter.GetBytes(CShort(Val(TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Hot, True, 0)))), 0, Result, StartLen, BytesLen)
             StartLen = StartLen + BytesLen
             ' Assigning these values to a Byte throws if a column holds a value outside 0 to 255.
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 3, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Lang, True, 0)
             StartLen = StartLen + 1
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 5, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Ndx, True, 0)
             StartLen = StartLen + 1
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 12, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.FileTypeId, True, 0)
             StartLen = StartLen + 1
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 2, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Gender, True, 0)
             StartLen = StartLen + 1
 
-            TmpNumber = TmpJkDataView.SourceItem(i1, 7, True, "")
+            TmpNumber = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Name, True, "")
 
             HeadTempResult = System.Text.Encoding.Unicode.GetBytes(TmpNumber)
 
@@ -578,7 +578,7 @@ Public Class ClassUdbBase
             ReDim SortValues2(j)
             For i = 0 To j
                 SortValues(i) = i
-                SortValues2(i) = TmpJkDataView.DataItem.SourceItem(7).Data(i).ToString.ToUpper
+                SortValues2(i) = TmpJkDataView.DataItem.SourceItem(ClassColumnIndex.ColumnIndexType.Name).Data(i).ToString.ToUpper
             Next
             Array.Sort(Of String, Integer)(SortValues2, SortValues)
 
@@ -588,8 +588,8 @@ Public Class ClassUdbBase
             SortType = New JkDataView.ClassSortType
             For i = 0 To j
                 SortValues(i) = i
-                SortValues1(i) = TmpJkDataView.DataItem.SourceItem(8).Data(i)
-                SortValues2(i) = TmpJkDataView.DataItem.SourceItem(7).Data(i).ToString.ToUpper
+                SortValues1(i) = TmpJkDataView.DataItem.SourceItem(ClassColumnIndex.ColumnIndexType.PinYin).Data(i)
+                SortValues2(i) = TmpJkDataView.DataItem.SourceItem(ClassColumnIndex.ColumnIndexType.Name).Data(i).ToString.ToUpper
             Next
             SortType.Sort2Mode = JkDataView.ClassSortType.SortModeEnum.Add
             SortType.SortMode = JkDataView.ClassSortType.SortModeEnum.Add
@@ -606,16 +606,16 @@ Public Class ClassUdbBase
             SongDataLen = StartLen
             i1 = SortValues(i)
 
-            TmpNumber = TmpJkDataView.SourceItem(i1, 1, True, "")
+            TmpNumber = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Number, True, "")
             TmpNumber = TmpNumber.Trim()
             TmpNumber = (StrDup(SongNumberMaxLen - TmpNumber.Length, "F")) & TmpNumber
             TmpLen = 255
-            TmpStr = TmpJkDataView.SourceItem(i1, 18, True, "")
+            TmpStr = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Favorites, True, "")
             TmpStr = TmpStr.Trim
             If TmpStr <> "" Then
                 TmpLen = TmpLen - 1
             End If
-            TmpStr = TmpJkDataView.SourceItem(i1, 24, True, "")
+            TmpStr = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Protect, True, "")
             TmpStr = TmpStr.Trim
             If TmpStr <> "" Then
                 TmpLen = TmpLen - 2
@@ -642,7 +642,7 @@ Public Class ClassUdbBase
             StartHeadLen = StartHeadLen + StartIndexLen
 
             '資料歌手位址
-            SingerAddress = TmpJkDataView.SourceItem(i1, 10, False, Nothing)
+            SingerAddress = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing)
             If SingerAddress >= 0 Then
                 TempResult = BitConverter.GetBytes(TmpSingerData.Address(SingerAddress))
                 j1 = TempResult.Length
@@ -654,7 +654,7 @@ Public Class ClassUdbBase
             StartLen = StartLen + SingerAddressLen
 
             '資料第二歌手位址
-            SingerAddress = TmpJkDataView.SourceItem(i1, 11, False, Nothing)
+            SingerAddress = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing)
             If SingerAddress >= 0 Then
                 TempResult = BitConverter.GetBytes(TmpSingerData.Address(SingerAddress))
                 j1 = TempResult.Length
@@ -666,7 +666,7 @@ Public Class ClassUdbBase
             StartLen = StartLen + SingerAddressLen
 
             '寫入歌名拼音
-            TmpNumber = TmpJkDataView.SourceItem(i1, 8, True, "")
+            TmpNumber = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.PinYin, True, "")
             ' Unlike the first generation, the pinyin text goes through Tw2PinYin before being cut
             ' to SongNamePinyinMaxLen.
             TmpNumber = ModuleBase.MyPinYin.Tw2PinYin(TmpNumber)
@@ -687,32 +687,32 @@ Public Class ClassUdbBase
             ' The two bytes before them hold the song's hot count (column Hot).
             Array.Copy(BitConverter.GetBytes(CShort(Val(TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Hot, True, 0)))), 0, Result, StartLen, BytesLen)
             StartLen = StartLen + BytesLen
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 3, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Lang, True, 0)
             StartLen = StartLen + 1
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 5, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Ndx, True, 0)
             StartLen = StartLen + 1
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 12, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.FileTypeId, True, 0)
             StartLen = StartLen + 1
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 2, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Gender, True, 0)
 
             StartLen = StartLen + 1
             ' The second-generation record adds bytes from columns 14, 16 and 19 and one zero byte
             ' after the four shared bytes. That puts the 2-byte key field at record offset 30 and
             ' the title at offset 32.
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 14, True, 0) 'RecNumTemp
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Groups, True, 0) 'RecNumTemp
 
             StartLen = StartLen + 1
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 16, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Party, True, 0)
 
             StartLen = StartLen + 1
-            Result(StartLen) = TmpJkDataView.SourceItem(i1, 19, True, 0)
+            Result(StartLen) = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.RecordVolume, True, 0)
 
             StartLen = StartLen + 1
             ' This byte is always zero.
             Result(StartLen) = 0
 
             StartLen = StartLen + 1
-            TmpNumber = TmpJkDataView.SourceItem(i1, 23, True, "")
+            TmpNumber = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.NewDate, True, "")
             TmpNumber = TmpNumber.Trim
             ' The text must pass IsNumeric before it is read as hex. A value such as "1A" fails
             ' the check and leaves the field zero. "12" is stored as 0x0012, written 12 00. A
@@ -725,7 +725,7 @@ Public Class ClassUdbBase
             End If
             StartLen = StartLen + 2
 
-            TmpNumber = TmpJkDataView.SourceItem(i1, 7, True, "")
+            TmpNumber = TmpJkDataView.SourceItem(i1, ClassColumnIndex.ColumnIndexType.Name, True, "")
 
             HeadTempResult = System.Text.Encoding.Unicode.GetBytes(TmpNumber)
 

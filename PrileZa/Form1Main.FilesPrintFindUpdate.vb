@@ -50,7 +50,7 @@ Partial Public Class Form1Main
 
             ' Column 21 holds the song's folder. It is set to the target folder before any file
             ' step runs, even when there are no files to move.
-            JkDataView1.Item(TmpIndex, 21, False, Nothing) = ToPath
+            JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.DirPath, False, Nothing) = ToPath
 
             '先删除目标资料夹的档案
             ' ==============================
@@ -138,7 +138,7 @@ Partial Public Class Form1Main
                                     "Move File Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
                 ' Column 22 lists the song's files; MoveTo has given each moved file its new name.
-                JkDataView1.Item(TmpIndex, 22, False, Nothing) = String.Join(vbCrLf, fileFrom.Select(Function(TmpFile) TmpFile.FullName))
+                JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.FilePath, False, Nothing) = String.Join(vbCrLf, fileFrom.Select(Function(TmpFile) TmpFile.FullName))
 
 
             End If
@@ -315,30 +315,30 @@ Partial Public Class Form1Main
                     ' Selection indices are mapped through IndexToSourceItemId before SourceItem
                     ' reads the columns.
                     SourceIndex = JkDataView1.IndexToSourceItemId(JkDataView1.SelectIndices(LoopI))
-                    TmpLangSort = JkDataView1.SourceItem(SourceIndex, 3)
+                    TmpLangSort = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.Lang)
 
                     ' Language printing reads columns 3 to 6, and group printing reads columns 14
                     ' to 17, for the same four fields.
                     If IsGroupsParty = False Then
 
                         ClassPrintMdbColumnValue1.LangSort = TmpLangSort
-                        ClassPrintMdbColumnValue1.Lang = JkDataView1.SourceItem(SourceIndex, 4)
-                        ClassPrintMdbColumnValue1.NdxSort = JkDataView1.SourceItem(SourceIndex, 5)
-                        ClassPrintMdbColumnValue1.Ndx = JkDataView1.SourceItem(SourceIndex, 6)
+                        ClassPrintMdbColumnValue1.Lang = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.LangStr)
+                        ClassPrintMdbColumnValue1.NdxSort = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.Ndx)
+                        ClassPrintMdbColumnValue1.Ndx = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.NdxStr)
 
                     Else
 
-                        ClassPrintMdbColumnValue1.LangSort = JkDataView1.SourceItem(SourceIndex, 14)
-                        ClassPrintMdbColumnValue1.Lang = JkDataView1.SourceItem(SourceIndex, 15)
-                        ClassPrintMdbColumnValue1.NdxSort = JkDataView1.SourceItem(SourceIndex, 16)
-                        ClassPrintMdbColumnValue1.Ndx = JkDataView1.SourceItem(SourceIndex, 17)
+                        ClassPrintMdbColumnValue1.LangSort = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.Groups)
+                        ClassPrintMdbColumnValue1.Lang = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.GroupsStr)
+                        ClassPrintMdbColumnValue1.NdxSort = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.Party)
+                        ClassPrintMdbColumnValue1.Ndx = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.PartyStr)
 
                     End If
 
-                    ClassPrintMdbColumnValue1.Number = JkDataView1.SourceItem(SourceIndex, 1)
-                    ClassPrintMdbColumnValue1.Singer = JkDataView1.SourceItem(SourceIndex, 9)
-                    ClassPrintMdbColumnValue1.SongName = JkDataView1.SourceItem(SourceIndex, 7)
-                    ClassPrintMdbColumnValue1.FileType = JkDataView1.SourceItem(SourceIndex, 13)
+                    ClassPrintMdbColumnValue1.Number = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.Number)
+                    ClassPrintMdbColumnValue1.Singer = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.Singer)
+                    ClassPrintMdbColumnValue1.SongName = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.Name)
+                    ClassPrintMdbColumnValue1.FileType = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.FileTypeIdStr)
                     ClassPinYin1.Text = ClassPrintMdbColumnValue1.SongName
 
                     ' The branch depends on the language sort from column 3, even in group mode
@@ -358,8 +358,8 @@ Partial Public Class Form1Main
                         Case Else
                             ClassPrintMdbColumnValue1.Pinyin = ClassPinYin1.GetPinyinFull("")
                             ClassPrintMdbColumnValue1.PinyinQuick = ClassPinYin1.GetPinyinQuick("")
-                            ClassPrintMdbColumnValue1.PinyinTw = JkDataView1.SourceItem(SourceIndex, 8, True, "")
-                            ClassPrintMdbColumnValue1.PinyinTwQuick = JkDataView1.SourceItem(SourceIndex, 8, True, "")
+                            ClassPrintMdbColumnValue1.PinyinTw = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.PinYin, True, "")
+                            ClassPrintMdbColumnValue1.PinyinTwQuick = JkDataView1.SourceItem(SourceIndex, ClassColumnIndex.ColumnIndexType.PinYin, True, "")
                     End Select
 
                     ' The initial is taken only from a non-empty value, since Substring(0, 1)
@@ -560,27 +560,27 @@ Partial Public Class Form1Main
                     ' Here the selected index goes straight to Item, with no source mapping.
                     SourceIndex = TmpJkDataView.SelectIndices(SelectIndex)
 
-                    TmpChinese = TmpJkDataView.Item(SourceIndex, 1)
+                    TmpChinese = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Number)
 
-                    TmpSerialNo = TmpJkDataView.Item(SourceIndex, 0)
+                    TmpSerialNo = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Note)
 
-                    TmpRomaji = TmpJkDataView.Item(SourceIndex, 2)
+                    TmpRomaji = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Gender)
 
-                    TmpLangSort = TmpJkDataView.Item(SourceIndex, 4)
+                    TmpLangSort = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.LangStr)
 
-                    TmpType = TmpJkDataView.Item(SourceIndex, 6)
+                    TmpType = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.NdxStr)
 
-                    TmpArtist = TmpJkDataView.Item(SourceIndex, 7)
+                    TmpArtist = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Name)
 
-                    TmpPinYin = TmpJkDataView.Item(SourceIndex, 9)
+                    TmpPinYin = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Singer)
 
                     TmpDateTime = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Hot, True, 0)
 
-                    TmpFileType = TmpJkDataView.Item(SourceIndex, 23)
+                    TmpFileType = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.NewDate)
 
-                    TmpRhythm = TmpJkDataView.Item(SourceIndex, 13)
+                    TmpRhythm = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.FileTypeIdStr)
 
-                    TmpSongFileChangPath = TmpJkDataView.Item(SourceIndex, 21)
+                    TmpSongFileChangPath = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.DirPath)
 
                     TmpText.Append("""" & _
                                         TmpChinese & """,""" & _
@@ -715,9 +715,9 @@ Partial Public Class Form1Main
         For LoopI = FindIndex + 1 To LoopMax
             SourceIndex = LoopI
 
-            tmpSongNumber = JkDataView1.Item(SourceIndex, 1)
-            tmpSongName = JkDataView1.Item(SourceIndex, 7)
-            tmpSinger = JkDataView1.Item(SourceIndex, 9)
+            tmpSongNumber = JkDataView1.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Number)
+            tmpSongName = JkDataView1.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Name)
+            tmpSinger = JkDataView1.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Singer)
 
             tmpStr = Da168Tools.CheckEnabledChar(tmpSongName)
 
@@ -798,8 +798,8 @@ Partial Public Class Form1Main
         For LoopI = FindIndex + 1 To LoopMax
             SourceIndex = LoopI
 
-            tmpSongName = JkDataView1.Item(SourceIndex, 7)
-            tmpSinger = JkDataView1.Item(SourceIndex, 9)
+            tmpSongName = JkDataView1.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Name)
+            tmpSinger = JkDataView1.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Singer)
 
 
             ' IndexOf(String) matches case-sensitively using the current culture.
@@ -821,7 +821,7 @@ Partial Public Class Form1Main
 
                 JkDataView1.TopIndex = SourceIndex
 
-                tmpSongNumber = JkDataView1.Item(SourceIndex, 1)
+                tmpSongNumber = JkDataView1.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Number)
 
 
                 Me.ActInfo.Text() = String.Format(App.Lang("FindTextHave"), tmpSongNumber, tmpFindInfo)

@@ -266,7 +266,7 @@ JumpOut:
                 Dim TmpSelIndex As Integer
                 Dim TmpOType As String
                 TmpSelIndex = JkDataView1.SelectIndex '得到单选时的序号
-                TmpOType = JkDataView1.Item(TmpSelIndex, 1, False, Nothing) '原序号
+                TmpOType = JkDataView1.Item(TmpSelIndex, ClassColumnIndex.ColumnIndexType.Number, False, Nothing) '原序号
 
                 ' In single mode, an unselected gender, language or category is stored as 0. In
                 ' batch mode, -1 leaves each song's value unchanged.
