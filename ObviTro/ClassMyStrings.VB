@@ -26,7 +26,7 @@ Public Class ClassMyStrings
         '0 = 未知
         Dim TmpGenderInt As Integer = 0
 
-        TmpGender = CStr(TmpGender & "").Trim.ToUpper
+        TmpGender = (TmpGender & "").Trim.ToUpper
         If TmpGender <> "" Then
             TmpGender = TmpGender.Substring(0, 1)
             Select Case TmpGender
@@ -276,7 +276,7 @@ Public Class ClassMyStrings
                           Optional ByVal iLength As Integer = 0,
                           Optional ByVal SrcEncoding As System.Text.Encoding = Nothing,
                           Optional ByVal DstEncoding As System.Text.Encoding = Nothing) As String
-        vString = CStr(vString & "")
+        vString = vString & ""
         Dim MyEncoding As System.Text.Encoding
         If IsNothing(SrcEncoding) Then
             MyEncoding = System.Text.Encoding.Unicode 'PC_Server使用Unicode
@@ -295,7 +295,7 @@ Public Class ClassMyStrings
         Dim UpperBound As Integer
         Dim TempBytes As Byte()
         Dim OBJStr As String
-        SrcBytes = CType(MyEncoding.GetBytes(vString), Byte())
+        SrcBytes = MyEncoding.GetBytes(vString)
         SrcBytes = System.Text.Encoding.Convert(MyEncoding, MyEncoding1, SrcBytes)
         UpperBound = UBound(SrcBytes)
 
@@ -342,12 +342,12 @@ Public Class ClassMyStrings
         If IsNothing(SrcEncoding) Then
             SrcEncoding = System.Text.Encoding.Unicode
         End If
-        vString = CStr(vString & "")
+        vString = vString & ""
         Dim SrcBytes As Byte()
         Dim UpperBound As Integer
-        SrcBytes = CType(SrcEncoding.GetBytes(vString), Byte())
+        SrcBytes = SrcEncoding.GetBytes(vString)
         UpperBound = UBound(SrcBytes)
-        Return CInt(UpperBound + 1)
+        Return UpperBound + 1
     End Function
 
 

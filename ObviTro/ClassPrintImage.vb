@@ -140,7 +140,7 @@ Partial Public Class ClassPrintImage
     ''' </summary>
     Public Property AutoSizeStr() As String
         Get
-            Return CType(_AutoSize, AutoSizeType).ToString
+            Return _AutoSize.ToString
         End Get
         Set(ByVal Value As String)
             Dim TmpNdx As Integer = Array.IndexOf(System.Enum.GetNames(GetType(AutoSizeType)), Value)
@@ -263,7 +263,7 @@ Partial Public Class ClassPrintImage
     End Property
     Public Property ImageAlignStr() As String
         Get
-            Return CType(_ImageAlign, ClassPrintControlEnum.DataAlignType).ToString
+            Return _ImageAlign.ToString
         End Get
         Set(ByVal Value As String)
             Dim TmpNdx As Integer = Array.IndexOf(System.Enum.GetNames(GetType(ClassPrintControlEnum.DataAlignType)), Value)
@@ -285,7 +285,7 @@ Partial Public Class ClassPrintImage
     End Property
     Public Property AlignStr() As String
         Get
-            Return CType(_Align, ClassPrintControlEnum.ControlAlignType).ToString
+            Return _Align.ToString
         End Get
         Set(ByVal Value As String)
             Dim TmpNdx As Integer = Array.IndexOf(System.Enum.GetNames(GetType(ClassPrintControlEnum.ControlAlignType)), Value)

@@ -998,7 +998,7 @@ Public Class ClassPrintSongTable
                         Tmph = RowHeight - (_Underline + _TopBottomLine / 2)
                         ' Only Classify and Number rows draw text. Any other row type still uses
                         ' its slot and its underline.
-                        Select Case CType(_Item(Tmpi2).DateTypeValue, ClassPrintSongTableDataEnum)
+                        Select Case _Item(Tmpi2).DateTypeValue
                             Case ClassPrintSongTableDataEnum.Classify
                                 ' Category rows take back the one-unit left margin and then inset
                                 ' by ClassifyBackWidth and ClassifyBackHeight on every side. For
@@ -1044,7 +1044,7 @@ Public Class ClassPrintSongTable
                                     TmpSizeF = TmpPrintGraphics.MeasureString(TmpStr, TmpFont2)
                                 Loop
                                 Tmpj = Tmpj + ((Tmph - TmpSizeF.Height) / 2 + 1)
-                                Select Case CType(_ClassifyTextType, ClassPrintControlEnum.ClassifyTextShowType)
+                                Select Case _ClassifyTextType
                                     Case ClassPrintControlEnum.ClassifyTextShowType.CenterNone, ClassPrintControlEnum.ClassifyTextShowType.CenterVertical
                                         Tmpi = Tmpi + ((Tmpw - TmpSizeF.Width) / 2)
                                         TmpPrintGraphics.DrawString(TmpStr, TmpFont2, New SolidBrush(ClassifyForeColor.Color), TmpBeginX + Tmpi, TmpBeginY + Tmpj)

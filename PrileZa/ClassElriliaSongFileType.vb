@@ -370,7 +370,7 @@ Public Class ClassElriliaSongFileType
         If MIDI.Count > 1 Then TmpReturn = TmpReturn Or MIDI.ID
         If MP4.Count > 1 Then TmpReturn = TmpReturn Or MP4.ID
         If SVC.Count > 1 Then TmpReturn = TmpReturn Or SVC.ID
-        Return CInt(TmpReturn)
+        Return TmpReturn
     End Function
 
     ''' <summary>

@@ -145,7 +145,7 @@ Partial Public Class Form3AddSong
 
             SafeI = 0
 
-            For SafeLast = 0 To CInt(AllIndex)
+            For SafeLast = 0 To AllIndex
 
                 ' Progress and DoEvents run only when the loop is more than 999 rows past the
                 ' last update, so at rows 1000, 2000 and so on, not on every row.

@@ -413,8 +413,8 @@ Partial Public Class Form3AddSong
                         Form1Main.JkDataView1.Item(NewIndex, 6, False, Nothing) = ModuleBase.LangNdx.AllDataNdxId2Str(CType(TmpNdxId, Integer), CType(TmpSubNdxId, Integer))
                         Form1Main.JkDataView1.Item(NewIndex, 14, False, Nothing) = TmpNo
                         Form1Main.JkDataView1.Item(NewIndex, 16, False, Nothing) = TmpGroupsId
-                        Form1Main.JkDataView1.Item(NewIndex, 15, False, Nothing) = ModuleBase.UdbBase.GroupsParty.AllDataLangId2Str(CType(TmpNo, Integer))
-                        Form1Main.JkDataView1.Item(NewIndex, 17, False, Nothing) = ModuleBase.UdbBase.GroupsParty.AllDataNdxId2Str(CType(TmpNo, Integer), CType(TmpGroupsId, Integer))
+                        Form1Main.JkDataView1.Item(NewIndex, 15, False, Nothing) = ModuleBase.UdbBase.GroupsParty.AllDataLangId2Str(TmpNo)
+                        Form1Main.JkDataView1.Item(NewIndex, 17, False, Nothing) = ModuleBase.UdbBase.GroupsParty.AllDataNdxId2Str(TmpNo, TmpGroupsId)
                         Form1Main.JkDataView1.Item(NewIndex, 1, False, Nothing) = TmpStr
 
                         Form1Main.JkDataView1.Item(NewIndex, 21, False, Nothing) = TmpSongPath
@@ -424,8 +424,8 @@ Partial Public Class Form3AddSong
 
 
                         Form1Main.JkDataView1.Item(NewIndex, 9, False, Nothing) = TmpName
-                        Form1Main.JkDataView1.Item(NewIndex, 10, False, Nothing) = CType(TmpKP, Integer)
-                        Form1Main.JkDataView1.Item(NewIndex, 11, False, Nothing) = CType(TmpPY, Integer)
+                        Form1Main.JkDataView1.Item(NewIndex, 10, False, Nothing) = TmpKP
+                        Form1Main.JkDataView1.Item(NewIndex, 11, False, Nothing) = TmpPY
 
                         Form1Main.JkDataView1.Item(NewIndex, 7, False, Nothing) = TmpSinger
                         Form1Main.JkDataView1.Item(NewIndex, 8, False, Nothing) = TmpFP
