@@ -1813,9 +1813,7 @@ GoEndIsFind:
     Private ReadOnly Property SqlColumnIndex(ByVal TmpColumnNameStr As String) As Integer
         Get
             TmpColumnNameStr = TmpColumnNameStr.Trim.ToUpper
-            Dim x As Integer = -1
-            x = System.Array.IndexOf(Me.Column.NameUpper, TmpColumnNameStr)
-            Return x
+            Return System.Array.IndexOf(Me.Column.NameUpper, TmpColumnNameStr)
         End Get
     End Property
 

@@ -477,8 +477,7 @@ System.ComponentModel.DefaultValue(1)> _
     Public ReadOnly Property SourceItemIdToIndex(ByVal TmpId As Integer) As Integer
         Get
             ' Reverse lookup by linear search; -1 when the source row is not currently shown.
-            Dim TmpIndex As Integer = Array.IndexOf(DataItem.ShowItemID, TmpId)
-            Return TmpIndex
+            Return Array.IndexOf(DataItem.ShowItemID, TmpId)
         End Get
     End Property
 

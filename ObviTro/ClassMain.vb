@@ -390,9 +390,7 @@ Public Class ClassSongData
     Private ReadOnly Property SqlColumnIndex(ByVal TmpColumnNameStr As String) As Integer
         Get
             TmpColumnNameStr = TmpColumnNameStr.Trim.ToUpper
-            Dim TmpIndex As Integer = -1
-            TmpIndex = Array.IndexOf(SqlGetColumn, TmpColumnNameStr)
-            Return TmpIndex
+            Return Array.IndexOf(SqlGetColumn, TmpColumnNameStr)
         End Get
     End Property
 

@@ -128,7 +128,6 @@ Public Class ClassMyStrings
             Dim TmpInt As Integer
             Dim TmpStr2 As String
             Dim TmpNdx As Integer
-            Dim TmpResult As String
 
             For i = TmpStr.Length - 1 To 0 Step -1
                 If Not IsNumeric(TmpStr.Substring(i, 1)) Then
@@ -149,8 +148,7 @@ Public Class ClassMyStrings
                 TmpNdx += 1
                 TmpStr2 = TmpNdx.ToString.Trim
                 TmpStr2 = TmpStr2.PadLeft(TmpInt, CChar("0"))
-                TmpResult = TmpStr1 & TmpStr2
-                Return TmpResult
+                Return TmpStr1 & TmpStr2
             End If
         Else
             Return TmpStr
@@ -164,7 +162,6 @@ Public Class ClassMyStrings
             Dim TmpInt As Integer
             Dim TmpStr2 As String
             Dim TmpNdx As Integer
-            Dim TmpResult As String
 
             For i = TmpStr.Length - 1 To 0 Step -1
                 If Not IsNumeric(TmpStr.Substring(i, 1)) Then
@@ -182,8 +179,7 @@ Public Class ClassMyStrings
                 TmpNdx += TmpVal
                 TmpStr2 = TmpNdx.ToString.Trim
                 TmpStr2 = TmpStr2.PadLeft(TmpInt, CChar("0"))
-                TmpResult = TmpStr1 & TmpStr2
-                Return TmpResult
+                Return TmpStr1 & TmpStr2
             End If
 
         Else

@@ -59,9 +59,7 @@ Public Class ClassSQLCtrl
     Default Public ReadOnly Property ColumnIndex(ByVal TmpColumnNameStr As String) As Integer
         Get
             TmpColumnNameStr = TmpColumnNameStr.Trim.ToUpper
-            Dim RetInt% = -1
-            RetInt = Array.IndexOf(NowGetDataRecColumnName, TmpColumnNameStr)
-            Return RetInt
+            Return Array.IndexOf(NowGetDataRecColumnName, TmpColumnNameStr)
         End Get
     End Property
 

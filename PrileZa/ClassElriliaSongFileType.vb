@@ -416,10 +416,8 @@ Public Class ClassElriliaSongFileType
     End Function
 
     Public Function MaximumCountTypeIDStr() As String
-        Dim TmpReturn As String = ""
         Dim TmpID As Integer = MaximumCountTypeID()
-        TmpReturn = TypeIdToStr(TmpID)
-        Return TmpReturn
+        Return TypeIdToStr(TmpID)
     End Function
 
 #End Region

@@ -192,8 +192,7 @@ Public Class ClassMyStrings
             ' PadLeft never shortens, so "999" becomes "1000" and the string grows by one
             ' character.
             TmpNewNum = TmpNewNum.PadLeft(TmpEnd, "0")
-            Dim TmpRet As String = TmpStart & TmpNewNum
-            Return TmpRet
+            Return TmpStart & TmpNewNum
         Else
             Return TmpStr
         End If
@@ -215,8 +214,7 @@ Public Class ClassMyStrings
             TmpNum += TmpVal
             Dim TmpNewNum As String = TmpNum.ToString.Trim
             TmpNewNum = TmpNewNum.PadLeft(TmpEnd, "0")
-            Dim TmpRet As String = TmpStart & TmpNewNum
-            Return TmpRet
+            Return TmpStart & TmpNewNum
         Else
             Return TmpStr
         End If
