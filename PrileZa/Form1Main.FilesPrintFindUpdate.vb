@@ -497,17 +497,17 @@ Partial Public Class Form1Main
 
         Dim TmpFullFileName As String
 
-        Dim TmpRomaji As String
-        Dim TmpChinese As String
-        Dim TmpLangSort As String
-        Dim TmpType As String
-        Dim TmpArtist As String
-        Dim TmpSerialNo As String
-        Dim TmpPinYin As String
-        Dim TmpDateTime As String
-        Dim TmpFileType As String
-        Dim TmpRhythm As String
-        Dim TmpSongFileChangPath As String
+        Dim TmpGender As String
+        Dim TmpNumber As String
+        Dim TmpLangStr As String
+        Dim TmpNdxStr As String
+        Dim TmpSongName As String
+        Dim TmpNote As String
+        Dim TmpSinger As String
+        Dim TmpHot As String
+        Dim TmpNewDate As String
+        Dim TmpFileTypeStr As String
+        Dim TmpDirPath As String
         Dim TmpText As StringBuilder
 
 
@@ -560,39 +560,39 @@ Partial Public Class Form1Main
                     ' Here the selected index goes straight to Item, with no source mapping.
                     SourceIndex = TmpJkDataView.SelectIndices(SelectIndex)
 
-                    TmpChinese = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Number)
+                    TmpNumber = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Number)
 
-                    TmpSerialNo = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Note)
+                    TmpNote = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Note)
 
-                    TmpRomaji = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Gender)
+                    TmpGender = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Gender)
 
-                    TmpLangSort = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.LangStr)
+                    TmpLangStr = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.LangStr)
 
-                    TmpType = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.NdxStr)
+                    TmpNdxStr = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.NdxStr)
 
-                    TmpArtist = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Name)
+                    TmpSongName = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Name)
 
-                    TmpPinYin = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Singer)
+                    TmpSinger = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Singer)
 
-                    TmpDateTime = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Hot, True, 0)
+                    TmpHot = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.Hot, True, 0)
 
-                    TmpFileType = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.NewDate)
+                    TmpNewDate = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.NewDate)
 
-                    TmpRhythm = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.FileTypeIdStr)
+                    TmpFileTypeStr = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.FileTypeIdStr)
 
-                    TmpSongFileChangPath = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.DirPath)
+                    TmpDirPath = TmpJkDataView.Item(SourceIndex, ClassColumnIndex.ColumnIndexType.DirPath)
 
                     TmpText.Append("""" & _
-                                        TmpChinese & """,""" & _
-                                        TmpArtist & """,""" & _
-                                        TmpLangSort & """,""" & _
-                                        TmpType & """,""" & _
-                                        TmpRomaji & """,""" & _
-                                        TmpPinYin & """,""" & _
-                                        TmpDateTime & """,""" & _
-                                        TmpFileType & """,""" & _
-                                        TmpRhythm & """,""" & _
-                                        TmpSongFileChangPath & """" & vbCrLf)
+                                        TmpNumber & """,""" & _
+                                        TmpSongName & """,""" & _
+                                        TmpLangStr & """,""" & _
+                                        TmpNdxStr & """,""" & _
+                                        TmpGender & """,""" & _
+                                        TmpSinger & """,""" & _
+                                        TmpHot & """,""" & _
+                                        TmpNewDate & """,""" & _
+                                        TmpFileTypeStr & """,""" & _
+                                        TmpDirPath & """" & vbCrLf)
 
                 Next
 

@@ -210,7 +210,7 @@ Partial Public Class Form3AddSong
         Dim HadIndex As Integer
         Dim OldTypeID As Integer
 
-        Dim utt As ClassElriliaSongFileType
+        Dim tFileType As ClassElriliaSongFileType
         Dim NowTypeID As Integer
 
         Dim tFileNameString As String = ""
@@ -307,15 +307,15 @@ Partial Public Class Form3AddSong
 
                 ' Both type IDs go into one ClassElriliaSongFileType; a MaximumCount above 1 is
                 ' taken as the new and old song sharing a file type.
-                utt = New ClassElriliaSongFileType
-                utt.TypeIdToClassType(NowTypeID, True)
+                tFileType = New ClassElriliaSongFileType
+                tFileType.TypeIdToClassType(NowTypeID, True)
 
-                utt.TypeIdToClassType(OldTypeID, True)
+                tFileType.TypeIdToClassType(OldTypeID, True)
 
 
-                If utt.MaximumCount() > 1 Then
+                If tFileType.MaximumCount() > 1 Then
 
-                    TmpReturnTypeID = utt.CountOver()
+                    TmpReturnTypeID = tFileType.CountOver()
                     tCheckBit = tCheckBit Or 128
 
 
