@@ -350,7 +350,7 @@ Public Class ClassAssaySongDateBase
         Dim RetBool As Boolean = False
         Dim TmpFileName As String
         ' Reads grid column 22 of the row and parses element 1 of SplitFileName's result.
-        TmpFileName = SplitFileName(TmpJkDataView.SourceItem(TmpId, 22, True, "").ToString.Trim)(1).Trim
+        TmpFileName = SplitFileName(TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.FilePath, True, "").ToString.Trim)(1).Trim
 
         RetBool = AssayFileName2JkDataView(TmpFileName, TmpId, TmpJkDataView)
 
@@ -364,32 +364,32 @@ Public Class ClassAssaySongDateBase
     Public Sub Assay2JkDataView(ByVal TmpId As Integer,
                                 ByRef TmpJkDataView As JkDataView.JkDataView)
         If DataNumber <> "" Then
-            TmpJkDataView.SourceItem(TmpId, 1, False, Nothing) = DataNumber
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Number, False, Nothing) = DataNumber
         End If
 
         If DataName <> "" Then
-            TmpJkDataView.SourceItem(TmpId, 7, False, Nothing) = DataName
-            TmpJkDataView.SourceItem(TmpId, 8, False, Nothing) = DataNamePinyin
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Name, False, Nothing) = DataName
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.PinYin, False, Nothing) = DataNamePinyin
         End If
 
         If DataGender > 0 Then
-            TmpJkDataView.SourceItem(TmpId, 2, False, Nothing) = DataGender
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing) = DataGender
         End If
 
         If DataSingerID1 > -1 Then
-            TmpJkDataView.SourceItem(TmpId, 10, False, Nothing) = DataSingerID1
-            TmpJkDataView.SourceItem(TmpId, 11, False, Nothing) = DataSingerID2
-            TmpJkDataView.SourceItem(TmpId, 9, False, Nothing) = DataSingerStr
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing) = DataSingerID1
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing) = DataSingerID2
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Singer, False, Nothing) = DataSingerStr
         End If
 
         If DataLang > 0 Then
-            TmpJkDataView.SourceItem(TmpId, 3, False, Nothing) = DataLang
-            TmpJkDataView.SourceItem(TmpId, 4, False, Nothing) = DataLangStr
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = DataLang
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = DataLangStr
         End If
 
         If DataNdx > 0 Then
-            TmpJkDataView.SourceItem(TmpId, 5, False, Nothing) = DataNdx
-            TmpJkDataView.SourceItem(TmpId, 6, False, Nothing) = DataNdxStr
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing) = DataNdx
+            TmpJkDataView.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.NdxStr, False, Nothing) = DataNdxStr
         End If
     End Sub
 

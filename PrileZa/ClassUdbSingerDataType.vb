@@ -225,8 +225,8 @@ Public Class ClassUdbSingerDataType
             ReDim SongCount(Count - 1)
 
             '歌手
-            Dim Singer() As Object = TmpJkDataView.DataItem.SourceItem(10).Data
-            Dim Singer2() As Object = TmpJkDataView.DataItem.SourceItem(11).Data
+            Dim Singer() As Object = TmpJkDataView.DataItem.SourceItem(ClassColumnIndex.ColumnIndexType.Singer1Index).Data
+            Dim Singer2() As Object = TmpJkDataView.DataItem.SourceItem(ClassColumnIndex.ColumnIndexType.Singer2Index).Data
 
             Dim I As Integer
             Dim TmpValue As Integer

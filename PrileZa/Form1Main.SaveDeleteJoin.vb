@@ -98,7 +98,7 @@ Partial Public Class Form1Main
     ''' list passes False for both and saves once at the end.
     ''' </summary>
     Public Sub DeleteSongInAll(ByVal TmpSourceIndex As Integer, ByVal TmpIsSave As Boolean, ByVal TmpIsReShow As Boolean)
-        For Each TmpFile As String In Split(CStr(JkDataView1.SourceItem(TmpSourceIndex, 22, True, "")), vbCrLf)
+        For Each TmpFile As String In Split(CStr(JkDataView1.SourceItem(TmpSourceIndex, ClassColumnIndex.ColumnIndexType.FilePath, True, "")), vbCrLf)
             If TmpFile.Trim <> "" AndAlso IO.File.Exists(TmpFile.Trim) Then IO.File.Delete(TmpFile.Trim)
         Next
         JkDataView1.RemoveAtInAll(TmpSourceIndex, TmpIsReShow)
@@ -112,7 +112,7 @@ Partial Public Class Form1Main
     ''' </summary>
     Public Sub DeleteSongTypeInAll(ByVal TmpSourceIndex As Integer, ByVal TmpTypeId As Integer, ByVal TmpIsSave As Boolean, ByVal TmpIsReShow As Boolean)
         Dim TmpKeepFiles As New List(Of String)
-        For Each TmpFile As String In Split(CStr(JkDataView1.SourceItem(TmpSourceIndex, 22, True, "")), vbCrLf)
+        For Each TmpFile As String In Split(CStr(JkDataView1.SourceItem(TmpSourceIndex, ClassColumnIndex.ColumnIndexType.FilePath, True, "")), vbCrLf)
             TmpFile = TmpFile.Trim
             If TmpFile <> "" Then
                 If (UdbBase.SongFileType.StrToTypeID(IO.Path.GetExtension(TmpFile)).ID And TmpTypeId) <> 0 Then
@@ -123,10 +123,10 @@ Partial Public Class Form1Main
             End If
         Next
         Dim TmpFileType As New ClassElriliaSongFileType
-        TmpFileType.TypeIdToClassType(CInt(Val(JkDataView1.SourceItem(TmpSourceIndex, 12, True, 0))) And Not TmpTypeId)
-        JkDataView1.SourceItem(TmpSourceIndex, 12) = TmpFileType.IsHaveToTypeId
-        JkDataView1.SourceItem(TmpSourceIndex, 13) = TmpFileType.IsHaveToIdStr
-        JkDataView1.SourceItem(TmpSourceIndex, 22) = String.Join(vbCrLf, TmpKeepFiles)
+        TmpFileType.TypeIdToClassType(CInt(Val(JkDataView1.SourceItem(TmpSourceIndex, ClassColumnIndex.ColumnIndexType.FileTypeId, True, 0))) And Not TmpTypeId)
+        JkDataView1.SourceItem(TmpSourceIndex, ClassColumnIndex.ColumnIndexType.FileTypeId) = TmpFileType.IsHaveToTypeId
+        JkDataView1.SourceItem(TmpSourceIndex, ClassColumnIndex.ColumnIndexType.FileTypeIdStr) = TmpFileType.IsHaveToIdStr
+        JkDataView1.SourceItem(TmpSourceIndex, ClassColumnIndex.ColumnIndexType.FilePath) = String.Join(vbCrLf, TmpKeepFiles)
         If TmpIsReShow Then JkDataView1.ReShowView()
         If TmpIsSave Then SaveUdb(ClassUdbBase.EnumOutPutSortType.None)
     End Sub
@@ -156,17 +156,17 @@ Partial Public Class Form1Main
         Dim TmpSourceIds() As Integer = Array.ConvertAll(JkDataView1.SelectIndices, Function(TmpIndex) JkDataView1.IndexToSourceItemId(TmpIndex))
         JoinSongFm.ListBoxJoinSong.Items.Clear()
         For Each TmpId As Integer In TmpSourceIds
-            JoinSongFm.ListBoxJoinSong.Items.Add(JkDataView1.SourceItem(TmpId, 1, True, "") & "  " & JkDataView1.SourceItem(TmpId, 7, True, "") & "  " & JkDataView1.SourceItem(TmpId, 9, True, "") & "  " & JkDataView1.SourceItem(TmpId, 13, True, ""))
+            JoinSongFm.ListBoxJoinSong.Items.Add(JkDataView1.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Number, True, "") & "  " & JkDataView1.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Name, True, "") & "  " & JkDataView1.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Singer, True, "") & "  " & JkDataView1.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.FileTypeIdStr, True, ""))
         Next
         JoinSongFm.ListBoxJoinSong.SelectedIndex = 0
         If TmpSourceIds.Length < 2 OrElse JoinSongFm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
         Dim TmpTarget As Integer = TmpSourceIds(JoinSongFm.ListBoxJoinSong.SelectedIndex)
-        Dim TmpNumber As String = JkDataView1.SourceItem(TmpTarget, 1, True, "").ToString.Trim
-        Dim TmpTypeId As Integer = CInt(Val(JkDataView1.SourceItem(TmpTarget, 12, True, 0)))
-        Dim TmpFiles As New List(Of String)(Split(CStr(JkDataView1.SourceItem(TmpTarget, 22, True, "")), vbCrLf).Where(Function(TmpFile) TmpFile.Trim <> ""))
+        Dim TmpNumber As String = JkDataView1.SourceItem(TmpTarget, ClassColumnIndex.ColumnIndexType.Number, True, "").ToString.Trim
+        Dim TmpTypeId As Integer = CInt(Val(JkDataView1.SourceItem(TmpTarget, ClassColumnIndex.ColumnIndexType.FileTypeId, True, 0)))
+        Dim TmpFiles As New List(Of String)(Split(CStr(JkDataView1.SourceItem(TmpTarget, ClassColumnIndex.ColumnIndexType.FilePath, True, "")), vbCrLf).Where(Function(TmpFile) TmpFile.Trim <> ""))
         Dim TmpTo As String = UdbBase.NumberToPath(TmpNumber, SelectHD)
         For Each TmpId As Integer In TmpSourceIds.Where(Function(TmpSource) TmpSource <> TmpTarget)
-            For Each TmpFile As String In Split(CStr(JkDataView1.SourceItem(TmpId, 22, True, "")), vbCrLf)
+            For Each TmpFile As String In Split(CStr(JkDataView1.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.FilePath, True, "")), vbCrLf)
                 TmpFile = TmpFile.Trim
                 Dim TmpItem As ClassElriliaSongTypeItem = UdbBase.SongFileType.StrToTypeID(IO.Path.GetExtension(TmpFile))
                 If TmpFile <> "" AndAlso IO.File.Exists(TmpFile) AndAlso TmpItem.ID > 0 AndAlso (TmpTypeId And TmpItem.ID) = 0 Then
@@ -179,10 +179,10 @@ Partial Public Class Form1Main
         Next
         Dim TmpFileType As New ClassElriliaSongFileType
         TmpFileType.TypeIdToClassType(TmpTypeId)
-        JkDataView1.SourceItem(TmpTarget, 12) = TmpFileType.IsHaveToTypeId
-        JkDataView1.SourceItem(TmpTarget, 13) = TmpFileType.IsHaveToIdStr
-        JkDataView1.SourceItem(TmpTarget, 21) = TmpTo
-        JkDataView1.SourceItem(TmpTarget, 22) = String.Join(vbCrLf, TmpFiles)
+        JkDataView1.SourceItem(TmpTarget, ClassColumnIndex.ColumnIndexType.FileTypeId) = TmpFileType.IsHaveToTypeId
+        JkDataView1.SourceItem(TmpTarget, ClassColumnIndex.ColumnIndexType.FileTypeIdStr) = TmpFileType.IsHaveToIdStr
+        JkDataView1.SourceItem(TmpTarget, ClassColumnIndex.ColumnIndexType.DirPath) = TmpTo
+        JkDataView1.SourceItem(TmpTarget, ClassColumnIndex.ColumnIndexType.FilePath) = String.Join(vbCrLf, TmpFiles)
         Dim TmpOthers() As Integer = TmpSourceIds.Where(Function(TmpSource) TmpSource <> TmpTarget).OrderByDescending(Function(TmpSource) TmpSource).ToArray
         For Each TmpId As Integer In TmpOthers
             DeleteSongInAll(TmpId, False, TmpId = TmpOthers(TmpOthers.Length - 1))

@@ -162,8 +162,8 @@ Partial Public Class Form3AddSong
 
                     ' Columns 10 and 11 hold singer indices; column 9 shows the names joined
                     ' by "&", e.g. "A&B".
-                    JkDataView1.Item(x, 10, False, Nothing) = tSingerIndex1
-                    JkDataView1.Item(x, 11, False, Nothing) = tSingerIndex2
+                    JkDataView1.Item(x, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing) = tSingerIndex1
+                    JkDataView1.Item(x, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing) = tSingerIndex2
                     If tSingerIndex1 > -1 Then
                         tNameStr = UdbBase.SingerData.Name(tSingerIndex1)
                         If tSingerIndex2 > -1 Then
@@ -172,7 +172,7 @@ Partial Public Class Form3AddSong
                     Else
                         tNameStr = ""
                     End If
-                    JkDataView1.Item(x, 9, False, Nothing) = tNameStr
+                    JkDataView1.Item(x, ClassColumnIndex.ColumnIndexType.Singer, False, Nothing) = tNameStr
 
                 End If
 
@@ -224,7 +224,7 @@ Partial Public Class Form3AddSong
         TmpReturnTypeID = 0
 
         'Id ID 要填写
-        tStr = JkDataView1.Item(TmpIndex, 1, True, "")
+        tStr = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Number, True, "")
         tStr = tStr.Trim
         If tStr = "" Then
             tCheckBit = tCheckBit Or 1
@@ -235,21 +235,21 @@ Partial Public Class Form3AddSong
         End If
 
         'File Type 0-3
-        tMatchIndex = JkDataView1.Item(TmpIndex, 2, False, Nothing)
+        tMatchIndex = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing)
         If tMatchIndex < 0 OrElse tMatchIndex > 3 Then
             tCheckBit = tCheckBit Or 2
         End If
 
         'Singer
-        tSingerIndex = JkDataView1.Item(TmpIndex, 3, False, Nothing)
+        tSingerIndex = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing)
         'Singer Type
-        tSingerType = JkDataView1.Item(TmpIndex, 5, False, Nothing)
+        tSingerType = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing)
         If tSingerIndex < 0 OrElse tSingerType < 0 Then
             tCheckBit = tCheckBit Or 4
         End If
 
         'Song Name
-        tSongName = JkDataView1.Item(TmpIndex, 7, True, "")
+        tSongName = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Name, True, "")
         tSongName = tSongName.Trim
         If tSongName = "" Then
             tCheckBit = tCheckBit Or 8
@@ -257,7 +257,7 @@ Partial Public Class Form3AddSong
             tCheckBit = tCheckBit Or 8
         End If
 
-        tFileStr = JkDataView1.Item(TmpIndex, 22, True, "")
+        tFileStr = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.FilePath, True, "")
         tFileStr = tFileStr.Trim
         ' An empty file cell still yields one empty entry, which fails File.Exists and sets
         ' bit 16.
@@ -291,19 +291,19 @@ Partial Public Class Form3AddSong
             End If
         End If
 
-        HadIndex = Form1Main.JkDataView1.FindAllItem(1, tStr, 0)
+        HadIndex = Form1Main.JkDataView1.FindAllItem(ClassColumnIndex.ColumnIndexType.Number, tStr, 0)
 
         If HadIndex > -1 Then
             TmpReturnId = HadIndex
 
-            tOldName = CStr(Form1Main.JkDataView1.SourceItem(HadIndex, 7, False, Nothing))
+            tOldName = CStr(Form1Main.JkDataView1.SourceItem(HadIndex, ClassColumnIndex.ColumnIndexType.Name, False, Nothing))
             tOldName = tOldName.Trim
             ' File types are compared only when the existing name matches.
             If tOldName <> tSongName Then
                 tCheckBit = tCheckBit Or 64
             Else
-                NowTypeID = JkDataView1.Item(TmpIndex, 12, False, Nothing)
-                OldTypeID = CInt(Form1Main.JkDataView1.SourceItem(HadIndex, 12, False, Nothing))
+                NowTypeID = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing)
+                OldTypeID = CInt(Form1Main.JkDataView1.SourceItem(HadIndex, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing))
 
                 ' Both type IDs go into one ClassElriliaSongFileType; a MaximumCount above 1 is
                 ' taken as the new and old song sharing a file type.

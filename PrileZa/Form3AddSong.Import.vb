@@ -134,23 +134,23 @@ Partial Public Class Form3AddSong
                 i = JkDataView1.IndexToSourceItemId(TmpSourceRawIndex)
                 ' Column 22 holds the source file paths, one per line. Blank lines are skipped
                 ' below.
-                TmpStr = JkDataView1.SourceItem(i, 22, True, "")
+                TmpStr = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.FilePath, True, "")
                 Dim TmpSplitStr() As String = Split(TmpStr, vbCrLf)
                 j = TmpSplitStr.Length - 1
-                TmpStr = CType(JkDataView1.SourceItem(i, 1, True, ""), String)
+                TmpStr = CType(JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Number, True, ""), String)
 
-                TmpLangId = JkDataView1.SourceItem(i, 2, True, -1)
-                TmpNdxId = JkDataView1.SourceItem(i, 3, True, 0)
-                TmpSubNdxId = JkDataView1.SourceItem(i, 5, True, 0)
-                TmpSinger = JkDataView1.SourceItem(i, 7, True, "")
-                TmpFP = JkDataView1.SourceItem(i, 8, True, "")
-                TmpKP = JkDataView1.SourceItem(i, 10, True, -1)
-                TmpPY = JkDataView1.SourceItem(i, 11, True, -1)
-                TmpName = JkDataView1.SourceItem(i, 9, True, "")
-                TmpTypeId = JkDataView1.SourceItem(i, 12, False, Nothing)
-                TmpMusicType = JkDataView1.SourceItem(i, 13, True, "")
-                TmpNo = JkDataView1.SourceItem(i, 14, True, 0)
-                TmpGroupsId = JkDataView1.SourceItem(i, 16, True, 0)
+                TmpLangId = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Gender, True, -1)
+                TmpNdxId = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Lang, True, 0)
+                TmpSubNdxId = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Ndx, True, 0)
+                TmpSinger = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Name, True, "")
+                TmpFP = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.PinYin, True, "")
+                TmpKP = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Singer1Index, True, -1)
+                TmpPY = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Singer2Index, True, -1)
+                TmpName = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Singer, True, "")
+                TmpTypeId = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing)
+                TmpMusicType = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.FileTypeIdStr, True, "")
+                TmpNo = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Groups, True, 0)
+                TmpGroupsId = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Party, True, 0)
 
 
                 My.Computer.FileSystem.WriteAllText(ModuleBase.App.Path & "AddSong.log", "編號：" & TmpStr & " 。 --> ", True, System.Text.Encoding.Unicode)
@@ -370,7 +370,7 @@ Partial Public Class Form3AddSong
                     If CBool(TmpFoundFlag And 16) Then
                         TmpMsgStr = TmpMsgStr & ModuleBase.App.Lang("DontHaveSrcFile") & ","
                         ' Marks column 20 of the source row when its source file is missing.
-                        JkDataView1.SourceItem(i, 20, False, Nothing) = "x"
+                        JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.FileHave, False, Nothing) = "x"
                     End If
                     If CBool(TmpFoundFlag And 32) Then
                         TmpMsgStr = TmpMsgStr & ModuleBase.App.Lang("DontHaveDstDirAndDontCreate") & ","
@@ -389,48 +389,48 @@ Partial Public Class Form3AddSong
                     ' Merging into an existing entry: the new file types are combined with the
                     ' stored ones, and the new paths are appended to its file list.
                     If TmpFoundIndex >= 0 Then
-                        TmpTypeId = Form1Main.JkDataView1.SourceItem(TmpFoundIndex, 12, False, Nothing)
+                        TmpTypeId = Form1Main.JkDataView1.SourceItem(TmpFoundIndex, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing)
                         newClassUdbSongFileType.TypeIdToClassType(TmpTypeId, False)
-                        Form1Main.JkDataView1.SourceItem(TmpFoundIndex, 12, False, Nothing) = newClassUdbSongFileType.IsHaveToTypeId()
-                        Form1Main.JkDataView1.SourceItem(TmpFoundIndex, 13, False, Nothing) = newClassUdbSongFileType.IsHaveToIdStr()
+                        Form1Main.JkDataView1.SourceItem(TmpFoundIndex, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing) = newClassUdbSongFileType.IsHaveToTypeId()
+                        Form1Main.JkDataView1.SourceItem(TmpFoundIndex, ClassColumnIndex.ColumnIndexType.FileTypeIdStr, False, Nothing) = newClassUdbSongFileType.IsHaveToIdStr()
 
-                        TmpFileList = Form1Main.JkDataView1.SourceItem(TmpFoundIndex, 22, False, Nothing)
+                        TmpFileList = Form1Main.JkDataView1.SourceItem(TmpFoundIndex, ClassColumnIndex.ColumnIndexType.FilePath, False, Nothing)
                         TmpFileList = TmpFileList.Trim & vbCrLf & TmpString
                         TmpFileList = TmpFileList.Trim
-                        Form1Main.JkDataView1.SourceItem(TmpFoundIndex, 22, False, Nothing) = TmpFileList
+                        Form1Main.JkDataView1.SourceItem(TmpFoundIndex, ClassColumnIndex.ColumnIndexType.FilePath, False, Nothing) = TmpFileList
                     Else
                         '--新增歌曲
                         NewIndex = Form1Main.JkDataView1.ItemAdd(1)
                         ' The yyMM format gives a four-digit stamp of two-digit year then month.
                         ' It is stored on the entry and recorded as the new-song date.
                         NewId = Format(Date.Now, "yyMM")
-                        Form1Main.JkDataView1.Item(NewIndex, 23, False, Nothing) = NewId
-                        Form1Main.JkDataView1.Item(NewIndex, 2, False, Nothing) = TmpLangId
-                        Form1Main.JkDataView1.Item(NewIndex, 3, False, Nothing) = TmpNdxId
-                        Form1Main.JkDataView1.Item(NewIndex, 5, False, Nothing) = TmpSubNdxId
-                        Form1Main.JkDataView1.Item(NewIndex, 4, False, Nothing) = ModuleBase.LangNdx.AllDataLangId2Str(CType(TmpNdxId, Integer))
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.NewDate, False, Nothing) = NewId
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing) = TmpLangId
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = TmpNdxId
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing) = TmpSubNdxId
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = ModuleBase.LangNdx.AllDataLangId2Str(CType(TmpNdxId, Integer))
 
-                        Form1Main.JkDataView1.Item(NewIndex, 6, False, Nothing) = ModuleBase.LangNdx.AllDataNdxId2Str(CType(TmpNdxId, Integer), CType(TmpSubNdxId, Integer))
-                        Form1Main.JkDataView1.Item(NewIndex, 14, False, Nothing) = TmpNo
-                        Form1Main.JkDataView1.Item(NewIndex, 16, False, Nothing) = TmpGroupsId
-                        Form1Main.JkDataView1.Item(NewIndex, 15, False, Nothing) = ModuleBase.UdbBase.GroupsParty.AllDataLangId2Str(TmpNo)
-                        Form1Main.JkDataView1.Item(NewIndex, 17, False, Nothing) = ModuleBase.UdbBase.GroupsParty.AllDataNdxId2Str(TmpNo, TmpGroupsId)
-                        Form1Main.JkDataView1.Item(NewIndex, 1, False, Nothing) = TmpStr
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.NdxStr, False, Nothing) = ModuleBase.LangNdx.AllDataNdxId2Str(CType(TmpNdxId, Integer), CType(TmpSubNdxId, Integer))
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Groups, False, Nothing) = TmpNo
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Party, False, Nothing) = TmpGroupsId
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.GroupsStr, False, Nothing) = ModuleBase.UdbBase.GroupsParty.AllDataLangId2Str(TmpNo)
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.PartyStr, False, Nothing) = ModuleBase.UdbBase.GroupsParty.AllDataNdxId2Str(TmpNo, TmpGroupsId)
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Number, False, Nothing) = TmpStr
 
-                        Form1Main.JkDataView1.Item(NewIndex, 21, False, Nothing) = TmpSongPath
-
-
-                        Form1Main.JkDataView1.Item(NewIndex, 22, False, Nothing) = TmpString
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.DirPath, False, Nothing) = TmpSongPath
 
 
-                        Form1Main.JkDataView1.Item(NewIndex, 9, False, Nothing) = TmpName
-                        Form1Main.JkDataView1.Item(NewIndex, 10, False, Nothing) = TmpKP
-                        Form1Main.JkDataView1.Item(NewIndex, 11, False, Nothing) = TmpPY
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.FilePath, False, Nothing) = TmpString
 
-                        Form1Main.JkDataView1.Item(NewIndex, 7, False, Nothing) = TmpSinger
-                        Form1Main.JkDataView1.Item(NewIndex, 8, False, Nothing) = TmpFP
-                        Form1Main.JkDataView1.Item(NewIndex, 12, False, Nothing) = newClassUdbSongFileType.IsHaveToTypeId()
-                        Form1Main.JkDataView1.Item(NewIndex, 13, False, Nothing) = newClassUdbSongFileType.IsHaveToIdStr
+
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Singer, False, Nothing) = TmpName
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing) = TmpKP
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing) = TmpPY
+
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Name, False, Nothing) = TmpSinger
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.PinYin, False, Nothing) = TmpFP
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing) = newClassUdbSongFileType.IsHaveToTypeId()
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.FileTypeIdStr, False, Nothing) = newClassUdbSongFileType.IsHaveToIdStr
 
                         ' Only newly created entries are recorded here, and only they set
                         ' is_have_add.
@@ -439,9 +439,9 @@ Partial Public Class Form3AddSong
 
                     End If
                     ' Column 0 of the source row shows the outcome with any collected messages.
-                    JkDataView1.SourceItem(i, 0, False, Nothing) = ModuleBase.App.Lang("Achieve") + "  " + TmpMsgStr
+                    JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Note, False, Nothing) = ModuleBase.App.Lang("Achieve") + "  " + TmpMsgStr
                 Else
-                    JkDataView1.SourceItem(i, 0, False, Nothing) = ModuleBase.App.Lang("Error") + "  " + TmpMsgStr
+                    JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Note, False, Nothing) = ModuleBase.App.Lang("Error") + "  " + TmpMsgStr
                     MsgStr.AppendLine(TmpStr & " --> " & TmpMsgStr & "   " & TmpSinger)
                 End If
 

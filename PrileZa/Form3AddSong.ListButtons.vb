@@ -62,7 +62,7 @@ Partial Public Class Form3AddSong
     ''' </summary>
     Private Sub ButtonCheckFilterHaveSong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCheckFilterHaveSong.Click
         Dim IDandName: Dim SelctID() As Integer
-        IDandName = Form1Main.JkDataView1.ColumnAllItemS(1) : SelctID = JkDataView1.SelectIndices
+        IDandName = Form1Main.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Number) : SelctID = JkDataView1.SelectIndices
         Dim m0 As Boolean '結果
         m0 = (Form1Main.JkDataView1.RowCount) > 0 AndAlso (JkDataView1.SelectedCount > 0)
         If m0 Then
@@ -80,7 +80,7 @@ Partial Public Class Form3AddSong
                 ' through the source item id.
                 Idx1 = JkDataView1.IndexToSourceItemId(Idx) : m0 = JkDataView1.ListView1.SelectedIndices.Contains(Idx)
                 If m0 Then
-                    Row = JkDataView1.SourceItem(Idx1, 1) : Row = Trim(Row)
+                    Row = JkDataView1.SourceItem(Idx1, ClassColumnIndex.ColumnIndexType.Number) : Row = Trim(Row)
                     If Row <> "" Then
                         ' Exact, case-sensitive match against the main list values, which are not
                         ' trimmed.
@@ -92,7 +92,7 @@ Partial Public Class Form3AddSong
                 End If
                 ' Written for every row, so unselected rows and blank names have any earlier mark
                 ' cleared.
-                JkDataView1.SourceItem(Idx1, 0) = ColName
+                JkDataView1.SourceItem(Idx1, ClassColumnIndex.ColumnIndexType.Note) = ColName
             Next
             ProgressBarAct.Visible = False : JkDataView1.ReShowView()
         End If
@@ -135,7 +135,7 @@ Partial Public Class Form3AddSong
         Dim TmpFoundIdx, TmpFoundNum, TmpFlag As Integer
         For Each TmpIndex As Integer In JkDataView1.SelectIndices
             TmpFlag = CheckSong(TmpIndex, TmpFoundIdx, TmpFoundNum)
-            JkDataView1.SourceItem(JkDataView1.IndexToSourceItemId(TmpIndex), 0, False, Nothing) = If(TmpFlag = 0, "", App.Lang("Error") & "  " & TmpFlag)
+            JkDataView1.SourceItem(JkDataView1.IndexToSourceItemId(TmpIndex), ClassColumnIndex.ColumnIndexType.Note, False, Nothing) = If(TmpFlag = 0, "", App.Lang("Error") & "  " & TmpFlag)
         Next
         JkDataView1.ReShowView(False)
     End Sub
@@ -156,9 +156,9 @@ Partial Public Class Form3AddSong
         Dim TmpGroups As New Dictionary(Of String, List(Of Integer))
         Dim TmpKey As String
         For TmpId As Integer = 0 To JkDataView1.RowAllCount - 1
-            TmpKey = CStr(JkDataView1.SourceItem(TmpId, 9, True, "")).Trim.ToUpper
+            TmpKey = CStr(JkDataView1.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Singer, True, "")).Trim.ToUpper
             If CheckBoxSingerSpaceIsAlike.Checked Then TmpKey = TmpKey.Replace(" ", "")
-            TmpKey = CStr(JkDataView1.SourceItem(TmpId, 7, True, "")).Trim.ToUpper & vbTab & TmpKey
+            TmpKey = CStr(JkDataView1.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.Name, True, "")).Trim.ToUpper & vbTab & TmpKey
             If Not TmpGroups.ContainsKey(TmpKey) Then TmpGroups(TmpKey) = New List(Of Integer)
             TmpGroups(TmpKey).Add(TmpId)
         Next
@@ -174,12 +174,12 @@ Partial Public Class Form3AddSong
         Dim TmpTypeId As Integer = 0
         Dim TmpFiles As New List(Of String)
         For Each TmpId As Integer In TmpIds
-            TmpTypeId = TmpTypeId Or CInt(Val(JkDataView1.SourceItem(TmpId, 12, True, 0)))
-            TmpFiles.Add(CStr(JkDataView1.SourceItem(TmpId, 22, True, "")).Trim)
+            TmpTypeId = TmpTypeId Or CInt(Val(JkDataView1.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.FileTypeId, True, 0)))
+            TmpFiles.Add(CStr(JkDataView1.SourceItem(TmpId, ClassColumnIndex.ColumnIndexType.FilePath, True, "")).Trim)
         Next
-        JkDataView1.SourceItem(TmpIds(0), 12, False, Nothing) = TmpTypeId
-        JkDataView1.SourceItem(TmpIds(0), 13, False, Nothing) = UdbBase.SongFileType.TypeIdToStr(TmpTypeId, False)
-        JkDataView1.SourceItem(TmpIds(0), 22, False, Nothing) = String.Join(vbCrLf, TmpFiles)
+        JkDataView1.SourceItem(TmpIds(0), ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing) = TmpTypeId
+        JkDataView1.SourceItem(TmpIds(0), ClassColumnIndex.ColumnIndexType.FileTypeIdStr, False, Nothing) = UdbBase.SongFileType.TypeIdToStr(TmpTypeId, False)
+        JkDataView1.SourceItem(TmpIds(0), ClassColumnIndex.ColumnIndexType.FilePath, False, Nothing) = String.Join(vbCrLf, TmpFiles)
         Return TmpIds.Skip(1).ToList
     End Function
 

@@ -59,8 +59,8 @@ Partial Public Class Form3AddSong
                 Dim ItemId As Integer = -1
                 For i As Integer = 0 To SelectCount
                     ItemId = JkDataView1.IndexToSourceItemId(JkDataView1.SelectIndices(i))
-                    JkDataView1.SourceItem(ItemId, 14, False, Nothing) = NewGroupNdxId
-                    JkDataView1.SourceItem(ItemId, 15, False, Nothing) = UdbBase.GroupsParty.AllDataLangId2Str(NewGroupNdxId)
+                    JkDataView1.SourceItem(ItemId, ClassColumnIndex.ColumnIndexType.Groups, False, Nothing) = NewGroupNdxId
+                    JkDataView1.SourceItem(ItemId, ClassColumnIndex.ColumnIndexType.GroupsStr, False, Nothing) = UdbBase.GroupsParty.AllDataLangId2Str(NewGroupNdxId)
                 Next
                 ' Redraws once after all rows are updated, not once per row.
                 JkDataView1.ReShowView(False)
@@ -86,10 +86,10 @@ Partial Public Class Form3AddSong
                     ItemId = JkDataView1.IndexToSourceItemId(JkDataView1.SelectIndices(i))
                     ' The group columns (14, 15) are written again together with the party columns
                     ' (16, 17), so the four stay consistent.
-                    JkDataView1.SourceItem(ItemId, 14, False, Nothing) = NewGroupNdxId
-                    JkDataView1.SourceItem(ItemId, 16, False, Nothing) = NewPartyNdxId
-                    JkDataView1.SourceItem(ItemId, 15, False, Nothing) = UdbBase.GroupsParty.AllDataLangId2Str(NewGroupNdxId)
-                    JkDataView1.SourceItem(ItemId, 17, False, Nothing) = UdbBase.GroupsParty.AllDataNdxId2Str(NewGroupNdxId, NewPartyNdxId)
+                    JkDataView1.SourceItem(ItemId, ClassColumnIndex.ColumnIndexType.Groups, False, Nothing) = NewGroupNdxId
+                    JkDataView1.SourceItem(ItemId, ClassColumnIndex.ColumnIndexType.Party, False, Nothing) = NewPartyNdxId
+                    JkDataView1.SourceItem(ItemId, ClassColumnIndex.ColumnIndexType.GroupsStr, False, Nothing) = UdbBase.GroupsParty.AllDataLangId2Str(NewGroupNdxId)
+                    JkDataView1.SourceItem(ItemId, ClassColumnIndex.ColumnIndexType.PartyStr, False, Nothing) = UdbBase.GroupsParty.AllDataNdxId2Str(NewGroupNdxId, NewPartyNdxId)
                 Next
                 JkDataView1.ReShowView(False)
             End If
@@ -103,7 +103,7 @@ Partial Public Class Form3AddSong
         If JkDataView1.SelectedCount = 1 AndAlso InputChange Then
             Dim ItemId As Integer
             ItemId = JkDataView1.SelectIndex
-            JkDataView1.Item(ItemId, 1, True, "") = TextBoxNumber.Text.Trim
+            JkDataView1.Item(ItemId, ClassColumnIndex.ColumnIndexType.Number, True, "") = TextBoxNumber.Text.Trim
         End If
     End Sub
 
@@ -126,7 +126,7 @@ Partial Public Class Form3AddSong
                 If NumStr.Length < NumLen Then
                     NumStr = StrDup(NumLen - NumStr.Length, "0") & NumStr
                 End If
-                JkDataView1.SourceItem(ItemId, 1, True, "") = NumStr
+                JkDataView1.SourceItem(ItemId, ClassColumnIndex.ColumnIndexType.Number, True, "") = NumStr
                 Num += 1
             Next
             JkDataView1.ReShowView(False)
@@ -144,7 +144,7 @@ Partial Public Class Form3AddSong
                 Dim SelectItemId As Integer
                 For i As Integer = 0 To SelectedCount
                     SelectItemId = JkDataView1.IndexToSourceItemId(JkDataView1.SelectIndices(i))
-                    JkDataView1.SourceItem(SelectItemId, 2, True, "") = NewGenderNdxById
+                    JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.Gender, True, "") = NewGenderNdxById
                 Next
                 JkDataView1.ReShowView(False)
             End If
@@ -167,7 +167,7 @@ Partial Public Class Form3AddSong
         If JkDataView1.SelectedCount = 1 AndAlso InputChange Then
             Dim ItemId As Integer
             ItemId = JkDataView1.SelectIndex
-            JkDataView1.Item(ItemId, 7, True, "") = TextBoxSongName.Text.Trim
+            JkDataView1.Item(ItemId, ClassColumnIndex.ColumnIndexType.Name, True, "") = TextBoxSongName.Text.Trim
             Dim PinYin As String
             Dim Str As String = TextBoxSongName.Text.Trim
             PinYin = ""
@@ -184,7 +184,7 @@ Partial Public Class Form3AddSong
         If JkDataView1.SelectedCount = 1 AndAlso InputChange Then
             Dim ItemId As Integer
             ItemId = JkDataView1.SelectIndex
-            JkDataView1.Item(ItemId, 8, True, "") = TextBoxSongNamePinYin.Text.Trim
+            JkDataView1.Item(ItemId, ClassColumnIndex.ColumnIndexType.PinYin, True, "") = TextBoxSongNamePinYin.Text.Trim
         End If
     End Sub
 
@@ -310,11 +310,11 @@ Partial Public Class Form3AddSong
                 For i As Integer = 0 To SelectCountS
                     SelectItemNdx = JkDataView1.SelectIndices(i)
                     SelectItemId = JkDataView1.IndexToSourceItemId(SelectItemNdx)
-                    tempstr = SplitFileName(JkDataView1.SourceItem(SelectItemId, 22, True, "").ToString.Trim)(1).Trim
+                    tempstr = SplitFileName(JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.FilePath, True, "").ToString.Trim)(1).Trim
                     tempstr = MyStr.ReplaceJapanCharF0to30(tempstr).Trim
                     Dim FileName As String = tempstr
                     If FileName <> "" Then
-                        JkDataView1.SourceItem(SelectItemId, 7, False, Nothing) = FileName
+                        JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.Name, False, Nothing) = FileName
                         Dim Str As String
                         Str = FileName
                         Dim PinYin As String
@@ -324,7 +324,7 @@ Partial Public Class Form3AddSong
                         Else
                             PinYin = MyPinYin.GetPinyinTwQuick(Str)
                         End If
-                        JkDataView1.SourceItem(SelectItemId, 8, False, Nothing) = PinYin
+                        JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.PinYin, False, Nothing) = PinYin
                     End If
                 Next
                 JkDataView1.ReShowView(False)
@@ -355,9 +355,9 @@ Partial Public Class Form3AddSong
                 For i As Integer = 0 To SelectCountS
                     SelectItemNdx = JkDataView1.SelectIndices(i)
                     SelectItemId = JkDataView1.IndexToSourceItemId(SelectItemNdx)
-                    tempstr = SplitFileName(JkDataView1.SourceItem(SelectItemId, 22, True, "").ToString.Trim)(1).Trim
+                    tempstr = SplitFileName(JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.FilePath, True, "").ToString.Trim)(1).Trim
                     If IsNumeric(tempstr) Then
-                        JkDataView1.SourceItem(SelectItemId, 1, False, Nothing) = tempstr
+                        JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.Number, False, Nothing) = tempstr
                     End If
                 Next
                 JkDataView1.ReShowView(False)
@@ -394,7 +394,7 @@ Partial Public Class Form3AddSong
                 For i As Integer = 0 To SelectCountS
                     SelectItemNdx = JkDataView1.SelectIndices(i)
                     SelectItemId = JkDataView1.IndexToSourceItemId(SelectItemNdx)
-                    tempstr = SplitFileName(JkDataView1.SourceItem(SelectItemId, 21, True, "").ToString.Trim)(1).Trim
+                    tempstr = SplitFileName(JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.DirPath, True, "").ToString.Trim)(1).Trim
                     tempstr = MyStr.ReplaceJapanCharF0to30(tempstr)
                     path = Split(tempstr, "\", -1, CompareMethod.Binary)
                     If path.Length > 2 Then
@@ -407,14 +407,14 @@ Partial Public Class Form3AddSong
                         ' searched only inside the matched language's group.
                         If TmpLangNdx > -1 Then
                             TmpLangId = LangNdx.Lang.Item(TmpLangNdx).Id
-                            JkDataView1.SourceItem(SelectItemId, 3, False, Nothing) = TmpLangId
-                            JkDataView1.SourceItem(SelectItemId, 4, False, Nothing) = LangNdx.Lang.Item(TmpLangNdx).Text
+                            JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = TmpLangId
+                            JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = LangNdx.Lang.Item(TmpLangNdx).Text
                             GroupId = LangNdx.Lang.Item(TmpLangNdx).GroupId
                             TmpNdxNdx = LangNdx.NdxIndexOf(GroupId, Ndx)
                             If TmpNdxNdx > -1 Then
                                 TmpNdxId = LangNdx.Ndx.Group(GroupId).Item(TmpNdxNdx).Id
-                                JkDataView1.SourceItem(SelectItemId, 5, False, Nothing) = TmpNdxId
-                                JkDataView1.SourceItem(SelectItemId, 6, False, Nothing) = LangNdx.Ndx.Group(GroupId).Item(TmpNdxNdx).Text
+                                JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing) = TmpNdxId
+                                JkDataView1.SourceItem(SelectItemId, ClassColumnIndex.ColumnIndexType.NdxStr, False, Nothing) = LangNdx.Ndx.Group(GroupId).Item(TmpNdxNdx).Text
                             End If
                         End If
                     End If

@@ -194,28 +194,28 @@ Partial Public Class Form3AddSong
         Dim I As Integer
 
         If TmpData.SongCount > 0 Then
-            Me.JkDataView1.ColumnAllItemS(14) = TmpData.Groups
-            Me.JkDataView1.ColumnAllItemS(16) = TmpData.Party
-            Me.JkDataView1.ColumnAllItemS(15) = TmpData.GroupsStr
-            Me.JkDataView1.ColumnAllItemS(17) = TmpData.PartyStr
-            Me.JkDataView1.ColumnAllItemS(19) = TmpData.RecordVolume
-            Me.JkDataView1.ColumnAllItemS(2) = TmpData.SongGender
-            Me.JkDataView1.ColumnAllItemS(3) = TmpData.SongLang
-            Me.JkDataView1.ColumnAllItemS(4) = TmpData.SongLangStr
-            Me.JkDataView1.ColumnAllItemS(5) = TmpData.SongNdx
-            Me.JkDataView1.ColumnAllItemS(6) = TmpData.SongNdxStr
-            Me.JkDataView1.ColumnAllItemS(1) = TmpData.SongNumber
-            Me.JkDataView1.ColumnAllItemS(21) = TmpData.SongFilePath
-            Me.JkDataView1.ColumnAllItemS(22) = TmpData.SongFilePathName
-            Me.JkDataView1.ColumnAllItemS(9) = TmpData.SongSinger
-            Me.JkDataView1.ColumnAllItemS(10) = TmpData.SongSinger1Index
-            Me.JkDataView1.ColumnAllItemS(11) = TmpData.SongSinger2Index
-            Me.JkDataView1.ColumnAllItemS(7) = TmpData.SongName
-            Me.JkDataView1.ColumnAllItemS(8) = TmpData.SongNamePH
-            Me.JkDataView1.ColumnAllItemS(12) = TmpData.SongFileTypeId
-            Me.JkDataView1.ColumnAllItemS(13) = TmpData.SongFileTypeIdStr
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Groups) = TmpData.Groups
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Party) = TmpData.Party
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.GroupsStr) = TmpData.GroupsStr
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.PartyStr) = TmpData.PartyStr
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.RecordVolume) = TmpData.RecordVolume
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Gender) = TmpData.SongGender
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Lang) = TmpData.SongLang
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.LangStr) = TmpData.SongLangStr
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Ndx) = TmpData.SongNdx
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.NdxStr) = TmpData.SongNdxStr
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Number) = TmpData.SongNumber
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.DirPath) = TmpData.SongFilePath
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FilePath) = TmpData.SongFilePathName
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Singer) = TmpData.SongSinger
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Singer1Index) = TmpData.SongSinger1Index
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Singer2Index) = TmpData.SongSinger2Index
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.Name) = TmpData.SongName
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.PinYin) = TmpData.SongNamePH
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FileTypeId) = TmpData.SongFileTypeId
+            Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FileTypeIdStr) = TmpData.SongFileTypeIdStr
             ' Rows are ordered by song number after each full load.
-            JkDataView1.Sort(1, SortOrder.Ascending, -1)
+            JkDataView1.Sort(ClassColumnIndex.ColumnIndexType.Number, SortOrder.Ascending, -1)
 
         End If
 
@@ -271,7 +271,7 @@ Partial Public Class Form3AddSong
 
             ' Column 22 is read to find files already in the grid, so dropping them again adds no
             ' duplicate rows.
-            TmpArray = Me.JkDataView1.ColumnAllItemS(22)
+            TmpArray = Me.JkDataView1.ColumnAllItemS(ClassColumnIndex.ColumnIndexType.FilePath)
             TmpList = New List(Of String)
 
             TmpDataLen = TmpArray.Length - 1
@@ -355,26 +355,26 @@ Partial Public Class Form3AddSong
             J = TmpSongCount - 1
 
             For I = 0 To J
-                JkDataView1.Item(TmpRow, 14, False, Nothing) = TmpData.Groups(I)
-                JkDataView1.Item(TmpRow, 16, False, Nothing) = TmpData.Party(I)
-                JkDataView1.Item(TmpRow, 15, False, Nothing) = TmpData.GroupsStr(I)
-                JkDataView1.Item(TmpRow, 17, False, Nothing) = TmpData.PartyStr(I)
-                JkDataView1.Item(TmpRow, 19, False, Nothing) = TmpData.RecordVolume(I)
-                JkDataView1.Item(TmpRow, 2, False, Nothing) = TmpData.SongGender(I)
-                JkDataView1.Item(TmpRow, 3, False, Nothing) = TmpData.SongLang(I)
-                JkDataView1.Item(TmpRow, 4, False, Nothing) = TmpData.SongLangStr(I)
-                JkDataView1.Item(TmpRow, 5, False, Nothing) = TmpData.SongNdx(I)
-                JkDataView1.Item(TmpRow, 6, False, Nothing) = TmpData.SongNdxStr(I)
-                JkDataView1.Item(TmpRow, 1, False, Nothing) = TmpData.SongNumber(I)
-                JkDataView1.Item(TmpRow, 21, False, Nothing) = TmpData.SongFilePath(I)
-                JkDataView1.Item(TmpRow, 22, False, Nothing) = TmpData.SongFilePathName(I)
-                JkDataView1.Item(TmpRow, 9, False, Nothing) = TmpData.SongSinger(I)
-                JkDataView1.Item(TmpRow, 10, False, Nothing) = TmpData.SongSinger1Index(I)
-                JkDataView1.Item(TmpRow, 11, False, Nothing) = TmpData.SongSinger2Index(I)
-                JkDataView1.Item(TmpRow, 7, False, Nothing) = TmpData.SongName(I)
-                JkDataView1.Item(TmpRow, 8, False, Nothing) = TmpData.SongNamePH(I)
-                JkDataView1.Item(TmpRow, 12, False, Nothing) = TmpData.SongFileTypeId(I)
-                JkDataView1.Item(TmpRow, 13, False, Nothing) = TmpData.SongFileTypeIdStr(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Groups, False, Nothing) = TmpData.Groups(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Party, False, Nothing) = TmpData.Party(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.GroupsStr, False, Nothing) = TmpData.GroupsStr(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.PartyStr, False, Nothing) = TmpData.PartyStr(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.RecordVolume, False, Nothing) = TmpData.RecordVolume(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing) = TmpData.SongGender(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = TmpData.SongLang(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = TmpData.SongLangStr(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing) = TmpData.SongNdx(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.NdxStr, False, Nothing) = TmpData.SongNdxStr(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Number, False, Nothing) = TmpData.SongNumber(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.DirPath, False, Nothing) = TmpData.SongFilePath(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.FilePath, False, Nothing) = TmpData.SongFilePathName(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Singer, False, Nothing) = TmpData.SongSinger(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing) = TmpData.SongSinger1Index(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing) = TmpData.SongSinger2Index(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.Name, False, Nothing) = TmpData.SongName(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.PinYin, False, Nothing) = TmpData.SongNamePH(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing) = TmpData.SongFileTypeId(I)
+                JkDataView1.Item(TmpRow, ClassColumnIndex.ColumnIndexType.FileTypeIdStr, False, Nothing) = TmpData.SongFileTypeIdStr(I)
                 TmpRow += 1
             Next
             JkDataView1.IsAutoReShowItem = True
@@ -517,7 +517,7 @@ Partial Public Class Form3AddSong
         TmpStr = ""
 
         Groups = ""
-        FilePath = JkDataView1.Item(TmpIndex, 22, True, Nothing)
+        FilePath = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.FilePath, True, Nothing)
 
         FilePath = FilePath.Trim
         ' The status bar shows every path of the row, separated by two spaces.
@@ -546,11 +546,11 @@ Partial Public Class Form3AddSong
         ' Only one file of a multi-file row is loaded into the preview player.
         AxWindowsMediaPlayer1.URL = FilePath
 
-        TextBoxNumber.Text = JkDataView1.Item(TmpIndex, 1, True, Nothing)
-        ComboBoxGender.SelectedIndex = ModuleBase.UdbBase.SongType.SongKeyToByte(CStr(JkDataView1.Item(TmpIndex, 2, True, Nothing)))
+        TextBoxNumber.Text = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Number, True, Nothing)
+        ComboBoxGender.SelectedIndex = ModuleBase.UdbBase.SongType.SongKeyToByte(CStr(JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Gender, True, Nothing)))
 
         ' Column 3 stores a language id, not a list position, and AllDataLangId2Index converts it.
-        SongLang = JkDataView1.Item(TmpIndex, 3, True, Nothing)
+        SongLang = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Lang, True, Nothing)
         SongLang1 = -1
         If SongLang > -1 Then
             SongLang1 = ModuleBase.LangNdx.AllDataLangId2Index(SongLang)
@@ -560,7 +560,7 @@ Partial Public Class Form3AddSong
             ChangeLangToNdx()
         End If
 
-        SongNdx = JkDataView1.Item(TmpIndex, 5, True, Nothing)
+        SongNdx = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Ndx, True, Nothing)
         SongNdx1 = -1
         ' An index id only has meaning within its language, so both must be present.
         If SongNdx > -1 AndAlso SongLang > -1 Then
@@ -571,24 +571,24 @@ Partial Public Class Form3AddSong
 
         ' Groups and party follow the same id-to-position pattern as language and index, with
         ' ChangeGroupsToParty refilling the party list first.
-        TmpInt1 = JkDataView1.Item(TmpIndex, 14, True, Nothing)
+        TmpInt1 = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Groups, True, Nothing)
         If TmpInt1 > -1 Then
             SongLang2 = ModuleBase.UdbBase.GroupsParty.AllDataLangId2Index(TmpInt1)
             ComboBoxGroups.SelectedIndex = SongLang2
             ChangeGroupsToParty()
 
-            TmpInt2 = JkDataView1.Item(TmpIndex, 16, True, Nothing)
+            TmpInt2 = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Party, True, Nothing)
             If TmpInt2 > -1 Then
                 SongNdx2 = ModuleBase.UdbBase.GroupsParty.AllDataNdxId2Index(TmpInt1, TmpInt2)
                 If SongNdx2 > -1 AndAlso SongNdx2 < ComboBoxParty.Items.Count Then ComboBoxParty.SelectedIndex = SongNdx2
             End If
         End If
 
-        TextBoxSongName.Text = JkDataView1.Item(TmpIndex, 7, True, Nothing)
-        TextBoxSongNamePinYin.Text = JkDataView1.Item(TmpIndex, 8, True, Nothing)
+        TextBoxSongName.Text = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Name, True, Nothing)
+        TextBoxSongNamePinYin.Text = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.PinYin, True, Nothing)
 
         ' An empty singer cell reads as -1, meaning no singer.
-        Singer1Index = JkDataView1.Item(TmpIndex, 10, True, -1)
+        Singer1Index = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Singer1Index, True, -1)
         If Singer1Index >= 0 Then
 
             TextBoxSinger1.Text = UdbBase.SingerData.Name(Singer1Index)
@@ -602,7 +602,7 @@ Partial Public Class Form3AddSong
             TextBoxSinger1ID.Text = ""
         End If
 
-        Singer2Index = JkDataView1.Item(TmpIndex, 11, True, -1)
+        Singer2Index = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Singer2Index, True, -1)
         If Singer2Index >= 0 Then
 
             TextBoxSinger2.Text = UdbBase.SingerData.Name(Singer2Index)
@@ -686,8 +686,8 @@ Partial Public Class Form3AddSong
 
                 ' Only the language columns change here, and columns 5 and 6 keep the earlier
                 ' index.
-                JkDataView1.SourceItem(Id, 3, False, Nothing) = TmpLangIndex
-                JkDataView1.SourceItem(Id, 4, False, Nothing) = ModuleBase.LangNdx.AllDataLangId2Str(TmpLangIndex)
+                JkDataView1.SourceItem(Id, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = TmpLangIndex
+                JkDataView1.SourceItem(Id, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = ModuleBase.LangNdx.AllDataLangId2Str(TmpLangIndex)
 
             Next
 
@@ -723,11 +723,11 @@ Partial Public Class Form3AddSong
                 Id = JkDataView1.IndexToSourceItemId(JkDataView1.SelectIndices(I))
                 ' Language and index are written together, so each row's index stays consistent
                 ' with its language.
-                JkDataView1.SourceItem(Id, 3, False, Nothing) = LangId
-                JkDataView1.SourceItem(Id, 5, False, Nothing) = LangndxId
+                JkDataView1.SourceItem(Id, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = LangId
+                JkDataView1.SourceItem(Id, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing) = LangndxId
 
-                JkDataView1.SourceItem(Id, 4, False, Nothing) = ModuleBase.LangNdx.AllDataLangId2Str(LangId)
-                JkDataView1.SourceItem(Id, 6, False, Nothing) = ModuleBase.LangNdx.AllDataNdxId2Str(LangId, LangndxId)
+                JkDataView1.SourceItem(Id, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = ModuleBase.LangNdx.AllDataLangId2Str(LangId)
+                JkDataView1.SourceItem(Id, ClassColumnIndex.ColumnIndexType.NdxStr, False, Nothing) = ModuleBase.LangNdx.AllDataNdxId2Str(LangId, LangndxId)
 
             Next
 
