@@ -192,17 +192,17 @@ Partial Public Class Form3AddSong
     End Sub
 
     ''' <summary>
-    ''' Returns bit flags, 0 when the row passes: 1 bad ID, 2 type outside 0-3, 4 no singer or
-    ''' singer type, 8 name empty or too long, 16 file missing, 32 folder unavailable, 64 ID
+    ''' Returns bit flags, 0 when the row passes: 1 bad ID, 2 gender outside 0-3, 4 no language or
+    ''' index, 8 name empty or too long, 16 file missing, 32 folder unavailable, 64 ID
     ''' exists with another name, 128 same ID and name with a clashing file type.
     ''' </summary>
     Private Function CheckSong(ByVal TmpIndex As Integer, ByRef TmpReturnId As Integer, ByRef TmpReturnTypeID As Integer) As Integer
         Dim i As Integer
         Dim tStr As String
         Dim tSongName As String
-        Dim tMatchIndex As Integer
-        Dim tSingerType As Integer
-        Dim tSingerIndex As Integer
+        Dim tGender As Integer
+        Dim tNdx As Integer
+        Dim tLang As Integer
         Dim tSongPath As String
         Dim tFileList() As String
 
@@ -234,17 +234,17 @@ Partial Public Class Form3AddSong
             End If
         End If
 
-        'File Type 0-3
-        tMatchIndex = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing)
-        If tMatchIndex < 0 OrElse tMatchIndex > 3 Then
+        'Gender 0-3
+        tGender = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing)
+        If tGender < 0 OrElse tGender > 3 Then
             tCheckBit = tCheckBit Or 2
         End If
 
-        'Singer
-        tSingerIndex = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing)
-        'Singer Type
-        tSingerType = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing)
-        If tSingerIndex < 0 OrElse tSingerType < 0 Then
+        'Language
+        tLang = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing)
+        'Index
+        tNdx = JkDataView1.Item(TmpIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing)
+        If tLang < 0 OrElse tNdx < 0 Then
             tCheckBit = tCheckBit Or 4
         End If
 

@@ -57,10 +57,10 @@ Partial Public Class Form3AddSong
         Dim TmpNo As Integer
         Dim TmpSourceRawIndex As Integer
         Dim TmpFoundIndex As Integer, TmpFoundFlag As Integer
-        Dim TmpName As String
-        Dim TmpLangId As Integer
-        Dim TmpNdxId, TmpSubNdxId As Byte
-        Dim TmpSinger, TmpFP, TmpMusicType As String
+        Dim TmpSingerName As String
+        Dim TmpGender As Integer
+        Dim TmpLang, TmpNdx As Byte
+        Dim TmpSongName, TmpFP, TmpMusicType As String
         Dim TmpKP, TmpPY As Integer
         Dim TmpGroupsId As Integer
         Dim TmpSongPath As String
@@ -139,14 +139,14 @@ Partial Public Class Form3AddSong
                 j = TmpSplitStr.Length - 1
                 TmpStr = CType(JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Number, True, ""), String)
 
-                TmpLangId = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Gender, True, -1)
-                TmpNdxId = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Lang, True, 0)
-                TmpSubNdxId = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Ndx, True, 0)
-                TmpSinger = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Name, True, "")
+                TmpGender = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Gender, True, -1)
+                TmpLang = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Lang, True, 0)
+                TmpNdx = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Ndx, True, 0)
+                TmpSongName = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Name, True, "")
                 TmpFP = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.PinYin, True, "")
                 TmpKP = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Singer1Index, True, -1)
                 TmpPY = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Singer2Index, True, -1)
-                TmpName = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Singer, True, "")
+                TmpSingerName = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Singer, True, "")
                 TmpTypeId = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing)
                 TmpMusicType = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.FileTypeIdStr, True, "")
                 TmpNo = JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Groups, True, 0)
@@ -405,12 +405,12 @@ Partial Public Class Form3AddSong
                         ' It is stored on the entry and recorded as the new-song date.
                         NewId = Format(Date.Now, "yyMM")
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.NewDate, False, Nothing) = NewId
-                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing) = TmpLangId
-                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = TmpNdxId
-                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing) = TmpSubNdxId
-                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = ModuleBase.LangNdx.AllDataLangId2Str(CType(TmpNdxId, Integer))
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Gender, False, Nothing) = TmpGender
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Lang, False, Nothing) = TmpLang
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Ndx, False, Nothing) = TmpNdx
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.LangStr, False, Nothing) = ModuleBase.LangNdx.AllDataLangId2Str(CType(TmpLang, Integer))
 
-                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.NdxStr, False, Nothing) = ModuleBase.LangNdx.AllDataNdxId2Str(CType(TmpNdxId, Integer), CType(TmpSubNdxId, Integer))
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.NdxStr, False, Nothing) = ModuleBase.LangNdx.AllDataNdxId2Str(CType(TmpLang, Integer), CType(TmpNdx, Integer))
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Groups, False, Nothing) = TmpNo
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Party, False, Nothing) = TmpGroupsId
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.GroupsStr, False, Nothing) = ModuleBase.UdbBase.GroupsParty.AllDataLangId2Str(TmpNo)
@@ -423,11 +423,11 @@ Partial Public Class Form3AddSong
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.FilePath, False, Nothing) = TmpString
 
 
-                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Singer, False, Nothing) = TmpName
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Singer, False, Nothing) = TmpSingerName
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Singer1Index, False, Nothing) = TmpKP
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Singer2Index, False, Nothing) = TmpPY
 
-                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Name, False, Nothing) = TmpSinger
+                        Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.Name, False, Nothing) = TmpSongName
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.PinYin, False, Nothing) = TmpFP
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing) = newClassUdbSongFileType.IsHaveToTypeId()
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.FileTypeIdStr, False, Nothing) = newClassUdbSongFileType.IsHaveToIdStr
@@ -442,7 +442,7 @@ Partial Public Class Form3AddSong
                     JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Note, False, Nothing) = ModuleBase.App.Lang("Achieve") + "  " + TmpMsgStr
                 Else
                     JkDataView1.SourceItem(i, ClassColumnIndex.ColumnIndexType.Note, False, Nothing) = ModuleBase.App.Lang("Error") + "  " + TmpMsgStr
-                    MsgStr.AppendLine(TmpStr & " --> " & TmpMsgStr & "   " & TmpSinger)
+                    MsgStr.AppendLine(TmpStr & " --> " & TmpMsgStr & "   " & TmpSongName)
                 End If
 
                 My.Computer.FileSystem.WriteAllText(ModuleBase.App.Path & "AddSong.log", "" + vbTab + vbTab + vbTab + "處理 第 " & k.ToString & " 筆資料結束。" & vbCrLf, True, System.Text.Encoding.Unicode)
