@@ -83,10 +83,7 @@ Public Class StyleEditTest
     ''' Picks palette tool Index (0 is the arrow) and drags a frame on the page from (X1, Y1) to (X2, Y2).
     ''' </summary>
     Private Sub Draw(ByVal Index As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer)
-        Dim Palette As ListView = CType(Member(Form, "ListView1"), ListView)
-        Palette.SelectedItems.Clear()
-        Palette.Items(Index).Selected = True
-        Call_("ListView1_MouseClick", Palette, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Pick(Index)
         Mouse("MouseDown", X1, Y1)
         Mouse("MouseMove", X2, Y2)
         Mouse("MouseUp", X2, Y2)
