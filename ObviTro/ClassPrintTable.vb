@@ -250,15 +250,15 @@ Partial Public Class ClassPrintTable
                             xg = TmpPrintGraphics.MeasureString(showText, TmpFont)
                             If TableTextAutoSize(i, j) = ClassPrintControlEnum.AutoSizeType.BorderSize Then
                                 '***************************自動調整字體大小
-                                Dim aaa As Boolean
-                                aaa = False
+                                Dim IsNewFont As Boolean
+                                IsNewFont = False
                                 '**************************縮小(增加字符數,縮小字體大小)
                                 Do While xg.Height < Htmp AndAlso xg.Width < Wtmp
                                     TmpFontSize = TmpFontSize + 0.1
                                     Dim OldFont As Font = TmpFont
                                     TmpFont = New Font(TmpFont.FontFamily, TmpFontSize, TmpFont.Style, TmpFont.Unit)
-                                    If aaa Then OldFont.Dispose()
-                                    aaa = True
+                                    If IsNewFont Then OldFont.Dispose()
+                                    IsNewFont = True
                                     xg = TmpPrintGraphics.MeasureString(showText, TmpFont)
                                 Loop
 
@@ -416,8 +416,8 @@ Partial Public Class ClassPrintTable
                             xg = Graphics1.MeasureString(showText, TmpFont2)
 
                             If TableTextAutoSize(i, j) = ClassPrintControlEnum.AutoSizeType.BorderSize Then
-                                Dim aaa As Boolean
-                                aaa = False
+                                Dim IsNewFont As Boolean
+                                IsNewFont = False
                                 '**************************縮小(增加字符數,縮小字體大小)
                                 Do While xg.Height < Htmp AndAlso xg.Width < Wtmp
                                     '***************************自動調整字體大小
@@ -426,8 +426,8 @@ Partial Public Class ClassPrintTable
                                     ' then shrink while it overflows either way.
                                     Dim OldFont As Font = TmpFont2
                                     TmpFont2 = New Font(TmpFont2.FontFamily, TmpFontSize, TmpFont2.Style, TmpFont2.Unit)
-                                    If aaa Then OldFont.Dispose()
-                                    aaa = True
+                                    If IsNewFont Then OldFont.Dispose()
+                                    IsNewFont = True
                                     xg = Graphics1.MeasureString(showText, TmpFont2)
                                 Loop
                                 '**************************放大(減少字符數,放大字體大小)

@@ -1950,10 +1950,11 @@ RtSub:
     End Function
 
     ''' <summary>
-    ''' Copies the bytes from TmpBegin up to the first match of TmpEndByte at or after TmpBegin+1 lying an even distance from TmpBegin,
-    ''' and returns the match position. With no match it copies to the end of TmpBytes and returns
-    ''' the last index. Exceptions are swallowed: the return is then whatever FindPos held (0 before
-    ''' the search starts, -1 during it), and TmpGetBytes may be empty.
+    ''' Copies the bytes from TmpBegin up to the first match of TmpEndByte at or after TmpBegin+1,
+    ''' an even distance from TmpBegin, and returns the match position. With no match it copies to
+    ''' the end of TmpBytes and returns the last index. Exceptions are swallowed: the return is then
+    ''' whatever FindPos held (0 before the search starts, -1 during it), and TmpGetBytes may be
+    ''' empty.
     ''' </summary>
     Function FindBytesEnd(ByRef TmpBytes() As Byte, ByVal TmpBegin As Integer, ByRef TmpEndByte() As Byte, ByRef TmpGetBytes() As Byte) As Integer
         Dim FindPos As Integer
