@@ -1635,9 +1635,9 @@ Public Class ClassMdbViewData
                 End Select
 
                 If SubBrankIsNumber Then
-                    SortType.Sort2(TmpSourceData, TmpSortData, ShowItemId)
+                    SortType.Sort2(If(BrankIsNumber, CObj(TmpSourceData), TmpSourceDataStr), TmpSortData, ShowItemId)
                 Else
-                    SortType.Sort2(TmpSourceDataStr, TmpSortDataStr, ShowItemId)
+                    SortType.Sort2(If(BrankIsNumber, CObj(TmpSourceData), TmpSourceDataStr), TmpSortDataStr, ShowItemId)
                 End If
                
             End If

@@ -1596,9 +1596,9 @@ GoEndIsFind:
                             SortType.Sort2Mode = ClassSortType.SortModeEnum.Decrease
                     End Select
                     If TmpIsSubDoubleValue = True Then
-                        Me.SortType.Sort2(TmpDoubleMax, TmpDoubleMin, Me._ShowItemId)
+                        Me.SortType.Sort2(If(TmpIsDoubleValue, CObj(TmpDoubleMax), TmpStrValue), TmpDoubleMin, Me._ShowItemId)
                     Else
-                        Me.SortType.Sort2(TmpStrValue, TmpTmpValue, Me._ShowItemId)
+                        Me.SortType.Sort2(If(TmpIsDoubleValue, CObj(TmpDoubleMax), TmpStrValue), TmpTmpValue, Me._ShowItemId)
                     End If
                 End If
                 ' Recording the order and the column lets Sort() and Remove repeat this sort

@@ -506,6 +506,7 @@ System.ComponentModel.DefaultValue(1)> _
     Public Sub RemoveSelectThread()
 
         Dim DemoThread As New System.Threading.Thread(AddressOf RemoveSelect)
+        DemoThread.Start()
     End Sub
 
     Public Sub RemoveSelect()
@@ -882,7 +883,7 @@ System.ComponentModel.DefaultValue(1)> _
                     DataItem.SourceItem(TmpColumn).Data(SourceIndex) = TmpValueNew
                     ' RetrieveVirtualItem hands out this cached ListViewItem, so its text must
                     ' change too. Otherwise the old value stays on screen.
-                    DataItem.SourceItemListView(SourceIndex).SubItems(TmpColumn).Text = CType(TmpValueNew, String)
+                    DataItem.SourceItemListView(SourceIndex).SubItems(TmpColumn).Text = If(IsDBNull(TmpValueNew), "", CType(TmpValueNew, String))
                     If IsAutoReShowItem Then
 
                         ' Only this row is redrawn. With IsAutoReShowItem False the change appears
@@ -991,7 +992,7 @@ System.ComponentModel.DefaultValue(1)> _
                 End If
                 If IsError = False Then
                     DataItem.SourceItem(TmpIndex).Data(SourceIndex) = TmpValueNew
-                    DataItem.SourceItemListView(SourceIndex).SubItems(TmpIndex).Text = CType(TmpValueNew, String)
+                    DataItem.SourceItemListView(SourceIndex).SubItems(TmpIndex).Text = If(IsDBNull(TmpValueNew), "", CType(TmpValueNew, String))
 
                     ' This overload redraws whether or not IsAutoReShowItem is set.
                     ListView1.RedrawItems(TmpRow, TmpRow, False)
@@ -1131,7 +1132,7 @@ System.ComponentModel.DefaultValue(1)> _
                     DataItem.SourceItem(TmpColumn).Data(SourceRow) = TmpValueNew
                     ' Both the stored value and the cached display text change, but no row is
                     ' redrawn here.
-                    DataItem.SourceItemListView(SourceRow).SubItems(TmpColumn).Text = CType(TmpValueNew, String)
+                    DataItem.SourceItemListView(SourceRow).SubItems(TmpColumn).Text = If(IsDBNull(TmpValueNew), "", CType(TmpValueNew, String))
                 End If
             End If
         End Set
@@ -1262,6 +1263,7 @@ System.ComponentModel.DefaultValue(1)> _
         Set(ByVal value As String)
 
             DataItem.Column.Name(TmpIndex) = value
+            DataItem.Column.NameUpper(TmpIndex) = value.ToUpper
         End Set
     End Property
 
@@ -1690,7 +1692,9 @@ System.ComponentModel.DefaultValue(1)> _
                 ' A stored width below 0 means no width was set. The header keeps the ListView
                 ' default width, and that width is stored back so later reads of ColumnWidth get a
                 ' real number.
-                If DataItem.Column.Width(I) > -1 Then
+                If DataItem.Column.IsHide(I) Then
+                    ListView1.Columns(I).Width = 0
+                ElseIf DataItem.Column.Width(I) > -1 Then
                     ListView1.Columns(I).Width = DataItem.Column.Width(I)
                 Else
                     DataItem.Column.Width(I) = ListView1.Columns(I).Width

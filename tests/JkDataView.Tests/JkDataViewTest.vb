@@ -90,6 +90,23 @@ Public Class JkDataViewTest
         Assert.Equal("a,b,c", Shown(View))
         View.Sort(1, SortOrder.Descending, -1)
         Assert.Equal("c,b,a", Shown(View))
+        ' A text column first, then a number column.
+        View.ColumnAllItemS(1) = New String() {"b", "a", "b"}
+        View.ColumnAdd("Count", TypeCode.Int32, "", Nothing)
+        View.ColumnAllItemS(2) = New Object() {2, 5, 1}
+        View.Sort(1, SortOrder.Ascending, 2)
+        Assert.Equal("5,1,2", Shown(View, 2))
+    End Sub
+
+    <Fact>
+    Public Sub RenamedAndHiddenColumnsKeepThatWhenTheHeadersAreRebuilt()
+        Dim View As JkDataView = MakeView({"1"}, {"a"})
+        View.ColumnName(1) = "Title"
+        Assert.Equal(1, View.ColumnIndex("Title"))
+        Assert.Equal(-1, View.ColumnIndex("Name"))
+        View.ColumnIsHide(1) = True
+        View.ColumnAdd("Singer", TypeCode.String, "", Nothing)
+        Assert.Equal(0, View.ListView1.Columns(1).Width)
     End Sub
 
     <Fact>
@@ -123,6 +140,19 @@ Public Class JkDataViewTest
         View.RemoveAllItem()
         Assert.Equal(0, View.RowAllCount)
         Assert.Equal(2, View.ColumnCount)
+    End Sub
+
+    <Fact>
+    Public Sub RemoveSelectThreadRemovesTheSelectedRows()
+        Dim View As JkDataView = MakeView({"1", "2", "3"}, {"a", "b", "c"})
+        View.Selected(1)
+        View.RemoveSelectThread()
+        Dim Waited As Integer = 0
+        While View.RowAllCount = 3 AndAlso Waited < 5000
+            Threading.Thread.Sleep(50)
+            Waited += 50
+        End While
+        Assert.Equal(2, View.RowAllCount)
     End Sub
 
     <Fact>
@@ -214,6 +244,9 @@ Public Class JkDataViewTest
         Assert.Equal("x,", Shown(View, 2))
         View.Sort(2, SortOrder.Ascending, -1)
         Assert.Equal(",x", Shown(View, 2))
+        ' A database null written back shows as an empty cell.
+        View.Item(1, 2) = DBNull.Value
+        Assert.Equal(",", Shown(View, 2))
         Host.Dispose()
     End Sub
 
