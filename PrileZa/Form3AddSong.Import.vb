@@ -398,6 +398,7 @@ Partial Public Class Form3AddSong
                         TmpFileList = TmpFileList.Trim & vbCrLf & TmpString
                         TmpFileList = TmpFileList.Trim
                         Form1Main.JkDataView1.SourceItem(TmpFoundIndex, ClassColumnIndex.ColumnIndexType.FilePath, False, Nothing) = TmpFileList
+                        is_have_add = True
                     Else
                         '--新增歌曲
                         NewIndex = Form1Main.JkDataView1.ItemAdd(1)
@@ -432,8 +433,7 @@ Partial Public Class Form3AddSong
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.FileTypeId, False, Nothing) = newClassUdbSongFileType.IsHaveToTypeId()
                         Form1Main.JkDataView1.Item(NewIndex, ClassColumnIndex.ColumnIndexType.FileTypeIdStr, False, Nothing) = newClassUdbSongFileType.IsHaveToIdStr
 
-                        ' Only newly created entries are recorded here, and only they set
-                        ' is_have_add.
+                        ' Only newly created entries are recorded here.
                         NewSongData.Add(TmpStr, NewId)
                         is_have_add = True
 
@@ -453,7 +453,7 @@ Partial Public Class Form3AddSong
                 HaveAdd = True
 
                 ' The library and the new-song dates are written once, after the loop, and only if
-                ' at least one new entry was created.
+                ' at least one entry was created or had files merged into it.
                 My.Forms.Form1Main.SaveUdb(ClassUdbBase.EnumOutPutSortType.None)
 
                 NewSongData.SaveNewSongDate("")

@@ -117,8 +117,9 @@ Partial Public Class Form3AddSong
             Dim SelectedCount As Integer = JkDataView1.SelectedCount - 1
             Dim NumLen As Integer = TextBoxNumber.Text.Trim.Length
             Dim ItemId As Integer
-            ' The number box must hold text that Convert.ToInt32 accepts.
-            Dim Num As Integer = Convert.ToInt32(TextBoxNumber.Text.Trim)
+            ' A number box that does not hold a whole number numbers nothing.
+            Dim Num As Integer
+            If Not Integer.TryParse(TextBoxNumber.Text.Trim, Num) Then Exit Sub
             Dim NumStr As String = ""
             For i As Integer = 0 To SelectedCount
                 ItemId = JkDataView1.IndexToSourceItemId(JkDataView1.SelectIndices(i))

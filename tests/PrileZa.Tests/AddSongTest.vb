@@ -109,6 +109,11 @@ Public Class AddSongTest
         InAddSongWindow(Sub(Fm)
                             DropFiles(Fm, Directory.GetFiles(TmpDir))
                             Fm.ButtonSelAll.PerformClick()
+                            ' An empty number box numbers nothing.
+                            Dim TmpNumbers As String() = {Fm.JkDataView1.Item(0, 1, True, ""), Fm.JkDataView1.Item(1, 1, True, "")}
+                            Fm.TextBoxNumber.Text = ""
+                            Fm.ButtonAutoNumber.PerformClick()
+                            Assert.Equal(TmpNumbers, {Fm.JkDataView1.Item(0, 1, True, ""), Fm.JkDataView1.Item(1, 1, True, "")})
                             Fm.TextBoxNumber.Text = "0099"
                             Fm.ButtonAutoNumber.PerformClick()
                             Assert.Equal({"0099", "0100"}, {Fm.JkDataView1.Item(0, 1, True, ""), Fm.JkDataView1.Item(1, 1, True, "")})
@@ -337,5 +342,23 @@ Public Class AddSongTest
             ModuleBase.App.License.IsSupperMp3G = False
         End Try
         Assert.Equal("MP3G", Text.Encoding.ASCII.GetString(File.ReadAllBytes(TmpSrc & "g.MP3"), 0, 4))
+    End Sub
+
+    <Fact>
+    Public Sub ImportOfAnotherFileTypeOfASongSavesItWithTheSong()
+        Dim TmpSrc As String = NewDir()
+        OpenLibrary({New Song("1001", "月亮", "歌手甲")})
+        File.WriteAllBytes(TmpSrc & "1001_月亮_歌手甲.DVD", {1})
+        InAddSongWindow(Sub(Fm)
+                            DropFiles(Fm, Directory.GetFiles(TmpSrc))
+                            Fm.ButtonSelAll.PerformClick()
+                            Fm.ComboBoxLang.SelectedIndex = 0
+                            Fm.TabControl1.SelectedTab = Fm.TabPageOptionOutput
+                            Fm.ButtonRunAddSong.PerformClick()
+                        End Sub)
+        ' The library opened again holds the song's MPG and DVD types.
+        Open()
+        Dim TmpView As MelnoNor.JkDataView = Program.Main.JkDataView1
+        Assert.Equal("12", TmpView.SourceItem(TmpView.FindAllItem(1, "1001", 0), 12, True, ""))
     End Sub
 End Class
