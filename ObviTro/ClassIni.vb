@@ -61,13 +61,13 @@ Public Class ClassIni
                 Dim i As Integer = Array.IndexOf(Name, TmpName)
                 Dim Result As String = TmpName
                 If i >= 0 Then
-                    Val(i) = value.Trim
+                    Val(i) = value.Trim.Replace(Chr(13) + Chr(10), "\n").Replace(Chr(9), "\t")
                 Else
                     i = Name.Length
                     ReDim Preserve Name(i)
                     ReDim Preserve Val(i)
                     Name(i) = TmpName
-                    Val(i) = value
+                    Val(i) = value.Replace(Chr(13) + Chr(10), "\n").Replace(Chr(9), "\t")
                 End If
             End If
         End Set

@@ -35,9 +35,10 @@ Public Class ClassRegKey
             SubKey = SubKey.Replace("\\", "\")
         End Get
         Set(ByVal Value As String)
-            _SubKey = Value.Trim
-            ' An empty or blank value skips Assay, so the previously opened key stays in use.
-            If Not (_SubKey = "") Then
+            ' An empty or blank value is ignored, so the previously opened key and its path stay
+            ' in use.
+            If Not (Value.Trim = "") Then
+                _SubKey = Value.Trim
                 Assay()
             End If
         End Set

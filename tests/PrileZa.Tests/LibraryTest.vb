@@ -90,6 +90,9 @@ Public Class LibraryTest
         Program.Run(TmpMain, "Form1MenuSetupSortMode_Click", New ToolStripMenuItem(TmpSortName) With {.Name = TmpSortName}, EventArgs.Empty)
         Program.Run(TmpMain, "Form1MenuSetupLang_Click", New ToolStripMenuItem("EN-English"), EventArgs.Empty)
         Assert.Equal(TmpMain.JkDataView1.GetSortValues(2), CInt(TmpMain.JkDataView1.SortValue))
+        ' A Windows folder, read from the ini as the start reads it.
+        App.Ini("MakeSongDiscDataPath") = "D:\new songs"
+        ModuleBase.BaseVar.FmMakeSongDiscDataPath = App.Ini("MakeSongDiscDataPath")
         Program.Run(TmpMain, "Form1Main_FormClosing", TmpMain, New FormClosingEventArgs(CloseReason.UserClosing, False))
         TmpMain.ToolStripMenuItemDefPinyinTw.PerformClick()
         TmpMain.CheckBoxIsHdHaveNetwork.Checked = False
@@ -98,6 +101,7 @@ Public Class LibraryTest
         Assert.Equal("True", TmpIni("IsHdHaveNetwork"))
         Assert.Equal(TmpSortName, TmpIni("SortTypeStr"))
         Assert.Equal("EN-English", TmpIni("Language"))
+        Assert.Equal(ModuleBase.BaseVar.FmMakeSongDiscDataPath, TmpIni("MakeSongDiscDataPath"))
         Dim TmpSingers As New ClassSingerTypeText
         Assert.Equal("F", TmpSingers.GetSingerGender("a"))
         Assert.Equal("M", TmpSingers.GetSingerGender("b"))
